@@ -1,0 +1,4 @@
+Partial Class Karty
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -32,7 +32,7 @@ Public Class Aktywacja
   Dim ComWejscie As String = ""
   Dim ComWyjscie As String = ""
   Dim LiczbaCCITTdoPoliczenia As String = ""
-  Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
+  Dim Autonumer As String
 
   Private Sub Aktywacja_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
     On Error Resume Next
@@ -190,8 +190,8 @@ Public Class Aktywacja
       Dim m As Integer = CInt("0")
       ' CzasStart is an Integer, so Timer is rounded when stored. The wait therefore lasts roughly
       ' 1.5 to 2.5 seconds rather than exactly 2.
-      CzasStart = Timer
-      Do While CzasStart + 2 > Timer
+      CzasStart = DateAndTime.Timer
+      Do While CzasStart + 2 > DateAndTime.Timer
         System.Windows.Forms.Application.DoEvents()
         ' m only moves on when a poll sees more than 35 + m characters without the expected start
         ' at position m + 1. A match reads 36 characters from there, two per value, into
@@ -298,8 +298,8 @@ Public Class Aktywacja
       receiver.Start()
       Dim data() As Byte = System.Text.Encoding.Default.GetBytes(Wiadomosc)
       Client.Send(data, data.Length, endpoint)
-      CzasStart = Timer
-      Do While CzasStart + 2 > Timer
+      CzasStart = DateAndTime.Timer
+      Do While CzasStart + 2 > DateAndTime.Timer
         System.Windows.Forms.Application.DoEvents()
         ' A reply counts only once more than 24 characters have arrived and its first byte equals
         ' the header byte sent.
@@ -388,8 +388,8 @@ Public Class Aktywacja
     a = Chr(S1) + Chr(S2) + Chr(S3) + Chr(S4) + Chr(S5) + Chr(S6) + Chr(S7) + Chr(S8) + Chr(S9) + Chr(S10) + Chr(S11) + Chr(S12) + Chr(S13) + Chr(S14) + Chr(S15) + Chr(S16)
     Dim bytes() As Byte = System.Text.Encoding.Default.GetBytes(a)
     PortWejscie.Write(bytes, 0, bytes.Length)
-    CzasStart = Timer
-    Do While CzasStart + 2 > Timer
+    CzasStart = DateAndTime.Timer
+    Do While CzasStart + 2 > DateAndTime.Timer
       ' Nothing is read until 16 bytes are waiting. A first byte other than EB is dropped and the
       ' check repeats with the next one, for up to about 2 seconds.
       If PortWejscie.BytesToRead >= 16 Then
@@ -403,7 +403,7 @@ Public Class Aktywacja
         End If
       End If
       ' The progress value is 2 plus the seconds elapsed, so it runs from 2 to about 4.
-      Tasma.Value = 2 + (Timer - CzasStart)
+      Tasma.Value = 2 + (DateAndTime.Timer - CzasStart)
 
     Loop
     PortWejscie.Close()
@@ -694,11 +694,11 @@ Public Class Aktywacja
         Dim plik As String = ""
         ' Photos are named from the staff Lp offset by 10000, e.g. Lp 7 gives Z10007.jpg.
         plik = "Z" & CStr(10000 + rsZal.Fields("Lp").Value) & ".jpg"
-        PlikZnak = Dir(FolderPlikow & "\Foto\" & plik, FileAttribute.Normal)
+        PlikZnak = Dir(FolderPlikow & "/Foto/" & plik, FileAttribute.Normal)
         ' Dir returns the file name only when the file exists, so an equal name means the photo
         ' can be loaded.
         If plik = PlikZnak Then
-          Image1.Image = Image.FromFile(FolderPlikow & "\Foto\" & plik)
+          Image1.Image = Image.FromFile(FolderPlikow & "/Foto/" & plik)
           Image1.Refresh()
         Else
           Image1.Image = Nothing
@@ -831,9 +831,9 @@ Public Class Aktywacja
         Dim PlikZnak As String
         Dim plik As String = ""
         plik = "Z" & CStr(10000 + rsZal.Fields("Lp").Value) & ".jpg"
-        PlikZnak = Dir(FolderPlikow & "\Foto\" & plik, FileAttribute.Normal)
+        PlikZnak = Dir(FolderPlikow & "/Foto/" & plik, FileAttribute.Normal)
         If plik = PlikZnak Then
-          Image1.Image = Image.FromFile(FolderPlikow & "\Foto\" & plik)
+          Image1.Image = Image.FromFile(FolderPlikow & "/Foto/" & plik)
           Image1.Refresh()
         Else
           Image1.Image = Nothing
@@ -951,9 +951,9 @@ Public Class Aktywacja
     Dim PlikZnak As String
     Dim plik As String = ""
     plik = "Z10001.jpg"
-    PlikZnak = Dir(FolderPlikow & "\Foto\" & plik, FileAttribute.Normal)
+    PlikZnak = Dir(FolderPlikow & "/Foto/" & plik, FileAttribute.Normal)
     If plik = PlikZnak Then
-      Image1.Image = Image.FromFile(FolderPlikow & "\Foto\" & plik)
+      Image1.Image = Image.FromFile(FolderPlikow & "/Foto/" & plik)
       Image1.Refresh()
     Else
       Image1.Image = Nothing
@@ -979,9 +979,9 @@ Public Class Aktywacja
     Dim PlikZnak As String
     Dim plik As String = ""
     plik = "Z10001.jpg"
-    PlikZnak = Dir(FolderPlikow & "\Foto\" & plik, FileAttribute.Normal)
+    PlikZnak = Dir(FolderPlikow & "/Foto/" & plik, FileAttribute.Normal)
     If plik = PlikZnak Then
-      Image1.Image = Image.FromFile(FolderPlikow & "\Foto\" & plik)
+      Image1.Image = Image.FromFile(FolderPlikow & "/Foto/" & plik)
       Image1.Refresh()
     Else
       Image1.Image = Nothing

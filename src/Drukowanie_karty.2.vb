@@ -66,14 +66,14 @@ Partial Public Class Drukowanie_karty
         ' here, and the file name keeps its previous value.
         NazwaZdjecia = "Z" & (10000 + Druk_karty_Kod) & ".jpg"
 
-        filedb = My.Computer.FileSystem.GetFiles(FolderPlikow & "\TLO\")
+        filedb = My.Computer.FileSystem.GetFiles(FolderPlikow & "/TLO/")
         TabTlo.Rows.Clear()
 
         For i = 0 To filedb.Count - 1
 
             ' This strips the folder prefix so the grid lists bare file names. For example, a
             ' 20-character prefix on a 29-character path leaves a 9-character name.
-            src = Len(FolderPlikow & "\TLO\")
+            src = Len(FolderPlikow & "/TLO/")
             sls = Len(filedb(i))
             linia = Mid(filedb(i), src + 1, sls - src)
 
@@ -84,17 +84,17 @@ Partial Public Class Drukowanie_karty
         Wczytywanie_parametrow_drukowania()
         ' This load does not check that the file exists. A missing photo is skipped here and
         ' handled again below.
-        Karta_foto.Image = Image.FromFile(FolderPlikow & "\Foto\" & NazwaZdjecia)
+        Karta_foto.Image = Image.FromFile(FolderPlikow & "/Foto/" & NazwaZdjecia)
         Karta_foto.Refresh()
         Me.Refresh()
 
         ' KolorTla must be a bare file name inside the TLO folder, the same form the grid lists.
-        Karta_tlo.Image = CType(Bitmap.FromFile(FolderPlikow & "\TLO\" & KolorTla), Image)
+        Karta_tlo.Image = CType(Bitmap.FromFile(FolderPlikow & "/TLO/" & KolorTla), Image)
 
         If Karta_Wszystko.Checked = True Then
             Karta_foto.Visible = True
-            If My.Computer.FileSystem.FileExists(FolderPlikow & "\Foto\" & NazwaZdjecia) = True Then
-                Karta_foto.Image = CType(Bitmap.FromFile(FolderPlikow & "\Foto\" & NazwaZdjecia), Image)
+            If My.Computer.FileSystem.FileExists(FolderPlikow & "/Foto/" & NazwaZdjecia) = True Then
+                Karta_foto.Image = CType(Bitmap.FromFile(FolderPlikow & "/Foto/" & NazwaZdjecia), Image)
                 Karta_foto.Refresh()
             End If
 

@@ -96,7 +96,7 @@ Partial Public Class Drukowanie_karty
             Zdjecie.Image = CType(MytempBitmap, Image)
             ' The file gets BMP data despite the .jpg name. Every later reader uses
             ' Image.FromFile, which goes by the file's content, not its extension.
-            MytempBitmap.Save(FolderPlikow & "\tmp.jpg", System.Drawing.Imaging.ImageFormat.Bmp)
+            MytempBitmap.Save(FolderPlikow & "/tmp.jpg", System.Drawing.Imaging.ImageFormat.Bmp)
         End If
 
         Me.Refresh()
@@ -123,9 +123,9 @@ Partial Public Class Drukowanie_karty
         ' jumps to the copy. If it is still there after five tries, the user is told and tmp.jpg
         ' is kept.
         For IloscProb = 1 To 5
-            If My.Computer.FileSystem.FileExists(FolderPlikow & "\Foto\" & NazwaZdjecia) Then
+            If My.Computer.FileSystem.FileExists(FolderPlikow & "/Foto/" & NazwaZdjecia) Then
                 Sleep(500)
-                My.Computer.FileSystem.DeleteFile(FolderPlikow & "\Foto\" & NazwaZdjecia)
+                My.Computer.FileSystem.DeleteFile(FolderPlikow & "/Foto/" & NazwaZdjecia)
                 Me.Refresh()
             Else
                 GoTo Kopiowanie
@@ -136,15 +136,15 @@ Partial Public Class Drukowanie_karty
         Exit Sub
 
 Kopiowanie:
-        My.Computer.FileSystem.CopyFile(FolderPlikow & "\tmp.jpg", FolderPlikow & "\Foto\" & NazwaZdjecia)
+        My.Computer.FileSystem.CopyFile(FolderPlikow & "/tmp.jpg", FolderPlikow & "/Foto/" & NazwaZdjecia)
 
         ' Image.FromFile keeps the photo file open while Karta_foto shows it, which is why
         ' deleting it on a later save may need the retries above.
-        Karta_foto.Image = System.Drawing.Image.FromFile(FolderPlikow & "\Foto\" & NazwaZdjecia)
+        Karta_foto.Image = System.Drawing.Image.FromFile(FolderPlikow & "/Foto/" & NazwaZdjecia)
         Karta_foto.Refresh()
         ' Removing tmp.jpg means no photo is waiting to be saved. A later rotate then finds no
         ' file, and the error is passed over.
-        My.Computer.FileSystem.DeleteFile(FolderPlikow & "\tmp.jpg")
+        My.Computer.FileSystem.DeleteFile(FolderPlikow & "/tmp.jpg")
 
     End Sub
 
@@ -171,7 +171,7 @@ Kopiowanie:
 
         System.Drawing.Image.FromFile(Nothing)
         Me.Refresh()
-        My.Computer.FileSystem.DeleteFile(FolderPlikow & "\tmp.jpg")
+        My.Computer.FileSystem.DeleteFile(FolderPlikow & "/tmp.jpg")
         frmKamera.Enabled = True
 
         Dostepne_urzadzenia_wideo()
@@ -210,7 +210,7 @@ Kopiowanie:
 
             ' The chosen file is copied into tmp.jpg, so rotating and saving never write to the
             ' user's own file.
-            My2Bitmap.Save(FolderPlikow & "\tmp.jpg", System.Drawing.Imaging.ImageFormat.Bmp)
+            My2Bitmap.Save(FolderPlikow & "/tmp.jpg", System.Drawing.Imaging.ImageFormat.Bmp)
             Me.Refresh()
         End If
 
@@ -228,7 +228,7 @@ Kopiowanie:
         ' The loaded image is copied into a new Bitmap and disposed before the Save at the end.
         ' Image.FromFile keeps its file open, so saving over tmp.jpg while it is still held would
         ' fail.
-        Plik = System.Drawing.Image.FromFile(FolderPlikow & "\tmp.jpg")
+        Plik = System.Drawing.Image.FromFile(FolderPlikow & "/tmp.jpg")
         My2Bitmap = New Bitmap(Plik)
         Plik.Dispose()
 
@@ -237,7 +237,7 @@ Kopiowanie:
         ' example, 384x479 becomes 479x384.
         My2Bitmap.RotateFlip(RotateFlipType.Rotate90FlipNone)
 
-        My2Bitmap.Save(FolderPlikow & "\tmp.jpg", System.Drawing.Imaging.ImageFormat.Bmp)
+        My2Bitmap.Save(FolderPlikow & "/tmp.jpg", System.Drawing.Imaging.ImageFormat.Bmp)
         Zdjecie.Image = CType(My2Bitmap, Image)
 
 
@@ -248,9 +248,9 @@ Kopiowanie:
     Private Sub Klawisz_Pobierz_Zapisz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Pobierz_Zapisz.Click
         On Error Resume Next
         For IloscProb = 1 To 5
-            If My.Computer.FileSystem.FileExists(FolderPlikow & "\Foto\" & NazwaZdjecia) Then
+            If My.Computer.FileSystem.FileExists(FolderPlikow & "/Foto/" & NazwaZdjecia) Then
                 Sleep(500)
-                My.Computer.FileSystem.DeleteFile(FolderPlikow & "\Foto\" & NazwaZdjecia)
+                My.Computer.FileSystem.DeleteFile(FolderPlikow & "/Foto/" & NazwaZdjecia)
                 Me.Refresh()
             Else
                 GoTo Kopiowanie
@@ -261,11 +261,11 @@ Kopiowanie:
         Exit Sub
 
 Kopiowanie:
-        My.Computer.FileSystem.CopyFile(FolderPlikow & "\tmp.jpg", FolderPlikow & "\Foto\" & NazwaZdjecia)
+        My.Computer.FileSystem.CopyFile(FolderPlikow & "/tmp.jpg", FolderPlikow & "/Foto/" & NazwaZdjecia)
 
-        Karta_foto.Image = System.Drawing.Image.FromFile(FolderPlikow & "\Foto\" & NazwaZdjecia)
+        Karta_foto.Image = System.Drawing.Image.FromFile(FolderPlikow & "/Foto/" & NazwaZdjecia)
         Karta_foto.Refresh()
-        My.Computer.FileSystem.DeleteFile(FolderPlikow & "\tmp.jpg")
+        My.Computer.FileSystem.DeleteFile(FolderPlikow & "/tmp.jpg")
 
     End Sub
 
@@ -330,7 +330,7 @@ Kopiowanie:
             P1 = New Point(84, 2)      ' prawy górny
             P3 = New Point(1, 53)    ' lewy dolny
             Punkty_foto_0 = New Point() {P2, P1, P3}
-            ev.Graphics.DrawImage(System.Drawing.Image.FromFile(FolderPlikow & "\TLO\" & KolorTla), Punkty_foto_0)
+            ev.Graphics.DrawImage(System.Drawing.Image.FromFile(FolderPlikow & "/TLO/" & KolorTla), Punkty_foto_0)
 
         Else
             ' Portrait uses the same card turned upright: 51 mm wide and 83 mm tall, starting at
@@ -339,7 +339,7 @@ Kopiowanie:
             P5 = New Point(53, 1)
             P6 = New Point(2, 84)
             Punkty_foto_0 = New Point() {P4, P5, P6}
-            ev.Graphics.DrawImage(System.Drawing.Image.FromFile(FolderPlikow & "\TLO\" & KolorTla), Punkty_foto_0)
+            ev.Graphics.DrawImage(System.Drawing.Image.FromFile(FolderPlikow & "/TLO/" & KolorTla), Punkty_foto_0)
 
         End If
 
@@ -355,7 +355,7 @@ Kopiowanie:
                 Punkty_foto_0 = New Point() {p_foto_0, p_foto_1, p_foto_2}
                 ' The photo is read from its saved file under Foto, so only a saved photo prints,
                 ' not one still in tmp.jpg.
-                ev.Graphics.DrawImage(System.Drawing.Image.FromFile(FolderPlikow & "\Foto\" & NazwaZdjecia), Punkty_foto_0)
+                ev.Graphics.DrawImage(System.Drawing.Image.FromFile(FolderPlikow & "/Foto/" & NazwaZdjecia), Punkty_foto_0)
 
             End If
 
@@ -507,7 +507,7 @@ Kopiowanie:
         Timer1.Enabled = False
         ' Removes any photo that was taken or loaded but not saved. If there is none, the error is
         ' passed over.
-        Kill(FolderPlikow & "\tmp.jpg")
+        Kill(FolderPlikow & "/tmp.jpg")
         Me.Close()
 
     End Sub

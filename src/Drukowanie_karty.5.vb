@@ -153,15 +153,15 @@ Partial Public Class Drukowanie_karty
         ' Tlo holds a file name that is looked up under FolderPlikow\TLO.
         KolorTla = TabTlo.CurrentRow.Cells("Tlo").Value
         ' Image.FromFile keeps the file open for as long as the image is in use.
-        Karta_tlo.Image = Image.FromFile(FolderPlikow & "\TLO\" & KolorTla)
+        Karta_tlo.Image = Image.FromFile(FolderPlikow & "/TLO/" & KolorTla)
 
         'wyświetlenie zdjecia ###########################################
         If Karta_Wszystko.Checked = True Then
             Karta_foto.Visible = True
             ' Dir returns an empty string when the file is missing, so a missing photo leaves the
             ' current image in place.
-            If Len(Dir(FolderPlikow & "\Foto\" & NazwaZdjecia)) > 0 Then
-                Karta_foto.Image = Image.FromFile(FolderPlikow & "\Foto\" & NazwaZdjecia)
+            If Len(Dir(FolderPlikow & "/Foto/" & NazwaZdjecia)) > 0 Then
+                Karta_foto.Image = Image.FromFile(FolderPlikow & "/Foto/" & NazwaZdjecia)
             End If
         Else
             Karta_foto.Visible = False

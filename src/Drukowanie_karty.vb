@@ -22,10 +22,6 @@ Partial Public Class Drukowanie_karty
     'Wymagane przez Projektanta formularzy systemu Windows
     Private components As System.ComponentModel.IContainer
 
-    ''' <summary>
-    ''' This blocks the calling thread, so the form does not repaint or respond while it waits.
-    ''' </summary>
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     ''' <summary>
     ''' Handles in these declarations are typed Integer, so a control's IntPtr Handle has to be

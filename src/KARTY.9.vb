@@ -3,7 +3,6 @@ Imports System.Threading
 Partial Public Class Karty
     Inherits System.Windows.Forms.Form
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     ''' <summary>
     ''' Writes card Karta with permissions Uprawnienia into slot Ktora at address AdrHI/AdrLO of the
@@ -144,7 +143,7 @@ Partial Public Class Karty
             ' still 00 00 here. The checksum is computed over this zero-filled form, and the reply
             ' is checked the same way.
             LiczbaCCITTdoPoliczenia = _Od1 + _Od3_Cmd + _Od4_Cmd + _Od5_Ktora + _Od6_AdrHI + _Od7_AdrLO + _Od8_Numer + _Od9_Numer + _Od10_Numer + _Od11_Numer + _Od2 + _Od3 + _Od4 + _Od5 + _Od12_Uprawnienia + _Od13_Uprawnienia + _Od14_Uprawnienia + _Od16_Uprawnienia + _Od9 + _Od6 + _Od7 + _Od18 + _Od19 + CCITT_Hi + CCITT_Lo
-            LICZENIE_CCITT_ELARM()
+            LICZENIE_CCITT_ZALVANIX()
             CCITT_Hi = Dec_Hex(CRC_H)
             CCITT_Lo = Dec_Hex(CRC_L)
             Me.Refresh()
@@ -224,7 +223,7 @@ Partial Public Class Karty
                         LiczbaCCITTdoPoliczenia = Od1A + Od2A + Od3A + Od4A + Od5A + Od6A + Od7A + Od8A + Od9A + Od10A + Od11A + Od12A + Od13A + Od14A + Od15A + Od16A + Od17A + Od18A + Od19A + Od20A + Od21A + Od22A + Od23A + "0000"
                         ' Checksum over the reply's first 23 bytes plus 00 00. Bytes 24 and 25 of
                         ' the reply must equal it.
-                        LICZENIE_CCITT_ELARM()
+                        LICZENIE_CCITT_ZALVANIX()
                         Exit Do
                     End If
                 End If

@@ -289,5 +289,4 @@ Partial Class Karty
     Private NumerKartyPrzedZmiana As String = ""
     Private LiczbaCCITTdoPoliczenia As String = ""
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 End Class

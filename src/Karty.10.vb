@@ -1,7 +1,6 @@
 Partial Class Karty
     Inherits System.Windows.Forms.Form
 
-    Private Declare Sub Sleep Lib "kernel32" Alias "Sleep" (ByVal dwMilliseconds As Integer)
 
     Private Sub Co_na_adresie_LAN()
         ' Any failing statement is skipped, so a bad address or a failed send shows up only as a

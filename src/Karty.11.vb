@@ -4,7 +4,6 @@ Imports System.Data.OleDb
 Partial Public Class Karty
     Inherits System.Windows.Forms.Form
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Int32)
     ''' <summary>
     ''' Sends one 25-byte request frame by UDP to AdresBR port 1007 and waits for a 25-byte reply
     ''' whose checksum matches. Up to five sends are made; if none matches, Blad_Odczytu_Danych is
@@ -127,9 +126,9 @@ Partial Public Class Karty
         Client.Send(sendbytes, sendbytes.Length, Endpoint)
         ' Timer counts seconds since midnight, and storing it in an Integer rounds it. The wait
         ' therefore lasts between about 1.5 and 2.5 seconds.
-        CzasStart = Timer
+        CzasStart = DateAndTime.Timer
 2:
-        If CzasStart + 2 <= Timer Then GoTo 4
+        If CzasStart + 2 <= DateAndTime.Timer Then GoTo 4
         Application.DoEvents()
         ' More than 24 characters means one full 25-byte frame has arrived. Anything after byte 25
         ' is ignored.

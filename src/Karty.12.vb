@@ -275,7 +275,7 @@ Partial Public Class Karty
         ' Drops the first character and takes up to nine more as the file name; the source is K
         ' plus that name, the result Z plus that name.
         Dim nazwa_pliku As String = Mid(Zdjecie_poziome, 2, 9)
-        Dim MyBitmap As System.Drawing.Image = System.Drawing.Image.FromFile(FolderPlikow & "\Foto\K" & nazwa_pliku)
+        Dim MyBitmap As System.Drawing.Image = System.Drawing.Image.FromFile(FolderPlikow & "/Foto/K" & nazwa_pliku)
         Dim Nowa_wysokosc As Integer = MyBitmap.Height - 1
         ' Keeps the middle 60% of the width, starting 20% in: a 1000-pixel-wide photo gives
         ' columns 200 to 799. The last row is dropped.
@@ -295,7 +295,7 @@ Partial Public Class Karty
         Next I
         ' Saved as BMP whatever extension the name carries. If the source cannot be read, every
         ' later line fails silently and no file is written.
-        Zdjecie.Save(FolderPlikow & "\Foto\Z" & nazwa_pliku, Imaging.ImageFormat.Bmp)
+        Zdjecie.Save(FolderPlikow & "/Foto/Z" & nazwa_pliku, Imaging.ImageFormat.Bmp)
     End Sub
 
     Private Sub DrukujKarty(ByVal sender As System.Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)

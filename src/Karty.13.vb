@@ -159,7 +159,7 @@ Partial Public Class Karty
         ' template Wz.xls from the current directory is copied in its place.
         Kill(Scieszka_do_XLS)
         Sleep(300)
-        FileCopy(My.Computer.FileSystem.CurrentDirectory & "\Wz.xls", Scieszka_do_XLS)
+        FileCopy(My.Computer.FileSystem.CurrentDirectory & "/Wz.xls", Scieszka_do_XLS)
 
         Dim Baza1 As New ADODB.Connection
         Baza1.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Scieszka_do_XLS & ";Extended Properties=Excel 8.0;")

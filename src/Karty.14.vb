@@ -27,7 +27,7 @@ Partial Public Class Karty
         ' This is Jet 4.0 with Excel 8.0, so the file must be in .xls format. With the default
         ' header setting, the first sheet row is read as column names. Data starts on the second
         ' row, and Fields(n) is taken by position.
-        ExcelDB.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & FolderPlikow & "\Import\import.xls;Extended Properties=Excel 8.0;")
+        ExcelDB.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & FolderPlikow & "/Import/import.xls;Extended Properties=Excel 8.0;")
         Dim ExcelTable As New ADODB.Recordset()
         ' The sheet is opened as updatable because column 1 (record code) and column 18 (status)
         ' are written back.

@@ -88,13 +88,13 @@ Partial Public Class Karty
         ' Nothing happens unless the Import folder exists. If wzor.xls is missing, the template is
         ' created and no import is offered on that run. Only when the template already exists is
         ' import.xls offered for import.
-        If My.Computer.FileSystem.DirectoryExists(Zmienne_publiczne.FolderPlikow & "\Import") = True Then
-            If My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "\Import\wzor.xls") = False Then
-                FileCopy(My.Computer.FileSystem.CurrentDirectory & "\Wz.xls", Zmienne_publiczne.FolderPlikow & "\Import\wzor.xls")
+        If My.Computer.FileSystem.DirectoryExists(Zmienne_publiczne.FolderPlikow & "/Import") = True Then
+            If My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "/Import/wzor.xls") = False Then
+                FileCopy(My.Computer.FileSystem.CurrentDirectory & "/Wz.xls", Zmienne_publiczne.FolderPlikow & "/Import/wzor.xls")
                 Sleep(1000)
 
                 Dim POLACZENIE As New ADODB.Connection
-                POLACZENIE.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Zmienne_publiczne.FolderPlikow & "\Import\wzor.xls;Extended Properties=Excel 8.0;")
+                POLACZENIE.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Zmienne_publiczne.FolderPlikow & "/Import/wzor.xls;Extended Properties=Excel 8.0;")
                 Dim rsADODB As New ADODB.Recordset
                 Dim SQL As String
                 ' Jet writes these column names as the header row of Arkusz1. The widths bound
@@ -104,7 +104,7 @@ Partial Public Class Karty
                 POLACZENIE.Execute(SQL)
                 POLACZENIE.Close()
             Else
-                If My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "\Import\import.xls") = True Then
+                If My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "/Import/import.xls") = True Then
                     Dim Odpowiedz As Integer = "0"
                     Odpowiedz = MsgBox("Czy chcesz importować dane z pliku C:\Zalvanix\Import\import.xls", MsgBoxStyle.YesNo, "Zalvanix")
                     If Odpowiedz = MsgBoxResult.Yes Then

@@ -461,7 +461,7 @@ L1:
 
         ' The photo is loaded again after the dialog closes. If the file cannot be opened the
         ' error is skipped and the picture stays empty, as cleared at the start.
-        Image1.Image = Image.FromFile(FolderPlikow & "\Foto\" & NazwaZdjecia)
+        Image1.Image = Image.FromFile(FolderPlikow & "/Foto/" & NazwaZdjecia)
         Image1.Refresh()
 
     End Sub

@@ -1,7 +1,6 @@
 Partial Public Class Karty
     Inherits System.Windows.Forms.Form
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     Private Sub Klawisz_Nieważne_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' With On Error Resume Next, a failing statement is skipped and the loop carries on to the
@@ -350,30 +349,30 @@ Partial Public Class Karty
 
         ' Dir must return the ".JPG" spelling for this branch to run. The file is copied to
         ' tmp.jpg, deleted, and copied back under the ".jpg" name, with pauses between steps.
-        If Dir(FolderPlikow & "\Foto\" & Zdjecie_pionoweD) = Zdjecie_pionoweD Then
-            FileCopy(FolderPlikow & "\Foto\" & Zdjecie_pionoweD, FolderPlikow & "\Foto\Foto\tmp.jpg")
+        If Dir(FolderPlikow & "/Foto/" & Zdjecie_pionoweD) = Zdjecie_pionoweD Then
+            FileCopy(FolderPlikow & "/Foto/" & Zdjecie_pionoweD, FolderPlikow & "/Foto/Foto/tmp.jpg")
             Sleep(300)
-            Kill(FolderPlikow & "\Foto\" & Zdjecie_pionoweD)
+            Kill(FolderPlikow & "/Foto/" & Zdjecie_pionoweD)
             Sleep(300)
-            FileCopy(FolderPlikow & "\Foto\Foto\tmp.jpg", FolderPlikow & "\Foto\" & Zdjecie_pionowe)
-            Kill(FolderPlikow & "\Foto\Foto\tmp.jpg")
+            FileCopy(FolderPlikow & "/Foto/Foto/tmp.jpg", FolderPlikow & "/Foto/" & Zdjecie_pionowe)
+            Kill(FolderPlikow & "/Foto/Foto/tmp.jpg")
         End If
         ' The loop ends only after a Z file is shown or neither file exists. After
         ' Przeksztalcanie_Zdjecia it checks again for the Z file.
         Do
-            If Dir(FolderPlikow & "\Foto\" & Zdjecie_pionowe) = Zdjecie_pionowe Then
-                Image1.Image = Image.FromFile(FolderPlikow & "\Foto\" & Zdjecie_pionowe)
+            If Dir(FolderPlikow & "/Foto/" & Zdjecie_pionowe) = Zdjecie_pionowe Then
+                Image1.Image = Image.FromFile(FolderPlikow & "/Foto/" & Zdjecie_pionowe)
                 Image1.Refresh()
                 Orientacja = "Z"
                 ' Once the Z file is shown, any K file for the same person is deleted, so one
                 ' photo remains.
-                If Len(Dir(FolderPlikow & "\Foto\" & Zdjecie_poziome)) > 0 Then
-                    Kill(FolderPlikow & "\Foto\" & Zdjecie_poziome)
+                If Len(Dir(FolderPlikow & "/Foto/" & Zdjecie_poziome)) > 0 Then
+                    Kill(FolderPlikow & "/Foto/" & Zdjecie_poziome)
                     Sleep(1000)
                 End If
                 Exit Do
-            ElseIf Dir(FolderPlikow & "\Foto\" & Zdjecie_poziome) = Zdjecie_poziome Then
-                Image1.Image = Image.FromFile(FolderPlikow & "\Foto\" & Zdjecie_poziome)
+            ElseIf Dir(FolderPlikow & "/Foto/" & Zdjecie_poziome) = Zdjecie_poziome Then
+                Image1.Image = Image.FromFile(FolderPlikow & "/Foto/" & Zdjecie_poziome)
                 Image1.Refresh()
                 Orientacja = "K"
                 Przeksztalcanie_Zdjecia()

@@ -2,7 +2,6 @@ Imports ADODB
 Partial Public Class Karty
     Inherits System.Windows.Forms.Form
 
-    Private Declare Sub Sleep Lib "kernel32" Alias "Sleep" (ByVal dwMilliseconds As Integer)
     Private Sub Wypelnianie_rubryk_szukanie_numer_karty()
         On Error Resume Next
         ' Clearing first matters because, under On Error Resume Next, a field that fails to load
@@ -160,20 +159,20 @@ Partial Public Class Karty
             ' is shown and converted, and the loop runs again after 500 ms. It ends only when a
             ' "Z" file is found or neither file exists.
             While True
-                If Dir(Zmienne_publiczne.FolderPlikow & "\Foto\" & Zdjecie_pionowe, FileAttribute.Normal) = Zdjecie_pionowe Then
+                If Dir(Zmienne_publiczne.FolderPlikow & "/Foto/" & Zdjecie_pionowe, FileAttribute.Normal) = Zdjecie_pionowe Then
                     ' Image.FromFile keeps the file open until the image is disposed.
-                    Image1.Image = Image.FromFile(Zmienne_publiczne.FolderPlikow & "\Foto\" & Zdjecie_pionowe)
+                    Image1.Image = Image.FromFile(Zmienne_publiczne.FolderPlikow & "/Foto/" & Zdjecie_pionowe)
                     Image1.Refresh()
                     Orientacja = "Z"
-                    If Len(Dir(Zmienne_publiczne.FolderPlikow & "\Foto\" & Zdjecie_poziome, FileAttribute.Normal)) > 0 Then
-                        Kill(Zmienne_publiczne.FolderPlikow & "\Foto\" & Zdjecie_poziome)
+                    If Len(Dir(Zmienne_publiczne.FolderPlikow & "/Foto/" & Zdjecie_poziome, FileAttribute.Normal)) > 0 Then
+                        Kill(Zmienne_publiczne.FolderPlikow & "/Foto/" & Zdjecie_poziome)
                         ' Sleep blocks the UI thread for the whole pause.
                         Sleep(1000)
                     End If
 
                     Exit While
-                ElseIf Dir(Zmienne_publiczne.FolderPlikow & "\Foto\" & Zdjecie_poziome, FileAttribute.Normal) = Zdjecie_poziome Then
-                    Image1.Image = Image.FromFile(Zmienne_publiczne.FolderPlikow & "\Foto\" & Zdjecie_poziome)
+                ElseIf Dir(Zmienne_publiczne.FolderPlikow & "/Foto/" & Zdjecie_poziome, FileAttribute.Normal) = Zdjecie_poziome Then
+                    Image1.Image = Image.FromFile(Zmienne_publiczne.FolderPlikow & "/Foto/" & Zdjecie_poziome)
                     Image1.Refresh()
                     Orientacja = "K"
                     Przeksztalcanie_Zdjecia()

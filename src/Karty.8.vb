@@ -5,7 +5,6 @@ Imports System.Threading
 Partial Public Class Karty
     Inherits System.Windows.Forms.Form
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     ''' <summary>
     ''' Sends one 18-byte frame to AdresBR on UDP port 1007 and polls about two seconds for a reply.
@@ -118,8 +117,8 @@ ponow:
 
         ' Timer is seconds since midnight, and CzasStart is rounded to a whole number, so the wait
         ' lasts between 1.5 and 2.5 seconds.
-        CzasStart = Timer
-        Do Until CzasStart + 2 <= Timer
+        CzasStart = DateAndTime.Timer
+        Do Until CzasStart + 2 <= DateAndTime.Timer
 
             ' Keeps the form and the progress bar responsive while polling.
             Application.DoEvents()

@@ -6,7 +6,6 @@ Imports System.Runtime.InteropServices
 Partial Public Class Konfiguracja
     Inherits System.Windows.Forms.Form
 
-    Private Declare Sub Sleep Lib "kernel32" Alias "Sleep" (ByVal dwMilliseconds As Integer)
 
     Private Sub Test_linii_LAN_X()
         'czasami odpowiedz przychodzi dopiero przy nastepnej proba dlatego powtarzamy juz teraz
@@ -112,10 +111,10 @@ Partial Public Class Konfiguracja
             Client.Send(A, A.Length, EP)
             Przyszlo_LAN = ""
             'wyslano dane czekamy na odpowiedz
-            CzasStart = Timer
+            CzasStart = DateAndTime.Timer
             ' Timer counts seconds since midnight, but CzasStart is an Integer, so it is rounded.
             ' The wait is therefore about 1.5 to 2.5 seconds, not exactly 2.
-            Do While CzasStart + 2 > Timer
+            Do While CzasStart + 2 > DateAndTime.Timer
                 ' This keeps the form responsive during the wait. Przyszlo_LAN is polled here and
                 ' was cleared just after sending.
                 Application.DoEvents()

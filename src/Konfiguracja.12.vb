@@ -7,7 +7,6 @@ Imports ADODB
 Partial Public Class Konfiguracja
     Inherits System.Windows.Forms.Form
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     Private Sub Kasowanie_Kart_LAN()
         On Error Resume Next

@@ -1,7 +1,6 @@
 Partial Public Class Konfiguracja
     Inherits System.Windows.Forms.Form
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Int32)
     ''' <summary>
     ''' Sends the clear-events command to AdresBR on UDP port 1007 and checks the reply's checksum.
     ''' It tries at most five times and sets Blad_Odczytu_Danych to "tak" only when every attempt
@@ -90,8 +89,8 @@ Partial Public Class Konfiguracja
             ' "00". They are filled only after the calculation.
             LiczbaCCITTdoPoliczenia = KomunikatsfhL & KomunikatsL & Komunikats0L & Komunikats1L & Komunikats2L & Komunikats3L & Komunikats4L & Komunikats5L & Komunikats6L & Komunikats7L & Komunikats8L & Komunikats9L & Komunikats10L & Komunikats11L & Komunikats12L & Komunikats13L & Komunikats14L & Komunikats15L & Komunikats16L & Komunikats17L & Komunikats18L & Komunikats19L & Komunikats20L & Komunikats21L & Komunikats22L
 
-            LICZENIE_CCITT_ELARM()
-            ' LICZENIE_CCITT_ELARM works on LiczbaCCITTdoPoliczenia, and its result is read back
+            LICZENIE_CCITT_ZALVANIX()
+            ' LICZENIE_CCITT_ZALVANIX works on LiczbaCCITTdoPoliczenia, and its result is read back
             ' from CRC_H and CRC_L.
             Komunikats21L = Dec_Hex(CRC_H)
             Komunikats22L = Dec_Hex(CRC_L)
@@ -116,10 +115,10 @@ Partial Public Class Konfiguracja
             ' Cleared just before timing starts, so data from an earlier exchange cannot satisfy
             ' the check below.
             Przyszlo_LAN = ""
-            CzasStart = Timer
+            CzasStart = DateAndTime.Timer
             ' Timer counts seconds, so each attempt waits about 2 seconds. DoEvents keeps the
             ' window responsive while it polls.
-            Do While CzasStart + 2 > Timer
+            Do While CzasStart + 2 > DateAndTime.Timer
                 Application.DoEvents()
                 ' At least 25 characters must arrive, matching the 25-byte frame, before any byte
                 ' is read.
@@ -186,7 +185,7 @@ Partial Public Class Konfiguracja
                         ' 25.
                         LiczbaCCITTdoPoliczenia = Od1A & Od2A & Od3A & Od4A & Od5A & Od6A & Od7A & Od8A & Od9A & Od10A & Od11A & Od12A & Od13A & Od14A & Od15A & Od16A & Od17A & Od18A & Od19A & Od20A & Od21A & Od22A & Od23A & "0000"
 
-                        LICZENIE_CCITT_ELARM()
+                        LICZENIE_CCITT_ZALVANIX()
 
                         Exit Do
 

@@ -12,7 +12,6 @@ Imports System.IO.Ports
 Partial Public Class Konfiguracja
     Inherits System.Windows.Forms.Form
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     ''' <summary>
     ''' Sends one request frame and fills Par1..Par20 from a reply whose checksum matches. It makes

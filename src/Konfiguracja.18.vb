@@ -4,11 +4,6 @@ Imports Microsoft.VisualBasic.FileSystem
 Partial Public Class Konfiguracja
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Blocks the calling thread. Here that is the UI thread, so the window does not respond during
-    ''' the pauses.
-    ''' </summary>
-    Private Declare Sub Sleep Lib "kernel32" Alias "Sleep" (ByVal dwMilliseconds As Integer)
 
     Private Sub Klawisz_Export_XLS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Export_XLS.Click
 
@@ -66,7 +61,7 @@ Partial Public Class Konfiguracja
         Sleep(300)
         ' The template is found through the current directory, which depends on the dialog
         ' restoring it.
-        FileCopy(My.Computer.FileSystem.CurrentDirectory & "\Wz.xls", Scieszka_do_XLS)
+        FileCopy(My.Computer.FileSystem.CurrentDirectory & "/Wz.xls", Scieszka_do_XLS)
         MyConnection = New ADODB.Connection
         MyConnection.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Scieszka_do_XLS & ";Extended Properties=Excel 8.0;")
         Dim MyCommand, Query As String
@@ -189,7 +184,7 @@ Partial Public Class Konfiguracja
         Import_CNX2 = New ADODB.Connection
         ' The source is always Import\gate.xls under FolderPlikow. No file dialog is shown for
         ' import.
-        Import_CNX2.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & FolderPlikow & "\Import\gate.xls;Extended Properties=Excel 8.0;")
+        Import_CNX2.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & FolderPlikow & "/Import/gate.xls;Extended Properties=Excel 8.0;")
         Import_RS2 = New ADODB.Recordset
         ' The sheet must have the layout the export writes. Field 0 (Lp) is never read, and fields
         ' 1 to 23 are copied by position, not by header name.

@@ -4,10 +4,6 @@ Partial Public Class Konfiguracja
     Inherits System.Windows.Forms.Form
 
     'nadanie wartości OLD
-    ''' <summary>
-    ''' Pauses the calling thread for the given number of milliseconds.
-    ''' </summary>
-    Private Declare Sub Sleep Lib "kernel32" Alias "Sleep" (ByVal dwMilliseconds As Integer)
 
     Private Sub Parametr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Parametr.Click
 

@@ -8,7 +8,6 @@ Partial Public Class Konfiguracja
     Inherits System.Windows.Forms.Form
 
     '------------------------------------------------------------------
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     Private Sub Klawisz_Koniec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Koniec.Click
         ' Errors skip the failing line, so a failed database step still lets the registry settings

@@ -123,8 +123,8 @@ Partial Public Class Konfiguracja
             Client.Send(data, data.Length, Endpoint)
             ' Timer counts seconds since midnight, which gives a wait window of about 2 seconds
             ' per attempt.
-            CzasStart = Timer
-            While CzasStart + 2 > Timer
+            CzasStart = DateAndTime.Timer
+            While CzasStart + 2 > DateAndTime.Timer
                 ' Keeps the form and progress bar responsive during the busy wait.
                 Application.DoEvents()
                 ' Bytes 1 to 25 are read below, so at least 25 characters must have arrived.

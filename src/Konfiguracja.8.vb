@@ -135,7 +135,7 @@ Partial Public Class Konfiguracja
         + Wysylana_dana_String_After3 + Wysylana_dana_String_After4 _
         + Wysylana_dana_String_After5 + Wysylana_dana_String_After6 _
         + Wysylana_dana_String_After7
-        Call LICZENIE_CCITT_ELARM()
+        Call LICZENIE_CCITT_ZALVANIX()
         Wysylana_dana_String_After6 = Dec_Hex(CRC_H)
         Wysylana_dana_String_After7 = Dec_Hex(CRC_L)
 
@@ -168,7 +168,7 @@ Partial Public Class Konfiguracja
         Client.Send(Buffer, Buffer.Length, remoteEP)
         ' Cleared after Send, so only text arriving from here on is decoded.
         Przyszlo_LAN = ""
-        CzasStart = Timer
+        CzasStart = DateAndTime.Timer
 
 
         Tasma.Value = 1
@@ -176,7 +176,7 @@ Partial Public Class Konfiguracja
         ' Timer counts seconds since midnight. The loop runs about two seconds unless a decoded
         ' frame ends it with Exit Do, and DoEvents keeps the form and progress bar responsive
         ' while it waits.
-        Do While CzasStart + 2 > Timer
+        Do While CzasStart + 2 > DateAndTime.Timer
             Application.DoEvents()
 
             ' More than 24 characters means at least 25, the length of the frame that was sent.
@@ -242,7 +242,7 @@ Partial Public Class Konfiguracja
                     & Od10A & Od11A & Od12A & Od13A & Od14A _
                     & Od15A & Od16A & Od17A & Od18A & Od19A _
                     & Od20A & Od21A & Od22A & Od23A + "0000"
-                    Call LICZENIE_CCITT_ELARM()
+                    Call LICZENIE_CCITT_ZALVANIX()
                     Exit Do
                 ElseIf Hex(Asc(Mid(Przyszlo_LAN, 1, 1))) & Hex(Asc(Mid(Przyszlo_LAN, 2, 1))) = "EB" Then
                     Od1A = Hex(Asc(Mid(Przyszlo_LAN, 1, 1))) & Hex(Asc(Mid(Przyszlo_LAN, 2, 1)))

@@ -6,7 +6,6 @@ Imports System.Threading
 Partial Public Class Konfiguracja
     Inherits System.Windows.Forms.Form
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     Private Sub Test_linii_LAN()
         ' Any error, such as closing a Client that is Nothing or binding a port already in use, is

@@ -228,13 +228,6 @@ Partial Public Class Konfiguracja
     Private LiczbaCCITTdoPoliczenia As String = ""
     Private Tydzien As Integer = 0
 
-    ''' <summary>
-    ''' This blocks the calling thread for the given number of milliseconds. Called from the UI
-    ''' thread, the form stops repainting and handling input until it returns. The Win32 parameter
-    ''' is an unsigned DWORD, so a negative Integer arrives as a large value, and -1 equals
-    ''' INFINITE, which never returns.
-    ''' </summary>
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     ''' <summary>
     ''' InitializeComponent creates and lays out every control declared here. Until it has run,

@@ -60,7 +60,6 @@ Public Class Lista_obecnosci
     ''' </summary>
     Dim NazwaDzialu As String = "wszyscy pracownicy"
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
 #End Region
 

@@ -12,7 +12,6 @@ Imports System.IO.Ports
 ''' </summary>
 Public Class Otworz
     '-----------------
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
     '------------
     Private S1 As Integer                        'suma z zabezpiecznia
     Private S2 As Integer                        'suma z zabezpiecznia
@@ -735,9 +734,9 @@ Ponownie1:
             Client.Send(send_buffer, send_buffer.Length, RemoteIpEndPoint)
             ' Timer counts seconds since midnight, so the loop waits about 10 seconds. It pumps
             ' messages meanwhile so the window keeps repainting.
-            CzasStart = Timer
+            CzasStart = DateAndTime.Timer
 Jeszcze_raz:
-            If (CzasStart + 10) > Timer Then
+            If (CzasStart + 10) > DateAndTime.Timer Then
                 Application.DoEvents()
                 ' Receivedata reads only one datagram per press. A reply that is too short or does
                 ' not start with EB leaves the loop waiting out the rest of the 10 seconds.

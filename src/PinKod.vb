@@ -14,7 +14,6 @@ Public Class PinKod
     Dim PortCz As String
     Dim Port As String
     Dim PortUSB As String
-    Private Declare Sub Sleep Lib "kernel32" Alias "Sleep" (ByVal dwMilliseconds As Integer)
 
     Private Sub PinKod_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         On Error Resume Next

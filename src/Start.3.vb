@@ -80,16 +80,16 @@ Partial Public Class Start
         If RodzajBaz = "SQL" Then
             Zmienne_publiczne.string_bazy = "Provider=SQLOLEDB;Data Source=" & Zmienne_publiczne.nazwa_serwera & "\" & nazwa_SQL & ";Integrated Security=SSPI;Initial Catalog=" & "zalvanix"
         Else
-            Zmienne_publiczne.string_bazy = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Zmienne_publiczne.FolderPlikow & "\zalvanix.mdb;Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER"
+            Zmienne_publiczne.string_bazy = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Zmienne_publiczne.FolderPlikow & "/zalvanix.mdb;Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER"
         End If
 
         ' Wz.mdb and Wz.xls are looked up in the current directory, not in FolderPlikow. The
         ' program ends if either is absent.
-        If Not (My.Computer.FileSystem.FileExists(My.Computer.FileSystem.CurrentDirectory & "\Wz.mdb")) Then
+        If Not (My.Computer.FileSystem.FileExists(My.Computer.FileSystem.CurrentDirectory & "/Wz.mdb")) Then
             MsgBox("Brak pliku o nazwie Wz.mdb", MsgBoxStyle.Critical, "Zalvanix")
             End
         End If
-        If Not (My.Computer.FileSystem.FileExists(My.Computer.FileSystem.CurrentDirectory & "\Wz.xls")) Then
+        If Not (My.Computer.FileSystem.FileExists(My.Computer.FileSystem.CurrentDirectory & "/Wz.xls")) Then
             MsgBox("Brak pliku o nazwie Wz.xls", MsgBoxStyle.Critical, "Zalvanix")
             End
         End If
@@ -106,14 +106,14 @@ Partial Public Class Start
             End If
         End If
 
-        If Not (My.Computer.FileSystem.DirectoryExists(Zmienne_publiczne.FolderPlikow & "\Foto")) Then
+        If Not (My.Computer.FileSystem.DirectoryExists(Zmienne_publiczne.FolderPlikow & "/Foto")) Then
             If Mid(FolderPlikow, 1, 3) = "C:\" Then
                 ' An existing Foto folder in the current directory is moved rather than replaced
                 ' by an empty one.
-                If Not (My.Computer.FileSystem.DirectoryExists(My.Computer.FileSystem.CurrentDirectory & "\Foto")) Then
-                    My.Computer.FileSystem.CreateDirectory(Zmienne_publiczne.FolderPlikow & "\Foto")
+                If Not (My.Computer.FileSystem.DirectoryExists(My.Computer.FileSystem.CurrentDirectory & "/Foto")) Then
+                    My.Computer.FileSystem.CreateDirectory(Zmienne_publiczne.FolderPlikow & "/Foto")
                 Else
-                    My.Computer.FileSystem.MoveDirectory(My.Computer.FileSystem.CurrentDirectory & "\Foto", Zmienne_publiczne.FolderPlikow & "\Foto")
+                    My.Computer.FileSystem.MoveDirectory(My.Computer.FileSystem.CurrentDirectory & "/Foto", Zmienne_publiczne.FolderPlikow & "/Foto")
                 End If
             Else
                 MsgBox("Nie można odnaleźć katalogu C:\Zalvanix\Foto\Proszę sprawdzić na serwerze czy taki katalog istnieje", MsgBoxStyle.Critical, "Zalvanix")
@@ -121,16 +121,16 @@ Partial Public Class Start
             End If
         End If
 
-        If Not (My.Computer.FileSystem.DirectoryExists(Zmienne_publiczne.FolderPlikow & "\TLO")) Then
+        If Not (My.Computer.FileSystem.DirectoryExists(Zmienne_publiczne.FolderPlikow & "/TLO")) Then
             If Mid(FolderPlikow, 1, 3) = "C:\" Then
-                If Not (My.Computer.FileSystem.DirectoryExists(My.Computer.FileSystem.CurrentDirectory & "\TLO")) Then
-                    My.Computer.FileSystem.CreateDirectory(Zmienne_publiczne.FolderPlikow & "\TLO")
+                If Not (My.Computer.FileSystem.DirectoryExists(My.Computer.FileSystem.CurrentDirectory & "/TLO")) Then
+                    My.Computer.FileSystem.CreateDirectory(Zmienne_publiczne.FolderPlikow & "/TLO")
                     ' The demo file copy runs only when TLO is created empty, not when an existing
                     ' TLO folder is moved in.
                     Kopiowanie_plikow_demo()
 
                 Else
-                    My.Computer.FileSystem.MoveDirectory(My.Computer.FileSystem.CurrentDirectory & "\TLO", Zmienne_publiczne.FolderPlikow & "\TLO")
+                    My.Computer.FileSystem.MoveDirectory(My.Computer.FileSystem.CurrentDirectory & "/TLO", Zmienne_publiczne.FolderPlikow & "/TLO")
                 End If
 
             Else
@@ -139,38 +139,38 @@ Partial Public Class Start
             End If
         End If
 
-        If Not (My.Computer.FileSystem.DirectoryExists(Zmienne_publiczne.FolderPlikow & "\DS3000")) Then
+        If Not (My.Computer.FileSystem.DirectoryExists(Zmienne_publiczne.FolderPlikow & "/DS3000")) Then
             If Mid(FolderPlikow, 1, 3) = "C:\" Then
-                My.Computer.FileSystem.CreateDirectory(Zmienne_publiczne.FolderPlikow & "\DS3000")
+                My.Computer.FileSystem.CreateDirectory(Zmienne_publiczne.FolderPlikow & "/DS3000")
                 ' An empty tworzenie_baz.txt is created only together with a new local DS3000
                 ' folder. Its presence is the permission for every later database and table
                 ' creation in this method.
-                FileOpen(1, Zmienne_publiczne.FolderPlikow & "\DS3000\tworzenie_baz.txt", OpenMode.Append)
+                FileOpen(1, Zmienne_publiczne.FolderPlikow & "/DS3000/tworzenie_baz.txt", OpenMode.Append)
                 FileClose(1)
             Else
                 MsgBox("Nie można odnaleźć katalogu C:\Zalvanix\DS3000\Proszę sprawdzić na serwerze czy taki katalog istnieje", MsgBoxStyle.Critical, "Zalvanix")
                 End
             End If
         End If
-        If Not (My.Computer.FileSystem.DirectoryExists(Zmienne_publiczne.FolderPlikow & "\Rptxt")) Then
+        If Not (My.Computer.FileSystem.DirectoryExists(Zmienne_publiczne.FolderPlikow & "/Rptxt")) Then
             If Mid(FolderPlikow, 1, 3) = "C:\" Then
-                My.Computer.FileSystem.CreateDirectory(Zmienne_publiczne.FolderPlikow & "\Rptxt")
+                My.Computer.FileSystem.CreateDirectory(Zmienne_publiczne.FolderPlikow & "/Rptxt")
             Else
                 MsgBox("Nie można odnaleźć katalogu C:\Zalvanix\Rptxt\Proszę sprawdzić na serwerze czy taki katalog istnieje", MsgBoxStyle.Critical, "Zalvanix")
                 End
             End If
         End If
-        If Not (My.Computer.FileSystem.DirectoryExists(Zmienne_publiczne.FolderPlikow & "\Fotorejestracja")) Then
+        If Not (My.Computer.FileSystem.DirectoryExists(Zmienne_publiczne.FolderPlikow & "/Fotorejestracja")) Then
             If Mid(FolderPlikow, 1, 3) = "C:\" Then
-                My.Computer.FileSystem.CreateDirectory(Zmienne_publiczne.FolderPlikow & "\Fotorejestracja")
+                My.Computer.FileSystem.CreateDirectory(Zmienne_publiczne.FolderPlikow & "/Fotorejestracja")
             Else
                 MsgBox("Nie można odnaleźć katalogu C:\Zalvanix\Fotorejestracja\Proszę sprawdzić na serwerze czy taki katalog istnieje", MsgBoxStyle.Critical, "Zalvanix")
                 End
             End If
         End If
-        If Not (My.Computer.FileSystem.DirectoryExists(Zmienne_publiczne.FolderPlikow & "\Online")) Then
+        If Not (My.Computer.FileSystem.DirectoryExists(Zmienne_publiczne.FolderPlikow & "/Online")) Then
             If Mid(FolderPlikow, 1, 3) = "C:\" Then
-                My.Computer.FileSystem.CreateDirectory(Zmienne_publiczne.FolderPlikow & "\Online")
+                My.Computer.FileSystem.CreateDirectory(Zmienne_publiczne.FolderPlikow & "/Online")
             Else
                 MsgBox("Nie można odnaleźć katalogu C:\Zalvanix\Online\Proszę sprawdzić na serwerze czy taki katalog istnieje", MsgBoxStyle.Critical, "Zalvanix")
                 End
@@ -203,17 +203,17 @@ Partial Public Class Start
 
             If Wynik_A = vbYes Then
                 If RodzajBaz = "MDB" Then
-                    If My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "\DS3000\tworzenie_baz.txt") = True Then
+                    If My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "/DS3000/tworzenie_baz.txt") = True Then
                         ' A new Access database is a copy of the Wz.mdb template from the current
                         ' directory, placed where the connection string expects it.
-                        FileCopy(My.Computer.FileSystem.CurrentDirectory & "\Wz.mdb", Zmienne_publiczne.FolderPlikow & "\zalvanix.mdb")
+                        FileCopy(My.Computer.FileSystem.CurrentDirectory & "/Wz.mdb", Zmienne_publiczne.FolderPlikow & "/zalvanix.mdb")
                     Else
                         MsgBox("Brak pliku tworzenie_baz.txt", MsgBoxStyle.Critical, "Zalvanix")
                         End
                     End If
                 Else
                     If RodzajBaz = "SQL" Then
-                        If My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "\DS3000\tworzenie_baz.txt") = True Then
+                        If My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "/DS3000/tworzenie_baz.txt") = True Then
 
                             ' Tworzenie-bazy-SQL----------------------------------------------------
                             Dim sql_createdb As String
@@ -262,7 +262,7 @@ Partial Public Class Start
         ' If gate is missing and tworzenie_baz.txt is gone, the jump to noconnect ends the
         ' program. It also skips deleting the marker.
         If Wynik_A = 0 Then
-            If (My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "\DS3000\tworzenie_baz.txt") = False) Then
+            If (My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "/DS3000/tworzenie_baz.txt") = False) Then
                 MsgBox("Brak tabeli gate - nie można jej utworzyć ponieważ brakuje pliku tworzenie_baz.txt" & vbCrLf & "Jeżeli tabela istnieje proszę ją udostępnić dla tego użytkownika.", MsgBoxStyle.Critical, "Zalvanix")
                 GoTo noconnect
             End If
@@ -520,7 +520,7 @@ Partial Public Class Start
         RsB.Close()
         ' Wynik_A still holds the zaloga state read before the upgrade block.
         If Wynik_A = 0 Then
-            If (My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "\DS3000\tworzenie_baz.txt") = False) Then
+            If (My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "/DS3000/tworzenie_baz.txt") = False) Then
                 MsgBox("Brak tabeli zaloga - nie można jej utworzyć ponieważ brakuje pliku tworzenie_baz.txt" & vbCrLf & "Jeżeli tabela istnieje proszę ją udostępnić dla tego użytkownika.", MsgBoxStyle.Critical, "Zalvanix")
                 GoTo noconnect
             End If
@@ -575,7 +575,7 @@ Partial Public Class Start
         Wynik_A = RsF.State
         RsF.Close()
         If Wynik_A = 0 Then
-            If (My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "\DS3000\tworzenie_baz.txt") = False) Then
+            If (My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "/DS3000/tworzenie_baz.txt") = False) Then
                 MsgBox("Brak tabeli raport - nie można jej utworzyć ponieważ brakuje pliku tworzenie_baz.txt" & vbCrLf & "Jeżeli tabela istnieje proszę ją udostępnić dla tego użytkownika.", MsgBoxStyle.Critical, "Zalvanix")
                 GoTo noconnect
             End If
@@ -617,7 +617,7 @@ Partial Public Class Start
         Wynik_A = RsF1.State
         RsF1.Close()
         If Wynik_A = 0 Then
-            If (My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "\DS3000\tworzenie_baz.txt") = False) Then
+            If (My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "/DS3000/tworzenie_baz.txt") = False) Then
                 MsgBox("Brak tabeli foto - nie można jej utworzyć ponieważ brakuje pliku tworzenie_baz.txt" & vbCrLf & "Jeżeli tabela istnieje proszę ją udostępnić dla tego użytkownika.", MsgBoxStyle.Critical, "Zalvanix")
                 GoTo noconnect
             End If
@@ -798,8 +798,8 @@ Partial Public Class Start
         End If
 
         ' usuwanie pliku
-        If My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "\DS3000\tworzenie_baz.txt") = True Then
-            Kill(Zmienne_publiczne.FolderPlikow & "\DS3000\tworzenie_baz.txt")
+        If My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "/DS3000/tworzenie_baz.txt") = True Then
+            Kill(Zmienne_publiczne.FolderPlikow & "/DS3000/tworzenie_baz.txt")
         End If
 
         ' The normal path skips the noconnect block, which closes the connection and ends the

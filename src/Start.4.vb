@@ -334,7 +334,7 @@ Partial Public Class Start
         Koduj()
         Znak = Znak + Kdd
         If Znak = Text_rozb.Text Then
-            FileOpen(1, FolderPlikow & "\DS3000\elarminit.txt", OpenMode.Input)
+            FileOpen(1, FolderPlikow & "/DS3000/elarminit.txt", OpenMode.Input)
             Dim kod As String = ""
             Input(1, kod)
             FileClose(1)
@@ -342,7 +342,7 @@ Partial Public Class Start
             kod2 = Mid(kod, 1, 14) & "42997169" & Mid(kod, 23, 10)
             Sleep(100)
             Dim kod_json As String = kod2 & SZYFR_CCITT(kod2)
-            FileOpen(1, FolderPlikow & "\DS3000\elarminit.txt", OpenMode.Output)
+            FileOpen(1, FolderPlikow & "/DS3000/elarminit.txt", OpenMode.Output)
             PrintLine(1, kod_json)
             FileClose(1)
             MsgBox("Prosze ponownie uruchomić program", MsgBoxStyle.Information, "Zalvanix")

@@ -59,12 +59,12 @@ Partial Public Class Start
         Szyfr_Stanowisk = "0"
         Szyfr_Osob = "0"
         Szyfr_Przejsc = "0"
-        If Not My.Computer.FileSystem.FileExists(FolderPlikow & "\DS3000\elarminit.txt") Then
+        If Not My.Computer.FileSystem.FileExists(FolderPlikow & "/DS3000/elarminit.txt") Then
             Dim x As System.IO.DriveInfo
             x = My.Computer.FileSystem.GetDriveInfo("A:\")
             If x.IsReady Then
                 If My.Computer.FileSystem.FileExists("A:\elarminit.txt") Then
-                    FileCopy("A:\elarminit.txt", FolderPlikow & "\DS3000\elarminit.txt")
+                    FileCopy("A:\elarminit.txt", FolderPlikow & "/DS3000/elarminit.txt")
                 Else
                     GoTo 1111
                 End If
@@ -73,7 +73,7 @@ Partial Public Class Start
                 x = My.Computer.FileSystem.GetDriveInfo("B:\")
                 If x.IsReady Then
                     If My.Computer.FileSystem.FileExists("B:\elarminit.txt") Then
-                        FileCopy("B:\elarminit.txt", FolderPlikow & "\DS3000\elarminit.txt")
+                        FileCopy("B:\elarminit.txt", FolderPlikow & "/DS3000/elarminit.txt")
                     Else
                         GoTo 2222
                     End If
@@ -82,7 +82,7 @@ Partial Public Class Start
                     x = My.Computer.FileSystem.GetDriveInfo("C:\")
                     If x.IsReady Then
                         If My.Computer.FileSystem.FileExists("C:\elarminit.txt") Then
-                            FileCopy("C:\elarminit.txt", FolderPlikow & "\DS3000\elarminit.txt")
+                            FileCopy("C:\elarminit.txt", FolderPlikow & "/DS3000/elarminit.txt")
                         Else
                             GoTo 3333
                         End If
@@ -91,7 +91,7 @@ Partial Public Class Start
                         x = My.Computer.FileSystem.GetDriveInfo("D:\")
                         If x.IsReady Then
                             If My.Computer.FileSystem.FileExists("D:\elarminit.txt") Then
-                                FileCopy("D:\elarminit.txt", FolderPlikow & "\DS3000\elarminit.txt")
+                                FileCopy("D:\elarminit.txt", FolderPlikow & "/DS3000/elarminit.txt")
                             Else
                                 GoTo 4444
                             End If
@@ -100,7 +100,7 @@ Partial Public Class Start
                             x = My.Computer.FileSystem.GetDriveInfo("E:\")
                             If x.IsReady Then
                                 If My.Computer.FileSystem.FileExists("E:\elarminit.txt") Then
-                                    FileCopy("E:\elarminit.txt", FolderPlikow & "\DS3000\elarminit.txt")
+                                    FileCopy("E:\elarminit.txt", FolderPlikow & "/DS3000/elarminit.txt")
                                 Else
                                     GoTo 5555
                                 End If
@@ -109,7 +109,7 @@ Partial Public Class Start
                                 x = My.Computer.FileSystem.GetDriveInfo("F:\")
                                 If x.IsReady Then
                                     If My.Computer.FileSystem.FileExists("F:\elarminit.txt") Then
-                                        FileCopy("F:\elarminit.txt", FolderPlikow & "\DS3000\elarminit.txt")
+                                        FileCopy("F:\elarminit.txt", FolderPlikow & "/DS3000/elarminit.txt")
                                     Else
                                         GoTo 6666
                                     End If
@@ -118,7 +118,7 @@ Partial Public Class Start
                                     x = My.Computer.FileSystem.GetDriveInfo("G:\")
                                     If x.IsReady Then
                                         If My.Computer.FileSystem.FileExists("G:\elarminit.txt") Then
-                                            FileCopy("G:\elarminit.txt", FolderPlikow & "\DS3000\elarminit.txt")
+                                            FileCopy("G:\elarminit.txt", FolderPlikow & "/DS3000/elarminit.txt")
                                         Else
                                             GoTo 7777
                                         End If
@@ -127,7 +127,7 @@ Partial Public Class Start
                                         x = My.Computer.FileSystem.GetDriveInfo("H:\")
                                         If x.IsReady Then
                                             If My.Computer.FileSystem.FileExists("H:\elarminit.txt") Then
-                                                FileCopy("H:\elarminit.txt", FolderPlikow & "\DS3000\elarminit.txt")
+                                                FileCopy("H:\elarminit.txt", FolderPlikow & "/DS3000/elarminit.txt")
                                             Else
                                                 GoTo 8888
                                             End If
@@ -136,7 +136,7 @@ Partial Public Class Start
                                             x = My.Computer.FileSystem.GetDriveInfo("I:\")
                                             If x.IsReady Then
                                                 If My.Computer.FileSystem.FileExists("I:\elarminit.txt") Then
-                                                    FileCopy("I:\elarminit.txt", FolderPlikow & "\DS3000\elarminit.txt")
+                                                    FileCopy("I:\elarminit.txt", FolderPlikow & "/DS3000/elarminit.txt")
                                                 Else
                                                     GoTo 9999
                                                 End If
@@ -145,7 +145,7 @@ Partial Public Class Start
                                                 x = My.Computer.FileSystem.GetDriveInfo("J:\")
                                                 If x.IsReady Then
                                                     If My.Computer.FileSystem.FileExists("J:\elarminit.txt") Then
-                                                        FileCopy("J:\elarminit.txt", FolderPlikow & "\DS3000\elarminit.txt")
+                                                        FileCopy("J:\elarminit.txt", FolderPlikow & "/DS3000/elarminit.txt")
                                                     Else
                                                         GoTo 10000
                                                     End If
@@ -154,7 +154,7 @@ Partial Public Class Start
                                                     x = My.Computer.FileSystem.GetDriveInfo("K:\")
                                                     If x.IsReady Then
                                                         If My.Computer.FileSystem.FileExists("K:\elarminit.txt") Then
-                                                            FileCopy("K:\elarminit.txt", FolderPlikow & "\DS3000\elarminit.txt")
+                                                            FileCopy("K:\elarminit.txt", FolderPlikow & "/DS3000/elarminit.txt")
                                                         Else
                                                             GoTo 11111
                                                         End If
@@ -163,7 +163,7 @@ Partial Public Class Start
                                                         x = My.Computer.FileSystem.GetDriveInfo("L:\")
                                                         If x.IsReady Then
                                                             If My.Computer.FileSystem.FileExists("L:\elarminit.txt") Then
-                                                                FileCopy("L:\elarminit.txt", FolderPlikow & "\DS3000\elarminit.txt")
+                                                                FileCopy("L:\elarminit.txt", FolderPlikow & "/DS3000/elarminit.txt")
                                                             Else
                                                                 GoTo 12222
                                                             End If
@@ -172,7 +172,7 @@ Partial Public Class Start
                                                             x = My.Computer.FileSystem.GetDriveInfo("M:\")
                                                             If x.IsReady Then
                                                                 If My.Computer.FileSystem.FileExists("M:\elarminit.txt") Then
-                                                                    FileCopy("M:\elarminit.txt", FolderPlikow & "\DS3000\elarminit.txt")
+                                                                    FileCopy("M:\elarminit.txt", FolderPlikow & "/DS3000/elarminit.txt")
                                                                 Else
                                                                     GoTo 13333
                                                                 End If
@@ -181,7 +181,7 @@ Partial Public Class Start
                                                                 x = My.Computer.FileSystem.GetDriveInfo("N:\")
                                                                 If x.IsReady Then
                                                                     If My.Computer.FileSystem.FileExists("N:\elarminit.txt") Then
-                                                                        FileCopy("N:\elarminit.txt", FolderPlikow & "\DS3000\elarminit.txt")
+                                                                        FileCopy("N:\elarminit.txt", FolderPlikow & "/DS3000/elarminit.txt")
                                                                     Else
                                                                         GoTo 14444
                                                                     End If
@@ -190,7 +190,7 @@ Partial Public Class Start
                                                                     x = My.Computer.FileSystem.GetDriveInfo("O:\")
                                                                     If x.IsReady Then
                                                                         If My.Computer.FileSystem.FileExists("O:\elarminit.txt") Then
-                                                                            FileCopy("O:\elarminit.txt", FolderPlikow & "\DS3000\elarminit.txt")
+                                                                            FileCopy("O:\elarminit.txt", FolderPlikow & "/DS3000/elarminit.txt")
                                                                         Else
                                                                             GoTo 15555
                                                                         End If
@@ -199,7 +199,7 @@ Partial Public Class Start
                                                                         x = My.Computer.FileSystem.GetDriveInfo("P:\")
                                                                         If x.IsReady Then
                                                                             If My.Computer.FileSystem.FileExists("P:\elarminit.txt") Then
-                                                                                FileCopy("P:\elarminit.txt", FolderPlikow & "\DS3000\elarminit.txt")
+                                                                                FileCopy("P:\elarminit.txt", FolderPlikow & "/DS3000/elarminit.txt")
                                                                             Else
                                                                                 GoTo 16666
                                                                             End If
@@ -208,7 +208,7 @@ Partial Public Class Start
                                                                             x = My.Computer.FileSystem.GetDriveInfo("R:\")
                                                                             If x.IsReady Then
                                                                                 If My.Computer.FileSystem.FileExists("R:\elarminit.txt") Then
-                                                                                    FileCopy("R:\elarminit.txt", FolderPlikow & "\DS3000\elarminit.txt")
+                                                                                    FileCopy("R:\elarminit.txt", FolderPlikow & "/DS3000/elarminit.txt")
                                                                                 Else
                                                                                     GoTo 17777
                                                                                 End If
@@ -234,7 +234,7 @@ Partial Public Class Start
                 End If
             End If
         End If
-        FileOpen(1, FolderPlikow & "\DS3000\elarminit.txt", OpenMode.Input)
+        FileOpen(1, FolderPlikow & "/DS3000/elarminit.txt", OpenMode.Input)
         temp = ""
         Input(1, temp)
         FileClose(1)

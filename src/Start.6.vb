@@ -197,9 +197,9 @@ kopiowanie_plikow:
         ' StartDir already ends with a backslash, so the folder name is appended directly. Only
         ' Z10001.jpg was checked for presence. FileCopy needs the target folders under C:\Zalvanix
         ' to exist already.
-        FileCopy(StartDir & "Demo_el\Z10001.jpg", "C:\Zalvanix\Foto\Z10001.jpg")
-        FileCopy(StartDir & "Demo_el\test_zalvanix.jpg", "C:\Zalvanix\TLO\test_zalvanix.jpg")
-        FileCopy(StartDir & "Demo_el\test_tlo.jpg", "C:\Zalvanix\TLO\test_tlo.jpg")
+        FileCopy(StartDir & "Demo_el/Z10001.jpg", "C:\Zalvanix/Foto/Z10001.jpg")
+        FileCopy(StartDir & "Demo_el/test_zalvanix.jpg", "C:\Zalvanix/TLO/test_zalvanix.jpg")
+        FileCopy(StartDir & "Demo_el/test_tlo.jpg", "C:\Zalvanix/TLO/test_tlo.jpg")
         Exit Sub
     End Sub
     Private Sub Klawisz_zapisz_nazwe_serwera_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Klawisz_zapisz_nazwe_serwera.Click

@@ -32,11 +32,6 @@ Partial Public Class Start
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    ''' <summary>
-    ''' The call blocks the calling thread; on the UI thread the form neither repaints nor takes
-    ''' input until it returns, and Forms timer ticks wait too.
-    ''' </summary>
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer) 'Sub potrzebny do wstrzymywania tekstów wyświetlanych na ekranie
 
     Dim sxx As String = ""
     Dim CzasStart As Integer

@@ -10,7 +10,6 @@ Imports System.Threading
 Partial Public Class Zdarzenia
     Inherits System.Windows.Forms.Form
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     Private Sub Test_linii_LAN()
         On Error Resume Next

@@ -127,7 +127,7 @@ Partial Public Class Zdarzenia
 
             ' Works on LiczbaCCITTdoPoliczenia and leaves its result in CRC_H and CRC_L, so the
             ' string must be set first.
-            LICZENIE_CCITT_ZALVANIX()
+            LICZENIE_CCITT_ELARM()
 
             Out_2 = Dec_Hex(CRC_H)
 
@@ -152,9 +152,9 @@ Partial Public Class Zdarzenia
             ' Timer counts seconds since midnight, and storing it in an Integer rounds it. The
             ' wait is therefore about 1.5 to 2.5 seconds. Across midnight Timer drops to 0 and the
             ' wait ends at once.
-            CzasStart = Timer
+            CzasStart = DateAndTime.Timer
 
-            Do While CzasStart + 2 > Timer
+            Do While CzasStart + 2 > DateAndTime.Timer
                 ' Keeps the form responsive and lets the receiver's data be seen while polling.
                 System.Windows.Forms.Application.DoEvents()
 
@@ -222,7 +222,7 @@ Partial Public Class Zdarzenia
                         ' was built. Bytes 24 and 25 are the received checksum.
                         LiczbaCCITTdoPoliczenia = Od1A + Od2A + Od3A + Od4A + Od5A + Od6A + Od7A + Od8A + Od9A + Od10A + Od11A + Od12A + Od13A + Od14A + Od15A + Od16A + Od17A + Od18A + Od19A + Od20A + Od21A + Od22A + Od23A + "0000"
 
-                        LICZENIE_CCITT_ZALVANIX()
+                        LICZENIE_CCITT_ELARM()
 
                         Exit Do
                     End If

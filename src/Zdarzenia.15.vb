@@ -16,7 +16,7 @@ Partial Public Class Zdarzenia
         lpNumber = 0
         ' File numbers 5, 6 and 2 are fixed and must be free when opened. Number 5 is closed
         ' before number 6 reopens the same file for the second pass.
-        FileOpen(5, FolderPlikow & "\tmp.txt", OpenMode.Input)
+        FileOpen(5, FolderPlikow & "/tmp.txt", OpenMode.Input)
         Do While 0 < 1
             ' s is reset to "" on every pass because Input fails at end of file and, with errors
             ' resumed, leaves s untouched. The empty value then ends the loop.
@@ -55,7 +55,7 @@ Partial Public Class Zdarzenia
         ' after the loop.
         Dim cn As New ADODB.Connection
         cn.Open(string_bazy)
-        FileOpen(6, FolderPlikow & "\tmp.txt", OpenMode.Input)
+        FileOpen(6, FolderPlikow & "/tmp.txt", OpenMode.Input)
 
         Dim count As Integer = 0
 
@@ -226,7 +226,7 @@ Partial Public Class Zdarzenia
                     Dim czy_rcp As String
                     ' The pass section runs only when this marker file exists. The RCP and export
                     ' sections check their own markers independently.
-                    If My.Computer.FileSystem.FileExists(FolderPlikow & "\Przepustki\elarminit.txt") Then
+                    If My.Computer.FileSystem.FileExists(FolderPlikow & "/Przepustki/elarminit.txt") Then
                         czy_rcp = "nie"
                         Dim stara2 As ADODB.Recordset
                         Dim sql As String
@@ -394,7 +394,7 @@ Partial Public Class Zdarzenia
                 Else
                     ' Attendance runs only when this marker file exists, independently of the pass
                     ' and export sections.
-                    If My.Computer.FileSystem.FileExists(FolderPlikow & "\RCP\elarminit.txt") Then
+                    If My.Computer.FileSystem.FileExists(FolderPlikow & "/RCP/elarminit.txt") Then
                         Dim kod_przejscia, kod_pomoc, pom, czy_2010 As String
 
                         'sprawdzenie czy karta należy do RCP
@@ -940,7 +940,7 @@ Or "A" & rs.Fields("Zdarz6").Value = "A" & kod_pomoc Or "A" & rs.Fields("Zdarz7"
                     Dim czy_ela As String
                     ' Export runs only when the Export folder exists. It is independent of the RCP
                     ' marker file but uses the same RCP flag from zaloga.
-                    If My.Computer.FileSystem.DirectoryExists(FolderPlikow & "\Export") Then
+                    If My.Computer.FileSystem.DirectoryExists(FolderPlikow & "/Export") Then
                         Dim kod_przejscia, zegar As String
                         Dim czy_ela2 As String
                         'sprawdzenie czy karta zalogi zsynchronizowanej
@@ -1036,7 +1036,7 @@ Or "A" & rs.Fields("Zdarz6").Value = "A" & kod_pomoc Or "A" & rs.Fields("Zdarz7"
                                     ' "S10042". Append mode creates the file when it is missing
                                     ' and adds to it otherwise, so reprocessing the same input
                                     ' writes the lines again.
-                                    FileOpen(2, FolderPlikow & "\Export\" & ziomka, OpenMode.Append)
+                                    FileOpen(2, FolderPlikow & "/Export/" & ziomka, OpenMode.Append)
                                     ' There are six comma-separated columns: transfer, KodExportu,
                                     ' card, event date as yyyyMMdd, hour as HHmm, and the
                                     ' transition code. A comma inside KodExportu shifts the later
@@ -1151,7 +1151,7 @@ Or "A" & rs.Fields("Zdarz6").Value = "A" & kod_pomoc Or "A" & rs.Fields("Zdarz7"
                                     ziomka = ziomek.Year & Mid(ziomek.Month + 100, 2, 2) & Mid(ziomek.Day + 100, 2, 2) & ".txt"
                                     '- kod rekordu wg protokołu eksportu
                                     transfer = "S" & CStr(10000 + Autonumer)
-                                    FileOpen(2, FolderPlikow & "\Export\" & ziomka, OpenMode.Append)
+                                    FileOpen(2, FolderPlikow & "/Export/" & ziomka, OpenMode.Append)
                                     PrintLine(2, transfer & "," & czy_ela2 & "," & d_card & "," & d_date & "," & d_hour & "," & kod_przejscia)
 
                                     FileClose(2)

@@ -20,7 +20,7 @@ Partial Public Class Zdarzenia
         Dim Data As String
 
         dataTime = Date.Now
-        Data = Year(dataTime) & Mid(100 + Month(dataTime), 2, 2) & Mid(100 + Day(dataTime), 2, 2)
+        Data = Year(dataTime) & Mid(100 + Month(dataTime), 2, 2) & Mid(100 + DateAndTime.Day(dataTime), 2, 2)
 
         ' 999 means no line is selected. The three buttons then act on all lines, and each handler
         ' resets Ktora to 999 when it finishes.

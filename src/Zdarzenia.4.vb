@@ -190,11 +190,11 @@ Partial Public Class Zdarzenia
             Exit Sub
         End If
 
-        Kill(FolderPlikow & "\tmp.txt")
+        Kill(FolderPlikow & "/tmp.txt")
         Sleep(500)
 
         ' A leftover temporary file stops the read.
-        If My.Computer.FileSystem.FileExists("\" & FolderPlikow & "\tmp.txt") Then
+        If My.Computer.FileSystem.FileExists(FolderPlikow & "/tmp.txt") Then
             MsgBox("Nie został usunięty plik tymczasowy", vbCritical, "Zalvanix")
             Exit Sub
         End If

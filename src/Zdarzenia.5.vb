@@ -8,7 +8,6 @@ Imports ADODB
 Partial Public Class Zdarzenia
     Inherits System.Windows.Forms.Form
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     Private Sub Czytanie_wszystkich_linii()
 
@@ -16,9 +15,9 @@ Partial Public Class Zdarzenia
         Blad_Odczytu_Danych = "nie"
         ' The temporary file must be gone before any gate is read. If it is still there after 500
         ' ms, the whole pass is abandoned.
-        Kill(FolderPlikow & "\tmp.txt")
+        Kill(FolderPlikow & "/tmp.txt")
         Sleep(500)
-        If My.Computer.FileSystem.FileExists(FolderPlikow & "\tmp.txt") Then
+        If My.Computer.FileSystem.FileExists(FolderPlikow & "/tmp.txt") Then
             MsgBox("Nie został usunięty plik tymczasowy", MsgBoxStyle.Critical, "Zalvanix")
             Exit Sub
         End If
@@ -129,7 +128,7 @@ CzytajPonownie:
         End If
 
         Sleep(500)
-        Kill(FolderPlikow & "\tmp.txt")
+        Kill(FolderPlikow & "/tmp.txt")
         Blad_Odczytu_Danych = "nie"
 
         ' Gates with status B get a blanked row and no network traffic.

@@ -8,7 +8,6 @@ Partial Public Class Zdarzenia
     ' dec odczytanych danych
 
 #Region "Czytanie Linii LAN"
-    Private Declare Sub Sleep Lib "kernel32" Alias "Sleep" (ByVal dwMilliseconds As Integer)
 
     Private Sub Czytanie_linii_LAN()
         ' Any runtime error below is skipped, and execution goes on with the next statement.
@@ -89,11 +88,11 @@ Zlicz_Sume_Kontrolna:
         Client.Send(Danedo_Wyslania, Danedo_Wyslania.Length, epLan)
 
         Dim Odliczanie As Integer = "0"
-        CzasStart = Timer
+        CzasStart = DateAndTime.Timer
         ' Timer counts seconds since midnight and CzasStart rounds it to a whole second, so each
         ' attempt waits about 1.5 to 2.5 seconds. A start of 10.6 becomes 11 and the wait ends at
         ' 13.
-        Do Until (CzasStart + 2) <= Timer
+        Do Until (CzasStart + 2) <= DateAndTime.Timer
             System.Windows.Forms.Application.DoEvents()
             ' Odliczanie only advances while at least 36 characters remain from it, so a match
             ' always has all the bytes Od1A to Od18A read.
@@ -180,11 +179,11 @@ Zlicz_Sume_Kontrolna:
         txtRekord.Text = Od4A & Od5A & Od6A & Od7A & Od8A & Od9A & Od10A & Od11A & Od12A & Od13A & Od14A & Od15A & Od16A & Od17A & Od18A : txtRekord.Refresh()
         ' Both files are opened and closed for every record, so each line is on disk before the
         ' next request. The files get Od1A to Od16A, while the screen shows Od4A to Od18A.
-        FileOpen(1, FolderPlikow & "\Rptxt\" & DataDzisiejsza & ".txt", OpenMode.Append)
+        FileOpen(1, FolderPlikow & "/Rptxt/" & DataDzisiejsza & ".txt", OpenMode.Append)
         PrintLine(1, Od1A & Od2A & Od3A & Od4A & Od5A & Od6A & Od7A & Od8A & Od9A & Od10A & Od11A & Od12A & Od13A & Od14A & Od15A & Od16A)
         FileClose(1)
 
-        FileOpen(1, FolderPlikow & "\tmp.txt", OpenMode.Append)
+        FileOpen(1, FolderPlikow & "/tmp.txt", OpenMode.Append)
         PrintLine(1, Od1A & Od2A & Od3A & Od4A & Od5A & Od6A & Od7A & Od8A & Od9A & Od10A & Od11A & Od12A & Od13A & Od14A & Od15A & Od16A)
         FileClose(1)
 

@@ -17,7 +17,6 @@ Partial Public Class Zdarzenia
     'Zmienne dla odpowiedzi LAN-NET-X
 
     '------------------------------------------------------------------------------------------
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Int32)
 
 
     Private Sub Czytanie_linii_LAN_X()
@@ -240,7 +239,7 @@ ponow:
         txtRekord.Refresh()
 
         'zapis odczytanych rekordw trace do pliku txt
-        FileOpen(1, FolderPlikow & "\Rptxt\" & DataDzisiejsza & ".txt", OpenMode.Append)
+        FileOpen(1, FolderPlikow & "/Rptxt/" & DataDzisiejsza & ".txt", OpenMode.Append)
 
         ' Dated file line: "EB", bytes 2, 5, 7-10 and 14-18, then "00", byte 6, and the two
         ' checksum bytes.
@@ -248,7 +247,7 @@ ponow:
 
         FileClose(1)
         'zapis tmp.txt
-        FileOpen(2, FolderPlikow & "\tmp.txt", OpenMode.Append)
+        FileOpen(2, FolderPlikow & "/tmp.txt", OpenMode.Append)
 
         ' tmp.txt receives all 25 reply bytes as hex.
         PrintLine(2, Od1A & Od2A & Od3A & Od4A & Od5A & Od6A & Od7A & Od8A & Od9A & Od10A & Od11A & Od12A & Od13A & Od14A & Od15A & Od16A & Od17A & Od18A & Od19A & Od20A & Od21A & Od22A & Od23A & Od24A & Od25A)

@@ -10,7 +10,6 @@ Imports ADODB
 Partial Public Class Zdarzenia
     Inherits System.Windows.Forms.Form
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     Private Sub Ustaw_Czas_LAN()
         ' Any runtime error skips to the next statement, so a failed step is not reported here; it

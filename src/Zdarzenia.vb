@@ -162,10 +162,5 @@ Partial Public Class Zdarzenia
     Private LiczbaCCITTdoPoliczenia As String = ""
 #End Region
 
-    ''' <summary>
-    ''' This blocks the calling thread for the given number of milliseconds. On the UI thread, the
-    ''' window neither repaints nor fires timer ticks meanwhile.
-    ''' </summary>
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
 End Class

@@ -1,0 +1,131 @@
+''' <summary>
+''' Test helpers: a working directory of its own per test, the program's culture, message pumping,
+''' and a timer that answers MsgBox and InputBox the way a user would, keeping their texts.
+''' </summary>
+Public Module Pomocnik
+    Private Kultura As Boolean
+
+    ''' <summary>A fresh working directory with Wz.mdb and Wz.xls; with zBaza also C:\Zalvanix with an
+    ''' empty zalvanix.mdb and tworzenie_baz.txt, so that the start-up builds the tables.</summary>
+    Public Function NowyKatalog(Optional zBaza As Boolean = True) As String
+        If Not Kultura Then
+            Dim Aplikacja As New DS3000.My.MyApplication()
+            Kultura = True
+        End If
+        Dim Katalog As String = Path.Combine(Path.GetTempPath(), "ds3000-testy", Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Katalog)
+        For Each Plik In {"Wz.mdb", "Wz.xls"}
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, Plik), Path.Combine(Katalog, Plik))
+        Next
+        Directory.SetCurrentDirectory(Katalog)
+        If zBaza Then
+            Directory.CreateDirectory("C:\Zalvanix/DS3000")
+            File.WriteAllText("C:\Zalvanix/DS3000/tworzenie_baz.txt", "")
+            File.Copy("Wz.mdb", "C:\Zalvanix/zalvanix.mdb")
+        End If
+        Return Katalog
+    End Function
+
+    ''' <summary>Starts the Start form as the program does and waits for its start-up.</summary>
+    Public Function Uruchom() As DS3000.Start
+        Dim f As DS3000.Start = DS3000.My.MyProject.Forms.Start
+        f.Show()
+        Czekaj(Function() Not f.Timer_otwieranie_formy.Enabled AndAlso Zmienne_publiczne_gotowe())
+        Czekaj(300)
+        Return f
+    End Function
+
+    Private Function Zmienne_publiczne_gotowe() As Boolean
+        Return DS3000.Zmienne_publiczne.string_bazy <> ""
+    End Function
+
+    ''' <summary>Lets timers and handlers run for the given time.</summary>
+    Public Sub Czekaj(ms As Integer)
+        Dim Koniec As Date = Now.AddMilliseconds(ms)
+        While Now < Koniec
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    ''' <summary>Lets timers and handlers run until the condition holds (at most 20 s).</summary>
+    Public Sub Czekaj(Warunek As Func(Of Boolean), Optional ms As Integer = 20000)
+        Dim Koniec As Date = Now.AddMilliseconds(ms)
+        While Not Warunek() AndAlso Now < Koniec
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+        Assert.True(Warunek(), "warunek nie spełniony w czasie")
+    End Sub
+
+    ''' <summary>Runs the action at the next timer tick, also inside a modal dialog's loop.</summary>
+    Public Sub W_trakcie(Akcja As Action, Optional ms As Integer = 300)
+        Dim Zegar As New Timer With {.Interval = ms}
+        AddHandler Zegar.Tick, Sub()
+                                   Zegar.Stop()
+                                   Zegar.Dispose()
+                                   Akcja()
+                               End Sub
+        Zegar.Start()
+    End Sub
+
+    ''' <summary>Opens an SQL query on the program's database (for checking what a job wrote).</summary>
+    Public Function Zapytanie(Sql As String) As ADODB.Recordset
+        Dim Cn As New ADODB.Connection
+        Cn.Open(DS3000.Zmienne_publiczne.string_bazy)
+        Dim Rs As New ADODB.Recordset
+        Rs.Open(Sql, Cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
+        Return Rs
+    End Function
+End Module
+
+''' <summary>
+''' Answers every MsgBox and InputBox that opens while it lives: a box with one button gets it, a
+''' Yes/No box and an InputBox take the next answer given (DialogResult or text; none: No/Cancel).
+''' </summary>
+Public Class Dialogi
+    Implements IDisposable
+    Public ReadOnly Komunikaty As New List(Of String)
+    Private ReadOnly Odpowiedzi As New Queue(Of Object)
+    Private ReadOnly Zegar As New Timer With {.Interval = 100}
+
+    Public Sub New(ParamArray Odp() As Object)
+        For Each o In Odp
+            Odpowiedzi.Enqueue(o)
+        Next
+        AddHandler Zegar.Tick, AddressOf Tik
+        Zegar.Start()
+    End Sub
+
+    Private Sub Tik(sender As Object, e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If f.GetType().FullName = "System.Windows.Forms.MessageBox+MessageBoxForm" Then
+                If f.Tag IsNot Nothing Then Continue For
+                f.Tag = "odp"
+                Komunikaty.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                Dim Przyciski = f.Controls.OfType(Of Button)().ToList()
+                If Przyciski.Count = 1 Then
+                    f.DialogResult = Przyciski(0).DialogResult
+                ElseIf Odpowiedzi.Count > 0 Then
+                    f.DialogResult = CType(Odpowiedzi.Dequeue(), DialogResult)
+                Else
+                    f.DialogResult = DialogResult.No
+                End If
+            ElseIf f.GetType() Is GetType(Form) AndAlso f.Controls.OfType(Of TextBox)().Any() AndAlso f.Tag Is Nothing Then
+                f.Tag = "odp"
+                Komunikaty.Add(f.Text)
+                If Odpowiedzi.Count > 0 Then
+                    f.Controls.OfType(Of TextBox)().First().Text = CStr(Odpowiedzi.Dequeue())
+                    f.DialogResult = DialogResult.OK
+                Else
+                    f.DialogResult = DialogResult.Cancel
+                End If
+            End If
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Zegar.Stop()
+        Zegar.Dispose()
+    End Sub
+End Class

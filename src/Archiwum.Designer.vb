@@ -66,6 +66,9 @@ Partial Class Archiwum
         Me.TabelaAR.AllowUserToDeleteRows = False
         Me.TabelaAR.AllowUserToResizeRows = False
         Me.TabelaAR.BackgroundColor = System.Drawing.SystemColors.Control
+        Me.TabelaAR.DefaultCellStyle.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
+        Me.TabelaAR.DefaultCellStyle.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.TabelaAR.DefaultCellStyle.BackColor = System.Drawing.SystemColors.Window
         Me.TabelaAR.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Godzina, Me.NrKarty, Me.Osoba, Me.Linia, Me.Typ, Me.GS, Me.Zdarz})
         Me.TabelaAR.Location = New System.Drawing.Point(207, 8)
         Me.TabelaAR.MultiSelect = False

@@ -299,9 +299,9 @@ Partial Public Class Start
             rs.Fields("PinKod").Value = SzyfrowaniePin(TextNowyPin.Text)
             rs.Update()
             rs.Close()
+            Autonumer = "999999"
         End If
         cn.Close()
-        Autonumer = "999999"
         ZapiszPIN_prosze_czekac.Visible = False
     End Sub
 

@@ -105,7 +105,7 @@ Public Class Dialogi
                 Komunikaty.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
                 Dim Przyciski = f.Controls.OfType(Of Button)().ToList()
                 If Przyciski.Count = 1 Then
-                    f.DialogResult = Przyciski(0).DialogResult
+                    Przyciski(0).PerformClick()
                 ElseIf Odpowiedzi.Count > 0 Then
                     f.DialogResult = CType(Odpowiedzi.Dequeue(), DialogResult)
                 Else

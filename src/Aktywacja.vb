@@ -56,6 +56,7 @@ Public Class Aktywacja
     ' read.
     ComWejscie = GetSetting(My.Application.Info.Title, "Properties", "cboWejscie", "")
     ComWyjscie = GetSetting(My.Application.Info.Title, "Properties", "cboWyjscie", "")
+    PortUSB = GetSetting("Zalvanix", "Properties", "PortUSB", "")
     Timer_on_line.Enabled = True
   End Sub
   ''' <summary>

@@ -129,3 +129,47 @@ Public Class Dialogi
         Zegar.Dispose()
     End Sub
 End Class
+
+''' <summary>
+''' A serial line named Nazwa ("COM3") in the working directory, made by socat, with the reader
+''' stand-in (stubs/Czytnik) on its far end (Nazwa.dev): a card reader, or the controller that
+''' Aktywacja programs on PortUSB. Przyloz presents a card to the next read; Wypisane holds the
+''' stand-in's output lines (e.g. "zapisana linia 0 adres 0: karta ..."). Dispose stops both.
+''' </summary>
+Public Class Czytnik
+    Implements IDisposable
+    Public ReadOnly Wypisane As New List(Of String)
+    Private ReadOnly Socat, Stanowisko As Process
+
+    Public Sub New(Nazwa As String)
+        Socat = Process.Start(New ProcessStartInfo("socat", $"pty,raw,echo=0,link={Nazwa} pty,raw,echo=0,link={Nazwa}.dev") With {.UseShellExecute = False})
+        Czekaj(Function() File.Exists(Nazwa) AndAlso File.Exists(Nazwa & ".dev"), 5000)
+        Stanowisko = Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Czytnik.exe")}"" {Nazwa}.dev") With {
+            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
+        AddHandler Stanowisko.OutputDataReceived, Sub(s, e)
+                                                      If e.Data IsNot Nothing Then SyncLock Wypisane : Wypisane.Add(e.Data) : End SyncLock
+                                                  End Sub
+        Stanowisko.BeginOutputReadLine()
+        Czekaj(Function() Ile("gotowy") = 1, 10000)
+    End Sub
+
+    ''' <summary>Presents the card (8 hex digits) and returns once the stand-in holds it.</summary>
+    Public Sub Przyloz(Karta As String)
+        Dim Bylo As Integer = Ile("karta " & Karta.ToUpper())
+        Stanowisko.StandardInput.WriteLine(Karta)
+        Czekaj(Function() Ile("karta " & Karta.ToUpper()) > Bylo, 5000)
+    End Sub
+
+    Private Function Ile(Wiersz As String) As Integer
+        SyncLock Wypisane
+            Return Wypisane.Where(Function(w) w = Wiersz).Count()
+        End SyncLock
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each p In {Stanowisko, Socat}
+            p.Kill()
+            p.WaitForExit()
+        Next
+    End Sub
+End Class

@@ -75,12 +75,9 @@ Public Class CzytnikTesty
     <Fact>
     Public Sub Aktywacja_widzi_oba_czytniki_i_przylozona_karte_wpisuje_do_sterownika_USB()
         NowyKatalog()
-        ' Aktywacja reads its reader ports under My.Application.Info.Title: "Zalvanix" in the
-        ' program, the test assembly's title here.
-        Dim Tytul As String = DS3000.My.MyProject.Application.Info.Title
         SaveSetting("Zalvanix", "Properties", "Aktywacja", "AktywacjaUSB")
-        SaveSetting(Tytul, "Properties", "cboWejscie", "COM4")
-        SaveSetting(Tytul, "Properties", "cboWyjscie", "COM5")
+        SaveSetting("Zalvanix", "Properties", "cboWejscie", "COM4")
+        SaveSetting("Zalvanix", "Properties", "cboWyjscie", "COM5")
         SaveSetting("Zalvanix", "Properties", "PortUSB", "COM6")
         Using Wejscie As New Czytnik("COM4"), Wyjscie As New Czytnik("COM5"), Sterownik As New Czytnik("COM6"), d As New Dialogi()
             Z_osoba(Sub(f)

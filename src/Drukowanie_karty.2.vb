@@ -73,7 +73,7 @@ Partial Public Class Drukowanie_karty
 
             ' This strips the folder prefix so the grid lists bare file names. For example, a
             ' 20-character prefix on a 29-character path leaves a 9-character name.
-            src = Len(FolderPlikow & "/TLO/")
+            src = Len(My.Computer.FileSystem.CurrentDirectory & "/" & FolderPlikow & "/TLO/")
             sls = Len(filedb(i))
             linia = Mid(filedb(i), src + 1, sls - src)
 

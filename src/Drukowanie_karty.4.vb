@@ -187,7 +187,7 @@ Kopiowanie:
         Karta_foto.Refresh()
         Me.Refresh()
 
-        Dim FAddr As String = FolderPlikow
+        Dim FAddr As String = CurDir()
         Dim F_Zdjecia As String = "brak"
         Dim My2Bitmap As Bitmap
 
@@ -199,8 +199,7 @@ Kopiowanie:
 
         Otworz_zdjecia.ShowDialog()
         F_Zdjecia = Otworz_zdjecia.FileName   ' nazwa wybranego zdjecia
-        ' The open dialog can change the process's current directory; this sets it back to
-        ' FolderPlikow.
+        ' The open dialog can change the process's current directory; this sets it back.
         ChDir(FAddr)
 
         If F_Zdjecia <> "brak" Then
@@ -319,25 +318,27 @@ Kopiowanie:
         Dim p_foto_0, p_foto_1, p_foto_2 As Point
         Dim Punkty_foto_0() As Point
 
-        ' From here on, coordinates are in millimetres. Fonts keep their own unit, points by
-        ' default, so text sizes stay in points.
-        ev.Graphics.PageUnit = GraphicsUnit.Millimeter
+        ' Coordinates below are in millimetres, times mm to give points, the page unit. Mono's
+        ' printing places text, and sizes three-point images, in points whatever the page unit.
+        ' Fonts keep their own unit, points by default.
+        ev.Graphics.PageUnit = GraphicsUnit.Point
+        Dim mm As Single = 72 / 25.4
 
         If Karta_pozioma.Checked = True Then
             ' Three-point DrawImage maps the image onto upper-left, upper-right and lower-left
             ' corners. Here that is an 83 x 51 mm card starting at (1,2).
-            P2 = New Point(1, 2)     ' lewy górny
-            P1 = New Point(84, 2)      ' prawy górny
-            P3 = New Point(1, 53)    ' lewy dolny
+            P2 = New Point(1 * mm, 2 * mm)     ' lewy górny
+            P1 = New Point(84 * mm, 2 * mm)      ' prawy górny
+            P3 = New Point(1 * mm, 53 * mm)    ' lewy dolny
             Punkty_foto_0 = New Point() {P2, P1, P3}
             ev.Graphics.DrawImage(System.Drawing.Image.FromFile(FolderPlikow & "/TLO/" & KolorTla), Punkty_foto_0)
 
         Else
             ' Portrait uses the same card turned upright: 51 mm wide and 83 mm tall, starting at
             ' (2,1).
-            P4 = New Point(2, 1)
-            P5 = New Point(53, 1)
-            P6 = New Point(2, 84)
+            P4 = New Point(2 * mm, 1 * mm)
+            P5 = New Point(53 * mm, 1 * mm)
+            P6 = New Point(2 * mm, 84 * mm)
             Punkty_foto_0 = New Point() {P4, P5, P6}
             ev.Graphics.DrawImage(System.Drawing.Image.FromFile(FolderPlikow & "/TLO/" & KolorTla), Punkty_foto_0)
 
@@ -349,9 +350,9 @@ Kopiowanie:
             If ch0.Checked = True Then ' foto
                 ' The photo is drawn 21 x 28 mm. CInt rounds X0 and Y0, so the photo lands on
                 ' whole millimetres, while text positions below keep fractions.
-                p_foto_0 = New Point(CInt(X0), CInt(Y0))
-                p_foto_1 = New Point(CInt(X0 + 21), CInt(Y0))
-                p_foto_2 = New Point(CInt(X0), CInt(Y0 + 28))
+                p_foto_0 = New Point(CInt(X0) * mm, CInt(Y0) * mm)
+                p_foto_1 = New Point(CInt(X0 + 21) * mm, CInt(Y0) * mm)
+                p_foto_2 = New Point(CInt(X0) * mm, CInt(Y0 + 28) * mm)
                 Punkty_foto_0 = New Point() {p_foto_0, p_foto_1, p_foto_2}
                 ' The photo is read from its saved file under Foto, so only a saved photo prints,
                 ' not one still in tmp.jpg.
@@ -363,127 +364,127 @@ Kopiowanie:
                 ' Any style other than "Bold" prints as Regular. These are the only two values
                 ' Klawisz_Dane_Czcionka_Click writes.
                 If Styl1 = "Bold" Then
-                    ev.Graphics.DrawString(T1.Text, New Font(Font1, CType(Size1, Single), FontStyle.Bold), Brushes.Black, CType(X1, Single), CType(Y1, Single))
+                    ev.Graphics.DrawString(T1.Text, New Font(Font1, CType(Size1, Single), FontStyle.Bold), Brushes.Black, X1 * mm, Y1 * mm)
                 Else
-                    ev.Graphics.DrawString(T1.Text, New Font(Font1, CType(Size1, Single), FontStyle.Regular), Brushes.Black, CType(X1, Single), CType(Y1, Single))
+                    ev.Graphics.DrawString(T1.Text, New Font(Font1, CType(Size1, Single), FontStyle.Regular), Brushes.Black, X1 * mm, Y1 * mm)
                 End If
             End If
 
             If ch2.Checked = True Then
                 If Styl2 = "Bold" Then
-                    ev.Graphics.DrawString(T2.Text, New Font(Font2, CType(Size2, Single), FontStyle.Bold), Brushes.Black, CType(X2, Single), CType(Y2, Single))
+                    ev.Graphics.DrawString(T2.Text, New Font(Font2, CType(Size2, Single), FontStyle.Bold), Brushes.Black, X2 * mm, Y2 * mm)
                 Else
-                    ev.Graphics.DrawString(T2.Text, New Font(Font2, CType(Size2, Single), FontStyle.Regular), Brushes.Black, CType(X2, Single), CType(Y2, Single))
+                    ev.Graphics.DrawString(T2.Text, New Font(Font2, CType(Size2, Single), FontStyle.Regular), Brushes.Black, X2 * mm, Y2 * mm)
                 End If
             End If
 
             If ch3.Checked = True Then
                 If Styl3 = "Bold" Then
-                    ev.Graphics.DrawString(T3.Text, New Font(Font3, CType(Size3, Single), FontStyle.Bold), Brushes.Black, CType(X3, Single), CType(Y3, Single))
+                    ev.Graphics.DrawString(T3.Text, New Font(Font3, CType(Size3, Single), FontStyle.Bold), Brushes.Black, X3 * mm, Y3 * mm)
                 Else
-                    ev.Graphics.DrawString(T3.Text, New Font(Font3, CType(Size3, Single), FontStyle.Regular), Brushes.Black, CType(X3, Single), CType(Y3, Single))
+                    ev.Graphics.DrawString(T3.Text, New Font(Font3, CType(Size3, Single), FontStyle.Regular), Brushes.Black, X3 * mm, Y3 * mm)
                 End If
             End If
 
             If ch4.Checked = True Then
                 If Styl4 = "Bold" Then
-                    ev.Graphics.DrawString(T4.Text, New Font(Font4, CType(Size4, Single), FontStyle.Bold), Brushes.Black, CType(X4, Single), CType(Y4, Single))
+                    ev.Graphics.DrawString(T4.Text, New Font(Font4, CType(Size4, Single), FontStyle.Bold), Brushes.Black, X4 * mm, Y4 * mm)
                 Else
-                    ev.Graphics.DrawString(T4.Text, New Font(Font4, CType(Size4, Single), FontStyle.Regular), Brushes.Black, CType(X4, Single), CType(Y4, Single))
+                    ev.Graphics.DrawString(T4.Text, New Font(Font4, CType(Size4, Single), FontStyle.Regular), Brushes.Black, X4 * mm, Y4 * mm)
                 End If
             End If
 
             If ch5.Checked = True Then
                 If Styl5 = "Bold" Then
-                    ev.Graphics.DrawString(T5.Text, New Font(Font5, CType(Size5, Single), FontStyle.Bold), Brushes.Black, CType(X5, Single), CType(Y5, Single))
+                    ev.Graphics.DrawString(T5.Text, New Font(Font5, CType(Size5, Single), FontStyle.Bold), Brushes.Black, X5 * mm, Y5 * mm)
                 Else
-                    ev.Graphics.DrawString(T5.Text, New Font(Font5, CType(Size5, Single), FontStyle.Regular), Brushes.Black, CType(X5, Single), CType(Y5, Single))
+                    ev.Graphics.DrawString(T5.Text, New Font(Font5, CType(Size5, Single), FontStyle.Regular), Brushes.Black, X5 * mm, Y5 * mm)
                 End If
             End If
 
             If ch6.Checked = True Then
                 If Styl6 = "Bold" Then
-                    ev.Graphics.DrawString(T6.Text, New Font(Font6, CType(Size6, Single), FontStyle.Bold), Brushes.Black, CType(X6, Single), CType(Y6, Single))
+                    ev.Graphics.DrawString(T6.Text, New Font(Font6, CType(Size6, Single), FontStyle.Bold), Brushes.Black, X6 * mm, Y6 * mm)
                 Else
-                    ev.Graphics.DrawString(T6.Text, New Font(Font6, CType(Size6, Single), FontStyle.Regular), Brushes.Black, CType(X6, Single), CType(Y6, Single))
+                    ev.Graphics.DrawString(T6.Text, New Font(Font6, CType(Size6, Single), FontStyle.Regular), Brushes.Black, X6 * mm, Y6 * mm)
                 End If
             End If
 
             If ch7.Checked = True Then
                 If Styl7 = "Bold" Then
-                    ev.Graphics.DrawString(T7.Text, New Font(Font7, CType(Size7, Single), FontStyle.Bold), Brushes.Black, CType(X7, Single), CType(Y7, Single))
+                    ev.Graphics.DrawString(T7.Text, New Font(Font7, CType(Size7, Single), FontStyle.Bold), Brushes.Black, X7 * mm, Y7 * mm)
                 Else
-                    ev.Graphics.DrawString(T7.Text, New Font(Font7, CType(Size7, Single), FontStyle.Regular), Brushes.Black, CType(X7, Single), CType(Y7, Single))
+                    ev.Graphics.DrawString(T7.Text, New Font(Font7, CType(Size7, Single), FontStyle.Regular), Brushes.Black, X7 * mm, Y7 * mm)
                 End If
             End If
 
             If ch8.Checked = True Then
                 If Styl8 = "Bold" Then
-                    ev.Graphics.DrawString(T8.Text, New Font(Font8, CType(Size8, Single), FontStyle.Bold), Brushes.Black, CType(X8, Single), CType(Y8, Single))
+                    ev.Graphics.DrawString(T8.Text, New Font(Font8, CType(Size8, Single), FontStyle.Bold), Brushes.Black, X8 * mm, Y8 * mm)
                 Else
-                    ev.Graphics.DrawString(T8.Text, New Font(Font8, CType(Size8, Single), FontStyle.Regular), Brushes.Black, CType(X8, Single), CType(Y8, Single))
+                    ev.Graphics.DrawString(T8.Text, New Font(Font8, CType(Size8, Single), FontStyle.Regular), Brushes.Black, X8 * mm, Y8 * mm)
                 End If
             End If
             If ch9.Checked = True Then
                 If Styl9 = "Bold" Then
-                    ev.Graphics.DrawString(T9.Text, New Font(Font9, CType(Size9, Single), FontStyle.Bold), Brushes.Black, CType(X9, Single), CType(Y9, Single))
+                    ev.Graphics.DrawString(T9.Text, New Font(Font9, CType(Size9, Single), FontStyle.Bold), Brushes.Black, X9 * mm, Y9 * mm)
                 Else
-                    ev.Graphics.DrawString(T9.Text, New Font(Font9, CType(Size9, Single), FontStyle.Regular), Brushes.Black, CType(X9, Single), CType(Y9, Single))
+                    ev.Graphics.DrawString(T9.Text, New Font(Font9, CType(Size9, Single), FontStyle.Regular), Brushes.Black, X9 * mm, Y9 * mm)
                 End If
             End If
 
             If ch10.Checked = True Then
                 If Styl10 = "Bold" Then
-                    ev.Graphics.DrawString(T10.Text, New Font(Font10, CType(Size10, Single), FontStyle.Bold), Brushes.Black, CType(X10, Single), CType(Y10, Single))
+                    ev.Graphics.DrawString(T10.Text, New Font(Font10, CType(Size10, Single), FontStyle.Bold), Brushes.Black, X10 * mm, Y10 * mm)
                 Else
-                    ev.Graphics.DrawString(T10.Text, New Font(Font10, CType(Size10, Single), FontStyle.Regular), Brushes.Black, CType(X10, Single), CType(Y10, Single))
+                    ev.Graphics.DrawString(T10.Text, New Font(Font10, CType(Size10, Single), FontStyle.Regular), Brushes.Black, X10 * mm, Y10 * mm)
                 End If
             End If
 
             If ch11.Checked = True Then
                 If Styl11 = "Bold" Then
-                    ev.Graphics.DrawString(T11.Text, New Font(Font11, CType(Size11, Single), FontStyle.Bold), Brushes.Black, CType(X11, Single), CType(Y11, Single))
+                    ev.Graphics.DrawString(T11.Text, New Font(Font11, CType(Size11, Single), FontStyle.Bold), Brushes.Black, X11 * mm, Y11 * mm)
                 Else
-                    ev.Graphics.DrawString(T11.Text, New Font(Font11, CType(Size11, Single), FontStyle.Regular), Brushes.Black, CType(X11, Single), CType(Y11, Single))
+                    ev.Graphics.DrawString(T11.Text, New Font(Font11, CType(Size11, Single), FontStyle.Regular), Brushes.Black, X11 * mm, Y11 * mm)
                 End If
             End If
 
             If ch12.Checked = True Then
                 If Styl12 = "Bold" Then
-                    ev.Graphics.DrawString(T12.Text, New Font(Font12, CType(Size12, Single), FontStyle.Bold), Brushes.Black, CType(X12, Single), CType(Y12, Single))
+                    ev.Graphics.DrawString(T12.Text, New Font(Font12, CType(Size12, Single), FontStyle.Bold), Brushes.Black, X12 * mm, Y12 * mm)
                 Else
-                    ev.Graphics.DrawString(T12.Text, New Font(Font12, CType(Size12, Single), FontStyle.Regular), Brushes.Black, CType(X12, Single), CType(Y12, Single))
+                    ev.Graphics.DrawString(T12.Text, New Font(Font12, CType(Size12, Single), FontStyle.Regular), Brushes.Black, X12 * mm, Y12 * mm)
                 End If
             End If
 
             If ch13.Checked = True Then
                 If Styl13 = "Bold" Then
-                    ev.Graphics.DrawString(T13.Text, New Font(Font13, CType(Size13, Single), FontStyle.Bold), Brushes.Black, CType(X13, Single), CType(Y13, Single))
+                    ev.Graphics.DrawString(T13.Text, New Font(Font13, CType(Size13, Single), FontStyle.Bold), Brushes.Black, X13 * mm, Y13 * mm)
                 Else
-                    ev.Graphics.DrawString(T13.Text, New Font(Font13, CType(Size13, Single), FontStyle.Regular), Brushes.Black, CType(X13, Single), CType(Y13, Single))
+                    ev.Graphics.DrawString(T13.Text, New Font(Font13, CType(Size13, Single), FontStyle.Regular), Brushes.Black, X13 * mm, Y13 * mm)
                 End If
             End If
 
             If ch14.Checked = True Then
                 If Styl14 = "Bold" Then
-                    ev.Graphics.DrawString(T14.Text, New Font(Font14, CType(Size14, Single), FontStyle.Bold), Brushes.Black, CType(X14, Single), CType(Y14, Single))
+                    ev.Graphics.DrawString(T14.Text, New Font(Font14, CType(Size14, Single), FontStyle.Bold), Brushes.Black, X14 * mm, Y14 * mm)
                 Else
-                    ev.Graphics.DrawString(T14.Text, New Font(Font14, CType(Size14, Single), FontStyle.Regular), Brushes.Black, CType(X14, Single), CType(Y14, Single))
+                    ev.Graphics.DrawString(T14.Text, New Font(Font14, CType(Size14, Single), FontStyle.Regular), Brushes.Black, X14 * mm, Y14 * mm)
                 End If
             End If
             If ch15.Checked = True Then
                 If Styl15 = "Bold" Then
-                    ev.Graphics.DrawString(T15.Text, New Font(Font15, CType(Size15, Single), FontStyle.Bold), Brushes.Black, CType(X15, Single), CType(Y15, Single))
+                    ev.Graphics.DrawString(T15.Text, New Font(Font15, CType(Size15, Single), FontStyle.Bold), Brushes.Black, X15 * mm, Y15 * mm)
                 Else
-                    ev.Graphics.DrawString(T15.Text, New Font(Font15, CType(Size15, Single), FontStyle.Regular), Brushes.Black, CType(X15, Single), CType(Y15, Single))
+                    ev.Graphics.DrawString(T15.Text, New Font(Font15, CType(Size15, Single), FontStyle.Regular), Brushes.Black, X15 * mm, Y15 * mm)
                 End If
             End If
 
             If ch16.Checked = True Then
                 If Styl16 = "Bold" Then
-                    ev.Graphics.DrawString(T16.Text, New Font(Font16, CType(Size16, Single), FontStyle.Bold), Brushes.Black, CType(X16, Single), CType(Y16, Single))
+                    ev.Graphics.DrawString(T16.Text, New Font(Font16, CType(Size16, Single), FontStyle.Bold), Brushes.Black, X16 * mm, Y16 * mm)
                 Else
-                    ev.Graphics.DrawString(T16.Text, New Font(Font16, CType(Size16, Single), FontStyle.Regular), Brushes.Black, CType(X16, Single), CType(Y16, Single))
+                    ev.Graphics.DrawString(T16.Text, New Font(Font16, CType(Size16, Single), FontStyle.Regular), Brushes.Black, X16 * mm, Y16 * mm)
                 End If
             End If
         End If

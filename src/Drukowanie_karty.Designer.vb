@@ -1126,6 +1126,9 @@ Partial Class Drukowanie_karty
         Me.TabTlo.AllowUserToResizeColumns = False
         Me.TabTlo.AllowUserToResizeRows = False
         Me.TabTlo.BackgroundColor = System.Drawing.SystemColors.Control
+        Me.TabTlo.DefaultCellStyle.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
+        Me.TabTlo.DefaultCellStyle.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.TabTlo.DefaultCellStyle.BackColor = System.Drawing.SystemColors.Window
         Me.TabTlo.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.TabTlo.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.TabTlo.ColumnHeadersVisible = False

@@ -24,12 +24,6 @@ Partial Public Class Drukowanie_karty
 
 
     ''' <summary>
-    ''' Handles in these declarations are typed Integer, so a control's IntPtr Handle has to be
-    ''' converted to Integer before it is passed.
-    ''' </summary>
-    Public Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Object) As Integer
-
-    ''' <summary>
     ''' The capture messages are offsets from &amp;H400: the driver connect message is &amp;H400 +
     ''' 10 = 1034 and the preview switch is &amp;H400 + 50 = 1074. The Short base widens to Integer
     ''' in each sum.
@@ -87,16 +81,6 @@ Partial Public Class Drukowanie_karty
     ''' or creation failed. A created window stays until DestroyWindow is called with this handle.
     ''' </summary>
     Dim hHwnd As Integer
-
-    Public Declare Function SetWindowPos Lib "user32" (ByVal hwnd As Integer, ByVal hWndInsertAfter As Integer, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As Integer) As Integer
-    Public Declare Function DestroyWindow Lib "user32" (ByVal hndw As Integer) As Boolean
-    Public Declare Function capCreateCaptureWindowA Lib "avicap32.dll" (ByVal lpszWindowName As String, ByVal dwStyle As Integer, ByVal x As Integer, ByVal y As Integer, ByVal nWidth As Integer, ByVal nHeight As Short, ByVal hWndParent As Integer, ByVal nID As Integer) As Integer
-    ''' <summary>
-    ''' lpszName and lpszVer are filled in by the driver, so they must be allocated with at least
-    ''' cbName and cbVer characters before the call. A False result means there is no driver at that
-    ''' index, which is where a device scan stops.
-    ''' </summary>
-    Public Declare Function capGetDriverDescriptionA Lib "avicap32.dll" (ByVal wDriver As Short, ByVal lpszName As String, ByVal cbName As Integer, ByVal lpszVer As String, ByVal cbVer As Integer) As Boolean
 
 #Region " Zmienne "
 

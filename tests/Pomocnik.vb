@@ -129,3 +129,18 @@ Public Class Dialogi
         Zegar.Dispose()
     End Sub
 End Class
+
+''' <summary>
+''' The common dialogs (Open, Print, Font) that ShowDialog opens: found among the open forms and
+''' answered through their own controls, e.g. from W_trakcie.
+''' </summary>
+Public Module Okna_dialogowe
+    Public Function Okno_dialogowe() As Form
+        Return Application.OpenForms.Cast(Of Form)().Last(Function(f) f.GetType().FullName = "System.Windows.Forms.CommonDialog+DialogForm")
+    End Function
+
+    ''' <summary>Clicks the button with the given text (e.g. "OK", "Open", "Cancel").</summary>
+    Public Sub Kliknij(Okno As Form, Przycisk As String)
+        Okno.Controls.OfType(Of Button)().First(Function(b) b.Text = Przycisk).PerformClick()
+    End Sub
+End Module

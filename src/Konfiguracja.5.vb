@@ -170,7 +170,7 @@ Partial Public Class Konfiguracja
 
             Dim TheServerEndPoint As System.Net.IPEndPoint
 
-            TheServerEndPoint = New System.Net.IPEndPoint(Net.IPAddress.Parse("192.168.0.100"), 1007)
+            TheServerEndPoint = New System.Net.IPEndPoint(Net.IPAddress.Parse(GetSetting("Zalvanix", "Properties", "AdresPROG", "192.168.0.100")), 1007)
             ' The listener thread is started before the send so that it is already running when
             ' the reply comes; as a background thread it does not keep the process alive.
             Dim ServerThread As New System.Threading.Thread(AddressOf Receivedata)

@@ -105,7 +105,7 @@ Public Class Dialogi
                 Komunikaty.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
                 Dim Przyciski = f.Controls.OfType(Of Button)().ToList()
                 If Przyciski.Count = 1 Then
-                    f.DialogResult = Przyciski(0).DialogResult
+                    Przyciski(0).PerformClick()
                 ElseIf Odpowiedzi.Count > 0 Then
                     f.DialogResult = CType(Odpowiedzi.Dequeue(), DialogResult)
                 Else
@@ -129,3 +129,74 @@ Public Class Dialogi
         Zegar.Dispose()
     End Sub
 End Class
+
+''' <summary>
+''' A controller stand-in (stubs/Sterownik) run as its own process for one test:
+''' New Sterownik("127.0.0.2", "C0", events...) starts it on that address, port 1007, playing that
+''' type, with the events given as lines of its events file ("card yyyy-MM-dd HH:mm door status");
+''' Wydruk is what it printed ("&lt;- " request and "-&gt; " reply in hex, "zegar ..." after a clock
+''' setting); Zapytania("B0") the requests with that command byte; Zatrzymaj stops it (so does
+''' Dispose). Linia(...) adds the gate row that points a line at it.
+''' </summary>
+Public Class Sterownik
+    Implements IDisposable
+    Public ReadOnly Adres As String
+    Private ReadOnly Proces As Process
+    Private ReadOnly Tekst As New Text.StringBuilder
+
+    Public Sub New(Adres As String, Typ As String, ParamArray Zdarzenia() As String)
+        Me.Adres = Adres
+        Dim Plik = Path.GetFullPath("zdarzenia-" & Adres & ".txt")
+        File.WriteAllLines(Plik, Zdarzenia)
+        Dim Exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Sterownik.exe")
+        Proces = New Process With {.StartInfo = New ProcessStartInfo("mono", $"""{Exe}"" {Adres} {Typ} ""{Plik}""") With {.UseShellExecute = False, .RedirectStandardOutput = True}}
+        AddHandler Proces.OutputDataReceived, Sub(s, e)
+                                                  SyncLock Tekst
+                                                      Tekst.AppendLine(e.Data)
+                                                  End SyncLock
+                                              End Sub
+        Proces.Start()
+        Proces.BeginOutputReadLine()
+        Czekaj(Function() Wydruk.StartsWith("Sterownik"))
+    End Sub
+
+    Public ReadOnly Property Wydruk As String
+        Get
+            SyncLock Tekst
+                Return Tekst.ToString()
+            End SyncLock
+        End Get
+    End Property
+
+    Public Function Zapytania(Polecenie As String) As List(Of String)
+        Return Wydruk.Split({vbLf, vbCr}, StringSplitOptions.RemoveEmptyEntries).Where(Function(l) l.StartsWith("<- EB") AndAlso l.Substring(7, 2) = Polecenie).Select(Function(l) l.Substring(3)).ToList()
+    End Function
+
+    ''' <summary>Adds gate row Num with this stand-in's address (LAN, the given Typ) and the
+    ''' person column L&lt;Num&gt; in zaloga, as Konfiguracja's "Dodaj linię" and test leave them.</summary>
+    Public Sub Linia(Num As Integer, Typ As String, Optional Nazwa As String = "Brama")
+        Dim Rs = Zapytanie("SELECT * FROM gate")
+        Rs.AddNew()
+        Rs.Fields("Num").Value = CStr(Num) : Rs.Fields("Nazwa").Value = Nazwa : Rs.Fields("Typ").Value = Typ
+        Rs.Fields("Transmisja").Value = "LAN" : Rs.Fields("Adres").Value = Adres
+        Rs.Update()
+        Rs.ActiveConnection.Execute("ALTER TABLE zaloga ADD L" & Num & " NVarChar(8) NULL")
+    End Sub
+
+    Public Sub Zatrzymaj()
+        If Not Proces.HasExited Then Proces.Kill()
+        Proces.WaitForExit()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Zatrzymaj()
+    End Sub
+End Class
+
+Public Module Klikanie
+    ''' <summary>Selects row Wiersz of a grid and clicks it, as a user's click on that row does.</summary>
+    Public Sub Kliknij(Siatka As DataGridView, Wiersz As Integer)
+        Siatka.CurrentCell = Siatka.Rows(Wiersz).Cells(0)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Siatka, {EventArgs.Empty})
+    End Sub
+End Module

@@ -14,7 +14,6 @@ Partial Public Class Konfiguracja
     ' adres karty bez radiolinii
     ' ktora pozycja z listy adresow karty
 
-    Private Declare Ansi Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
 
     ''' <summary>

@@ -208,6 +208,7 @@ Public Class Sterownik
     Public ReadOnly Adres As String
     Private ReadOnly Proces As Process
     Private ReadOnly Tekst As New Text.StringBuilder
+    Private Cisza As Net.Sockets.UdpClient
 
     Public Sub New(Adres As String, Typ As String, ParamArray Zdarzenia() As String)
         Me.Adres = Adres
@@ -251,9 +252,17 @@ Public Class Sterownik
     Public Sub Zatrzymaj()
         If Not Proces.HasExited Then Proces.Kill()
         Proces.WaitForExit()
+        ' A stopped controller answers nothing. On loopback the program's own socket would get its
+        ' request back, so a silent socket keeps the address until Dispose.
+        If Cisza Is Nothing Then
+            Cisza = New Net.Sockets.UdpClient()
+            Cisza.Client.SetSocketOption(Net.Sockets.SocketOptionLevel.Socket, Net.Sockets.SocketOptionName.ReuseAddress, True)
+            Cisza.Client.Bind(New Net.IPEndPoint(Net.IPAddress.Parse(Adres), 1007))
+        End If
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Zatrzymaj()
+        Cisza.Close()
     End Sub
 End Class

@@ -65,6 +65,7 @@ Partial Public Class Konfiguracja
         Od23A = ""
         Od24A = ""
         Od25A = ""
+        Przyszlo_LAN = ""
 
 
         Dim Wyslane As String

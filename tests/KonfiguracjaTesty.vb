@@ -1,39 +1,39 @@
 ''' <summary>
-''' Konfiguracja as the start menu's "Konfiguracja" opens it: its settings, the list of lines and
-''' the jobs that need no controller.
+''' Konfiguracja as the start menu's "Konfiguracja" opens it: its settings, the list of lines, the
+''' jobs that need no controller, and those on a line's controller against the controller
+''' stand-in (stubs/Sterownik) of each family (the line test, clock and "Zmień IP" are in
+''' SterownikTesty). Each test starts the program once on a fresh database.
 ''' </summary>
 Public Class KonfiguracjaTesty
     Private Const Ustawienia As String = "Properties"
 
     <Fact>
     Public Sub Otwarcie_pokazuje_ustawienia_linie_i_aktywacje_gdy_jest_plik()
-        Przygotuj()
+        NowyKatalog()
         SaveSetting("Zalvanix", Ustawienia, "RodzajCzytnika", "3")
         SaveSetting("Zalvanix", Ustawienia, "PortCz", "COM3")
         SaveSetting("Zalvanix", Ustawienia, "Aktywacja", "AktywacjaUSB")
         SaveSetting("Zalvanix", Ustawienia, "cboWejscie", "COM4")
         SaveSetting("Zalvanix", Ustawienia, "cboWyjscie", "COM5")
-        Dodaj("gate", "Num", "0", "Nazwa", "Brama")
-        Dodaj("gate", "Num", "1", "Nazwa", "Garaż", "Status", "B")
-        Dim Info = Zapytanie("SELECT * FROM info")
-        Info.Fields("CzytaProgram").Value = "RCP" : Info.Update()
         Dim Widac As New List(Of String)
-        For Each Plik In {False, True}
-            If Plik Then File.WriteAllText("C:\Zalvanix/DS3000/aktywacja_kart.txt", "")
-            W_konfiguracji(Sub(k)
-                               Widac.Add(String.Join("|", k.Ramka_aktywacja_kart.Visible, k.zdarzenia_RCP.Checked, k.CzKart_USB.Checked, k.cboPortCz.Text,
-                                   k.AktywacjaUSB.Checked, k.cboWejscie.Text, k.cboWyjscie.Text, k.Klawisz_Aktywuj.Enabled,
-                                   String.Join(",", k.Parametr.Rows.Cast(Of DataGridViewRow).Select(Function(r) $"{r.Cells("Linia").Value} {r.Cells("Nazwa").Value} {r.Cells("Status").Value}"))))
-                           End Sub)
-        Next
+        Dim Pokaz = Sub(k As DS3000.Konfiguracja) Widac.Add(String.Join("|", k.Ramka_aktywacja_kart.Visible, k.zdarzenia_RCP.Checked, k.CzKart_USB.Checked, k.cboPortCz.Text,
+                        k.AktywacjaUSB.Checked, k.cboWejscie.Text, k.cboWyjscie.Text, k.Klawisz_Aktywuj.Enabled,
+                        String.Join(",", k.Parametr.Rows.Cast(Of DataGridViewRow).Select(Function(r) $"{r.Cells("Linia").Value} {r.Cells("Nazwa").Value} {r.Cells("Status").Value}"))))
+        W_konfiguracji(Pokaz, Sub()
+                                  Dodaj("gate", "Num", "0", "Nazwa", "Brama")
+                                  Dodaj("gate", "Num", "1", "Nazwa", "Garaż", "Status", "B")
+                                  Dim Info = Zapytanie("SELECT * FROM info")
+                                  Info.Fields("CzytaProgram").Value = "RCP" : Info.Update()
+                              End Sub)
+        File.WriteAllText("C:\Zalvanix/DS3000/aktywacja_kart.txt", "")
+        W_konfiguracji(Pokaz)
         Assert.Equal({"False|True|True|COM3|True|COM4|COM5|True|0 Brama ,1 Garaż B",
                       "True|True|True|COM3|True|COM4|COM5|True|0 Brama ,1 Garaż B"}, Widac)
     End Sub
 
     <Fact>
     Public Sub Dodaj_linie_i_Zapisz_wpisuje_nastepny_numer_i_kolumne_w_zaloga()
-        Przygotuj()
-        Dodaj("gate", "Num", "3", "Nazwa", "Brama")
+        NowyKatalog()
         Using d As New Dialogi()
             W_konfiguracji(Sub(k)
                                k.Klawisz_Dodaj_linie.PerformClick()
@@ -46,7 +46,7 @@ Public Class KonfiguracjaTesty
                                Assert.False(k.Informacja.Visible)
                                Assert.Equal(2, k.Parametr.Rows.Count)
                                Assert.Equal("4", k.Parametr.Rows(1).Cells("Linia").Value)
-                           End Sub)
+                           End Sub, Sub() Dodaj("gate", "Num", "3", "Nazwa", "Brama"))
             Assert.Equal({"Proszę wpisać nazwę linii.", "Proszę wpisać Adres IP"}, d.Komunikaty)
         End Using
         Dim g = Zapytanie("SELECT * FROM gate WHERE [Num] = '4'")
@@ -56,9 +56,7 @@ Public Class KonfiguracjaTesty
 
     <Fact>
     Public Sub Usun_linie_usuwa_ostatnia_po_potwierdzeniu()
-        Przygotuj()
-        Dodaj("gate", "Num", "0", "Nazwa", "Brama")
-        Dodaj("gate", "Num", "1", "Nazwa", "Garaż")
+        NowyKatalog()
         Dim Zostalo As New List(Of Integer)
         Using d As New Dialogi(DialogResult.Cancel, DialogResult.OK)
             W_konfiguracji(Sub(k)
@@ -66,7 +64,10 @@ Public Class KonfiguracjaTesty
                                    k.Klawisz_usun_linie.PerformClick()
                                    Zostalo.Add(k.Parametr.Rows.Count)
                                Next
-                           End Sub)
+                           End Sub, Sub()
+                                        Dodaj("gate", "Num", "0", "Nazwa", "Brama")
+                                        Dodaj("gate", "Num", "1", "Nazwa", "Garaż")
+                                    End Sub)
         End Using
         Assert.Equal({2, 1}, Zostalo)
         Assert.Equal("Brama", Zapytanie("gate").Fields("Nazwa").Value)
@@ -74,7 +75,7 @@ Public Class KonfiguracjaTesty
 
     <Fact>
     Public Sub Anuluj_czysci_pola_i_konczy_dodawanie()
-        Przygotuj()
+        NowyKatalog()
         W_konfiguracji(Sub(k)
                            k.Klawisz_Dodaj_linie.PerformClick()
                            k.Nazwa_urzadzenia.Text = "Garaż"
@@ -90,7 +91,7 @@ Public Class KonfiguracjaTesty
 
     <Fact>
     Public Sub Koniec_zapisuje_program_zdarzen_i_czytnik()
-        Przygotuj()
+        NowyKatalog()
         SaveSetting("Zalvanix", Ustawienia, "RodzajCzytnika", "0")
         SaveSetting("Zalvanix", Ustawienia, "PortUSB", "COM6")
         Dim Zamknieta As Boolean
@@ -108,7 +109,7 @@ Public Class KonfiguracjaTesty
 
     <Fact>
     Public Sub Aktywuj_zapisuje_porty_a_wyl_je_wylacza()
-        Przygotuj()
+        NowyKatalog()
         File.WriteAllText("C:\Zalvanix/DS3000/aktywacja_kart.txt", "")
         SaveSetting("Zalvanix", Ustawienia, "Aktywacja", "AktywacjaWyl")
         Dim Stan As New List(Of String)
@@ -131,7 +132,7 @@ Public Class KonfiguracjaTesty
 
     <Fact>
     Public Sub Usun_nazwe_serwera_czysci_ustawienia()
-        Przygotuj()
+        NowyKatalog()
         SaveSetting("Zalvanix", Ustawienia, "zalvanixSerwer", "serwer1")
         SaveSetting("Zalvanix", Ustawienia, "zalvanixSQL", "sql1")
         Using d As New Dialogi()
@@ -143,10 +144,7 @@ Public Class KonfiguracjaTesty
 
     <Fact>
     Public Sub Usun_raporty_kasuje_starsze_niz_data_po_potwierdzeniu()
-        Przygotuj()
-        For Each Dzien In {"20240101", "20240229", "20240301", "20240501"}
-            Dodaj("raport", "NrKarty", "0A0B0C0D", "Data", Dzien)
-        Next
+        NowyKatalog()
         Dim Zostalo As New List(Of Integer)
         Using d As New Dialogi(DialogResult.No, DialogResult.Yes)
             W_konfiguracji(Sub(k)
@@ -155,16 +153,158 @@ Public Class KonfiguracjaTesty
                                    k.Klawisz_Usun_raporty.PerformClick()
                                    Zostalo.Add(Zapytanie("raport").RecordCount)
                                Next
-                           End Sub)
+                           End Sub, Sub()
+                                        For Each Dzien In {"20240101", "20240229", "20240301", "20240501"}
+                                            Dodaj("raport", "NrKarty", "0A0B0C0D", "Data", Dzien)
+                                        Next
+                                    End Sub)
             Assert.Equal({"Czy chcesz usunąć dane starsze niż 2024-03-01", "Czy chcesz usunąć dane starsze niż 2024-03-01", "Raporty zostały usunięte"}, d.Komunikaty)
         End Using
         Assert.Equal({4, 2}, Zostalo)
     End Sub
 
-    ''' <summary>A fresh working directory and a first start that builds the tables.</summary>
-    Private Sub Przygotuj()
+    <Theory>
+    <InlineData("127.0.0.20", "C0", "Frame2400 DS-2400 False DS-2400")>
+    <InlineData("127.0.0.21", "CD", "Frame2400 DS-2400A False DS-2400A")>
+    <InlineData("127.0.0.22", "C1", "Frame2401 DS-2401 False DS-2401")>
+    <InlineData("127.0.0.23", "C4", "Frame2401 DS-2401 True DS-2401S")>
+    <InlineData("127.0.0.24", "C5", "Frame2405 DS-2405 False DS-2405")>
+    <InlineData("127.0.0.25", "E4", "Frame2440 E4000000-000000000000 False DS-2440")>
+    Public Sub Wybrana_linia_pokazuje_ramke_swojego_typu(Adres As String, Typ As String, Widac As String)
         NowyKatalog()
-        Uruchom().Close()
+        Dim Pokazane As String = Nothing
+        Using s As New Sterownik(Adres, Typ)
+            W_konfiguracji(Sub(k)
+                               Kliknij(k.Parametr, 0)
+                               Dim Ramka = {k.Frame2400, k.Frame2401, k.Frame2405, k.Frame2440}.Single(Function(r) r.Visible)
+                               Pokazane = $"{Ramka.Name} {Ramka.Text} {k.frmDS2401S.Visible} {k.Parametr.Rows(0).Cells("Urzadzenie").Value}"
+                           End Sub, Sub() s.Linia(0, Typ))
+        End Using
+        Assert.Equal(Widac, Pokazane)
+    End Sub
+
+    <Fact>
+    Public Sub Zapisz_linii_DS2400_zapisuje_wiersz_parametry_i_zegar_sterownika()
+        NowyKatalog()
+        Dim Po As String = Nothing
+        Using s As New Sterownik("127.0.0.26", "C0")
+            W_konfiguracji(Sub(k)
+                               Kliknij(k.Parametr, 0)
+                               k.Nazwa_urzadzenia.Text = "Wjazd"
+                               k.DS2400_przek.Text = "5"
+                               k.DS2400_apb.Checked = True
+                               k.DS2400Ln1.Text = "Szlaban"
+                               k.Klawisz_Zapisz.PerformClick()
+                               Dim Ukryta = Not k.Frame2400.Visible
+                               Kliknij(k.Parametr, 0)
+                               Po = $"{Ukryta} {k.DS2400_przek.Text} {k.DS2400_apb.Checked} {k.DS2400_nieupr.Checked} {k.DS2400Ln1.Text}"
+                           End Sub, Sub() s.Linia(0, "C0"))
+            Assert.Contains("zegar " & Now.ToString("yyyy-MM-dd"), s.Wydruk)
+        End Using
+        Assert.Equal("True 5 True False Szlaban", Po)
+        Dim g = Zapytanie("SELECT * FROM gate")
+        Assert.Equal({"Wjazd", "C0", "4", "1", "Szlaban"}, {g.Fields("Nazwa").Value, g.Fields("Typ").Value, g.Fields("Par1").Value, g.Fields("Par3").Value, g.Fields("Ln1").Value})
+    End Sub
+
+    <Fact>
+    Public Sub Zapisz_linii_DS2440_wpisuje_PIN_y_i_czas_przekaznika_a_zly_PIN_odrzuca()
+        NowyKatalog()
+        Dim Po As String = Nothing
+        Using s As New Sterownik("127.0.0.27", "E4"), d As New Dialogi()
+            W_konfiguracji(Sub(k)
+                               Kliknij(k.Parametr, 0)
+                               k.DS2440Ln0pin.Text = "12a4"
+                               k.Klawisz_Zapisz.PerformClick()
+                               k.DS2440Ln0pin.Text = "1234"
+                               k.DS2440Ln2pin.Text = "0987"
+                               k.DS2440_przek.Text = "7"
+                               k.DS2440Ln0.Text = "Wejście"
+                               k.Klawisz_Zapisz.PerformClick()
+                               Kliknij(k.Parametr, 0)
+                               Po = $"{k.DS2440Ln0pin.Text} {k.DS2440Ln1pin.Text} {k.DS2440Ln2pin.Text} {k.DS2440_przek.Text} {k.DS2440Ln0.Text}"
+                           End Sub, Sub() s.Linia(0, "E4"))
+            Assert.Equal({"L0 PIN - error"}, d.Komunikaty)
+            Assert.Equal(1, s.Zapytania("52").Count)
+        End Using
+        Assert.Equal("1234  0987 7 Wejście", Po)
+        Assert.Equal("Wejście", Zapytanie("gate").Fields("Ln0").Value)
+    End Sub
+
+    <Theory>
+    <InlineData("127.0.0.28", "C0", "A1", "Polecenie wykonane")>
+    <InlineData("127.0.0.29", "E4", "54", "Pamięć zdarzeń została skasowana")>
+    Public Sub Kasowanie_zdarzen_oproznia_pamiec_sterownika(Adres As String, Typ As String, Polecenie As String, Komunikat As String)
+        NowyKatalog()
+        Using s As New Sterownik(Adres, Typ, "1234ABCD 2024-05-06 08:30 00 01"), d As New Dialogi()
+            W_konfiguracji(Sub(k)
+                               Kliknij(k.Parametr, 0)
+                               If Typ = "E4" Then k.DS2440_kasowanie_zdarzen.PerformClick() Else k.DS2400_kasowanie_zdarzen.PerformClick()
+                           End Sub, Sub() s.Linia(0, Typ))
+            Assert.Equal({Komunikat}, d.Komunikaty)
+            Assert.Equal(1, s.Zapytania(Polecenie).Count)
+            Dim f = DS3000.My.MyProject.Forms.Zdarzenia
+            f.Show()
+            f.Klawisz_Sprawdz.PerformClick()
+            Assert.Equal({"OK", "0"}, {f.Parametr.Rows(0).Cells("Status").Value, CStr(f.Parametr.Rows(0).Cells("Zdarzen").Value)})
+            f.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Kasowanie_kart_DS2400_po_potwierdzeniu_pokazuje_postep_do_konca()
+        NowyKatalog()
+        Dim Pasek As New List(Of String)
+        Using s As New Sterownik("127.0.0.30", "C0"), d As New Dialogi(DialogResult.No, DialogResult.Yes)
+            W_konfiguracji(Sub(k)
+                               Kliknij(k.Parametr, 0)
+                               k.DS2400_kasowanie_kart.PerformClick()
+                               k.DS2400_kasowanie_kart.PerformClick()
+                               Czekaj(Function() k.Tasma.Value >= 2, 5000)
+                               Pasek.Add($"{k.Tasma.Maximum} {k.Timer_kasowanie_kart.Enabled}")
+                               ' The last second of the two minutes the bar runs.
+                               k.Tasma.Value = k.Tasma.Maximum - 1
+                               Czekaj(Function() Not k.Timer_kasowanie_kart.Enabled, 3000)
+                               Pasek.Add(CStr(k.Tasma.Value))
+                           End Sub, Sub() s.Linia(0, "C0"))
+            Assert.Equal({"Kasowanie pamięci będzie trwać 60 sekund. Czy chcesz kontynuować ?", "Kasowanie pamięci będzie trwać 60 sekund. Czy chcesz kontynuować ?", "Polecenie wykonane"}, d.Komunikaty)
+            Assert.Equal(1, s.Zapytania("BC").Count)
+        End Using
+        Assert.Equal({"120 True", "0"}, Pasek)
+    End Sub
+
+    <Fact>
+    Public Sub Kasowanie_kart_DS2440_po_potwierdzeniu()
+        NowyKatalog()
+        Using s As New Sterownik("127.0.0.31", "E4"), d As New Dialogi(DialogResult.Cancel, DialogResult.OK)
+            W_konfiguracji(Sub(k)
+                               Kliknij(k.Parametr, 0)
+                               k.DS2440_kasowanie_kart.PerformClick()
+                               k.DS2440_kasowanie_kart.PerformClick()
+                           End Sub, Sub() s.Linia(0, "E4"))
+            Assert.Equal(3, d.Komunikaty.Count)
+            Assert.Equal("Polecenie wykonane", d.Komunikaty(2))
+            Assert.Equal(1, s.Zapytania("55").Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Zmien_IP_wybranej_linii_zapisuje_adres_a_milczacy_sterownik_zglasza()
+        NowyKatalog()
+        SaveSetting("Zalvanix", Ustawienia, "AdresPROG", "127.0.0.32")
+        Using s As New Sterownik("127.0.0.32", "E4"), d As New Dialogi(DialogResult.OK, DialogResult.OK)
+            W_konfiguracji(Sub(k)
+                               Kliknij(k.Parametr, 0)
+                               k.KodIP.Text = "127.0.0.32"
+                               k.Klawisz_Zmien_IP.PerformClick()
+                               Kliknij(k.Parametr, 0)
+                               s.Zatrzymaj()
+                               k.KodIP.Text = "10.1.2.33"
+                               k.Klawisz_Zmien_IP.PerformClick()
+                           End Sub, Sub() s.Linia(0, "E4"))
+            Assert.Equal({"Polecenie zostało wykonane", "Adres IP nie został wpisany do sterownika"}, d.Komunikaty.Where(Function(t) Not t.StartsWith("Czy zwora")))
+            Assert.Contains("nowy adres IP 127.0.0.32", s.Wydruk)
+        End Using
+        Assert.Equal("10.1.2.33", Zapytanie("gate").Fields("Adres").Value)
     End Sub
 
     Private Sub Dodaj(Tabela As String, ParamArray Pola() As String)
@@ -177,10 +317,12 @@ Public Class KonfiguracjaTesty
         Rs.Close()
     End Sub
 
-    ''' <summary>Starts the program, opens Konfiguracja from the menu and runs the action once the form
-    ''' is shown (inside its dialog); closes it if still open; a failed check fails the test.</summary>
-    Friend Shared Sub W_konfiguracji(Akcja As Action(Of DS3000.Konfiguracja))
+    ''' <summary>Starts the program (its start-up builds the tables), runs Przed, opens Konfiguracja
+    ''' from the menu and runs the action once the form is shown (inside its dialog); closes it if
+    ''' still open and the program too; a failed check in the action fails the test.</summary>
+    Private Sub W_konfiguracji(Akcja As Action(Of DS3000.Konfiguracja), Optional Przed As Action = Nothing)
         Dim f = Uruchom()
+        Przed?.Invoke()
         Dim Blad As Runtime.ExceptionServices.ExceptionDispatchInfo = Nothing
         W_trakcie(Sub()
                       Dim k = DS3000.My.MyProject.Forms.Konfiguracja

@@ -320,6 +320,8 @@ Partial Public Class Konfiguracja
                 End If
 
             Loop
+            ' The listener is stopped here, so one left waiting can't take the next reply.
+            ServerThread.Abort()
 
             Tasma.Value = 0
 

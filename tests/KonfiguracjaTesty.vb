@@ -26,9 +26,16 @@ Public Class KonfiguracjaTesty
                                   Info.Fields("CzytaProgram").Value = "RCP" : Info.Update()
                               End Sub)
         File.WriteAllText("C:\Zalvanix/DS3000/aktywacja_kart.txt", "")
-        W_konfiguracji(Pokaz)
+        Using d As New Dialogi()
+            W_konfiguracji(Sub(k)
+                               Pokaz(k)
+                               Kliknij(k.Parametr, 1)
+                               Widac.Add($"{k.Nazwa_urzadzenia.Text} {k.ch_Linia_zablokowana.Checked}")
+                           End Sub)
+            Assert.Equal({"ta linia jest zablokowana"}, d.Komunikaty)
+        End Using
         Assert.Equal({"False|True|True|COM3|True|COM4|COM5|True|0 Brama ,1 Garaż B",
-                      "True|True|True|COM3|True|COM4|COM5|True|0 Brama ,1 Garaż B"}, Widac)
+                      "True|True|True|COM3|True|COM4|COM5|True|0 Brama ,1 Garaż B", "Garaż True"}, Widac)
     End Sub
 
     <Fact>
@@ -288,23 +295,24 @@ Public Class KonfiguracjaTesty
     End Sub
 
     <Fact>
-    Public Sub Zmien_IP_wybranej_linii_zapisuje_adres_a_milczacy_sterownik_zglasza()
+    Public Sub Zmien_IP_bez_odpowiedzi_zglasza_blad_a_potem_test_linii_dostaje_swoja()
         NowyKatalog()
-        SaveSetting("Zalvanix", Ustawienia, "AdresPROG", "127.0.0.32")
-        Using s As New Sterownik("127.0.0.32", "E4"), d As New Dialogi(DialogResult.OK, DialogResult.OK)
+        SaveSetting("Zalvanix", Ustawienia, "AdresPROG", "127.0.0.33")
+        Dim Status As String = Nothing
+        Using s As New Sterownik("127.0.0.32", "E4"), Prog As New Sterownik("127.0.0.33", "C0"), d As New Dialogi(DialogResult.OK)
+            Prog.Zatrzymaj()
             W_konfiguracji(Sub(k)
                                Kliknij(k.Parametr, 0)
-                               k.KodIP.Text = "127.0.0.32"
-                               k.Klawisz_Zmien_IP.PerformClick()
-                               Kliknij(k.Parametr, 0)
-                               s.Zatrzymaj()
-                               k.KodIP.Text = "10.1.2.33"
                                k.Klawisz_Zmien_IP.PerformClick()
                            End Sub, Sub() s.Linia(0, "E4"))
-            Assert.Equal({"Polecenie zostało wykonane", "Adres IP nie został wpisany do sterownika"}, d.Komunikaty.Where(Function(t) Not t.StartsWith("Czy zwora")))
-            Assert.Contains("nowy adres IP 127.0.0.32", s.Wydruk)
+            Assert.Equal({"Czy zwora na płytce jest w pozycji PROG ?", "Adres IP nie został wpisany do sterownika"}, d.Komunikaty)
+            W_konfiguracji(Sub(k)
+                               Kliknij(k.Parametr, 0)
+                               Status = CStr(k.Parametr.Rows(0).Cells("Status").Value)
+                           End Sub)
         End Using
-        Assert.Equal("10.1.2.33", Zapytanie("gate").Fields("Adres").Value)
+        Assert.Equal("OK", Status)
+        Assert.Equal("127.0.0.32", Zapytanie("gate").Fields("Adres").Value)
     End Sub
 
     Private Sub Dodaj(Tabela As String, ParamArray Pola() As String)

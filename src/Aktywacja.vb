@@ -759,7 +759,7 @@ Public Class Aktywacja
           Autonumer = rsZal.Fields("Lp").Value
           Dim Ktora_L As String = ""
           Ktora_L = "L" & CStr(Ktora)
-          Uprawnienia = rsZal.Fields(Ktora_L).Value
+          Uprawnienia = "" & rsZal.Fields(Ktora_L).Value
           If Len(Uprawnienia) < 8 Then Uprawnienia = "00002400"         'uprawnienia do 12-tej mgd
           If Ktora <> CDbl("999") Then                                                'sprawdzamy data na ostatni bajt ekspandera (linia na ktorej stoimy)
             Tasma.Value = Tasma.Value + 1
@@ -798,6 +798,7 @@ Public Class Aktywacja
         ' no tick can run meanwhile.
         txtAktywna.Visible = True
         Me.Refresh()
+        System.Windows.Forms.Application.DoEvents()
         Sleep(1000)
         txtAktywna.Visible = False
         Me.Refresh()
@@ -887,7 +888,7 @@ Public Class Aktywacja
           Autonumer = rsZal.Fields("Lp").Value
           Dim Ktora_L As String = ""
           Ktora_L = "L" & CStr(Ktora)
-          Uprawnienia = rsZal.Fields(Ktora_L).Value
+          Uprawnienia = "" & rsZal.Fields(Ktora_L).Value
           If Len(Uprawnienia) < 8 Then Uprawnienia = "00002400"          'uprawnienia do 12-tej mgd
           If Ktora <> CDbl("999") Then                                                'sprawdzamy data na ostatni bajt ekspandera (linia na ktorej stoimy)
             ' On exit every programmed line is sent FFFFFFFF in place of the card number. The real
@@ -919,6 +920,7 @@ Public Class Aktywacja
         rsZal.Close() : Cnn.Close()
         txtZablokowana.Visible = True
         Me.Refresh()
+        System.Windows.Forms.Application.DoEvents()
         Sleep(1000)
         txtZablokowana.Visible = False
         Me.Refresh()

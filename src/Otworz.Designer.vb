@@ -122,6 +122,7 @@ Partial Class Otworz
         Me.Tabela_Otwieranie.AllowUserToResizeColumns = False
         Me.Tabela_Otwieranie.AllowUserToResizeRows = False
         Me.Tabela_Otwieranie.BackgroundColor = System.Drawing.SystemColors.Control
+        Me.Tabela_Otwieranie.DefaultCellStyle.Font = New System.Drawing.Font("Arial", 8.25!)
         Me.Tabela_Otwieranie.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.Tabela_Otwieranie.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.Tabela_Otwieranie.ColumnHeadersVisible = False

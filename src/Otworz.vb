@@ -811,9 +811,10 @@ Jeszcze_raz:
             ' This text is shown both when a reply arrived and when the wait ran out.
             Informacja.Text = "polecenie wykonane"
             Informacja.Refresh()
+            Application.DoEvents()
 
-            ' Sleep blocks the UI thread for one second. The Refresh above is what makes the text
-            ' visible during that time.
+            ' Sleep blocks the UI thread for one second. The Refresh and DoEvents above are what make
+            ' the text visible during that time.
             Sleep(1000)
             Informacja.Text = ""
             Informacja.Refresh()
@@ -904,6 +905,7 @@ Jeszcze_raz:
 
             Informacja.Text = "polecenie wykonane"
             Informacja.Refresh()
+            Application.DoEvents()
 
             Sleep(1000)
             Informacja.Text = ""

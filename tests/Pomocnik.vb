@@ -266,3 +266,14 @@ Public Class Sterownik
         Cisza.Close()
     End Sub
 End Class
+
+Public Module Warunki
+    ''' <summary>Runs the action at the first timer tick (every 100 ms, also inside a modal dialog) at
+    ''' which the condition holds, or after 20 s.</summary>
+    Public Sub Gdy(Warunek As Func(Of Boolean), Akcja As Action, Optional Koniec As Date = Nothing)
+        If Koniec = Nothing Then Koniec = Now.AddSeconds(20)
+        W_trakcie(Sub()
+                      If Warunek() OrElse Now > Koniec Then Akcja() Else Gdy(Warunek, Akcja, Koniec)
+                  End Sub, 100)
+    End Sub
+End Module

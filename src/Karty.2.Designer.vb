@@ -356,6 +356,9 @@ Partial Class Karty
         Me.Parametr.AllowUserToResizeColumns = False
         Me.Parametr.AllowUserToResizeRows = False
         Me.Parametr.BackgroundColor = System.Drawing.SystemColors.Control
+        Me.Parametr.DefaultCellStyle.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
+        Me.Parametr.DefaultCellStyle.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Parametr.DefaultCellStyle.BackColor = System.Drawing.SystemColors.Window
         Me.Parametr.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.Parametr.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.Parametr.ColumnHeadersVisible = False

@@ -393,6 +393,8 @@ L1:
             Exit Sub
         End If
         Karta = KartaX
+        ' The search starts from no person, as Wyczyść leaves it, so a card nobody has finds no one.
+        Autonumer = CInt("99999")
         Wypelnianie_rubryk_szukanie_numer_karty()
 
         TabelaZa.Rows.Clear()

@@ -52,7 +52,7 @@ Partial Public Class Karty
             edycjaMiasto.Refresh()
             edycjaAdres.Text = rs2.Fields("Adres").Value
             edycjaAdres.Refresh()
-            edycjaStanowisko.Text = rs2.Fields("Rez1").Value
+            edycjaStanowisko.Text = rs2.Fields("Stanow").Value
             edycjaStanowisko.Refresh()
             edycjaUwagi.Text = rs2.Fields("Uwagi").Value
             edycjaUwagi.Refresh()

@@ -119,8 +119,13 @@ Partial Public Class Karty
         End If
 
         ' Only controllers with LAN transmission are written; for any other value nothing is sent.
+        ' E4 controllers take the _X frame, as in the other writes.
         If TransmBR = "LAN" Then
-            Wpisz_na_adresie_LAN()
+            If TypBR = "E4" Then
+                Wpisz_na_adresie_LAN_X()
+            Else
+                Wpisz_na_adresie_LAN()
+            End If
         End If
         Tasma.Value = 0
     End Sub

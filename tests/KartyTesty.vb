@@ -24,11 +24,11 @@ Public Class KartyTesty
             b.Save("C:\Zalvanix/Foto/K10002.jpg", Drawing.Imaging.ImageFormat.Jpeg)
         End Using
         W_kartach(Sub(k)
-                      Klik(k.TabelaZa, 0)
+                      Kliknij(k.TabelaZa, 0)
                       Assert.Equal({"S10001", "Kowalski", "Jan", "Produkcja", "0A1B2C3D", "Tokarz"},
                                    {k.edycjaKod.Text, k.edycjaNazwisko.Text, k.edycjaImie.Text, k.cboDzial.Text, k.edycjaKarta.Text, k.edycjaStanowisko.Text})
                       Assert.Equal(New Drawing.Size(60, 80), k.Image1.Image.Size)
-                      Klik(k.TabelaZa, 1)
+                      Kliknij(k.TabelaZa, 1)
                       Assert.Equal("Nowak", k.edycjaNazwisko.Text)
                       Assert.Equal(New Drawing.Size(60, 49), k.Image1.Image.Size)
                   End Sub)
@@ -41,11 +41,11 @@ Public Class KartyTesty
         W_kartach(Sub(k)
                       Dim Rs = Wiersz("zaloga", 1)
                       Rs.Fields("L0").Value = "3E081605" : Rs.Fields("L1").Value = "41071503" : Rs.Update()
-                      Klik(k.TabelaZa, 0)
-                      Klik(k.Parametr, 0)
+                      Kliknij(k.TabelaZa, 0)
+                      Kliknij(k.Parametr, 0)
                       Assert.Equal("Pn Wt Sr Cz Pt 08-16 Hala Biuro", Uprawnienia(k))
                       Assert.True(k.Pom_7.Visible)
-                      Klik(k.Parametr, 1)
+                      Kliknij(k.Parametr, 1)
                       Assert.Equal("Sb Nd 07-15 Wejście Sekretariat", Uprawnienia(k))
                       Assert.Equal({True, True, True, False}, {k.Pom_0.Visible, k.Pom_1.Visible, k.Pom_2.Visible, k.Pom_3.Visible})
                       k.Klawisz_Pelny_dostep.PerformClick()
@@ -81,7 +81,7 @@ Public Class KartyTesty
         Dane()
         Using d As New Dialogi()
             W_kartach(Sub(k)
-                          Klik(k.TabelaZa, 1)
+                          Kliknij(k.TabelaZa, 1)
                           k.Klawisz_Edycja.PerformClick()
                           k.edycjaKarta.Text = "1122334G"
                           k.Klawisz_Zapisz.PerformClick()
@@ -90,12 +90,12 @@ Public Class KartyTesty
                           k.Klawisz_Zapisz.PerformClick()
                           Assert.False(k.Klawisz_Zapisz.Enabled)
                           Assert.Equal("11223344", Wiersz("zaloga", 2).Fields("NumKarty").Value)
-                          Klik(k.TabelaZa, 1)
+                          Kliknij(k.TabelaZa, 1)
                           k.Klawisz_Edycja.PerformClick()
                           k.edycjaKarta.Text = "0102030405060A"
                           k.Klawisz_Zapisz.PerformClick()
                           Assert.Equal({"0102030405060A", "11223344"}, {Wiersz("zaloga", 2).Fields("NumKarty").Value, Wiersz("zaloga", 2).Fields("PopKarta").Value})
-                          Klik(k.TabelaZa, 1)
+                          Kliknij(k.TabelaZa, 1)
                           k.Klawisz_Edycja.PerformClick()
                           k.edycjaKarta.Text = "123"
                           k.Klawisz_Zapisz.PerformClick()
@@ -110,14 +110,14 @@ Public Class KartyTesty
         Dane()
         Using d As New Dialogi()
             W_kartach(Sub(k)
-                          Klik(k.TabelaZa, 0)
+                          Kliknij(k.TabelaZa, 0)
                           k.Klawisz_Edycja.PerformClick()
                           k.edycjaNazwisko.Text = "Zmieniony"
                           k.Klawisz_Zrezygnuj.PerformClick()
                           Assert.Equal("", k.edycjaNazwisko.Text)
                           Assert.True(k.TabelaZa.Enabled AndAlso k.Fr_klawisze.Enabled)
-                          Klik(k.TabelaZa, 0)
-                          Klik(k.Parametr, 0)
+                          Kliknij(k.TabelaZa, 0)
+                          Kliknij(k.Parametr, 0)
                           k.szukajNazwisko.Text = "Now"
                           k.Klawisz_Wyczysc.PerformClick()
                           Assert.Equal({"", "", "00", "24"}, {k.szukajNazwisko.Text, k.edycjaNazwisko.Text, k.Odgodz.Text, k.Dogodz.Text})
@@ -260,7 +260,7 @@ Public Class KartyTesty
         Dane()
         Dim Pokazane As String = Nothing
         W_kartach(Sub(k)
-                      Klik(k.TabelaZa, 1)
+                      Kliknij(k.TabelaZa, 1)
                       k.Klawisz_Edycja.PerformClick()
                       W_trakcie(Sub()
                                     Dim f = DS3000.My.MyProject.Forms.Drukowanie_karty
@@ -271,6 +271,82 @@ Public Class KartyTesty
                       k.Klawisz_Zrezygnuj.PerformClick()
                   End Sub)
         Assert.Equal("Nowak Anna Biuro Księgowa 11223344 S10002", Pokazane)
+    End Sub
+
+    <Theory>
+    <InlineData("127.0.0.40", "C0", "BF")>
+    <InlineData("127.0.0.41", "E4", "56")>
+    Public Sub Wpisz_wykaz_wpisuje_wszystkie_karty_a_Sprawdz_wykaz_liczy_niezgodne(Adres As String, Typ As String, Zapis As String)
+        NowyKatalog()
+        Uruchom().Close()
+        Using s As New Sterownik(Adres, Typ), d As New Dialogi(DialogResult.OK, DialogResult.OK)
+            s.Linia(0, Typ)
+            Osoba("Kowalski", "Jan", "Produkcja", "0A1B2C3D", "Tokarz")
+            Osoba("Nowak", "Anna", "Biuro", "11223344", "Księgowa")
+            Dim Rs = Wiersz("zaloga", 1)
+            Rs.Fields("L0").Value = "3E081605" : Rs.Update()
+            Dim Czerwony As Boolean
+            W_kartach(Sub(k)
+                          Kliknij(k.Parametr, 0)
+                          k.Klawisz_Wpisz_wykaz.PerformClick()
+                          Rs = Wiersz("zaloga", 2)
+                          Rs.Fields("L0").Value = "7F0024FF" : Rs.Update()
+                          k.Klawisz_Sprawdz_wykaz.PerformClick()
+                          Czerwony = k.TabelaZa.Rows(1).DefaultCellStyle.BackColor = Drawing.Color.Red
+                      End Sub)
+            Assert.Equal("Wpisywanie kart zostało zakończone " & vbCrLf & vbCrLf & "ilość kart wpisanych   2" & vbCrLf & "ilość błędów   0", d.Komunikaty(1))
+            Assert.Equal("Sprawdzanie kart zostało zakończone " & vbCrLf & vbCrLf & "ilość kart sprawdzonych   2" & vbCrLf & "ilość błędów   1", d.Komunikaty(3))
+            Assert.Equal(2, s.Zapytania(Zapis).Count)
+            Assert.Equal(Typ = "E4", Czerwony)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Identyczne_jak_Lp_kopiuje_uprawnienia_do_wszystkich_linii()
+        NowyKatalog()
+        Uruchom().Close()
+        Using s0 As New Sterownik("127.0.0.42", "C0"), s1 As New Sterownik("127.0.0.43", "E4"), d As New Dialogi(DialogResult.OK)
+            s0.Linia(0, "C0")
+            s1.Linia(1, "E4", "Biurowiec")
+            Osoba("Kowalski", "Jan", "Produkcja", "0A1B2C3D", "Tokarz")
+            Osoba("Nowak", "Anna", "Biuro", "11223344", "Księgowa")
+            Dim Rs = Wiersz("zaloga", 1)
+            Rs.Fields("L0").Value = "3E081605" : Rs.Fields("L1").Value = "41071503" : Rs.Update()
+            W_kartach(Sub(k)
+                          Kliknij(k.TabelaZa, 1)
+                          k.Klawisz_Edycja.PerformClick()
+                          k.edycjaIdentyczneText.Text = "1"
+                          k.Klawisz_Identyczne_Wpisz.PerformClick()
+                          k.Klawisz_Zrezygnuj.PerformClick()
+                      End Sub)
+            Assert.Equal({"Czy chcesz wpisać takie same uprawnienia" & vbCrLf & "jakie posiada: Kowalski Jan", "polecenie wykonane"}, d.Komunikaty)
+            Rs = Wiersz("zaloga", 2)
+            Assert.Equal({"3E081605", "41071503"}, {Rs.Fields("L0").Value, Rs.Fields("L1").Value})
+            Assert.StartsWith("EBBBBF00112233443E081605000001", Assert.Single(s0.Zapytania("BF")))
+            Assert.StartsWith("EBBB5601000111223344" & "00000000" & "41071503", Assert.Single(s1.Zapytania("56")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Zablokuj_niewazne_blokuje_przeterminowana_karte_w_obu_rodzinach()
+        NowyKatalog()
+        Uruchom().Close()
+        Using s0 As New Sterownik("127.0.0.44", "C0"), s1 As New Sterownik("127.0.0.45", "E4"), d As New Dialogi()
+            s0.Linia(0, "C0")
+            s1.Linia(1, "E4", "Biurowiec")
+            Osoba("Kowalski", "Jan", "Produkcja", "0A1B2C3D", "Tokarz")
+            Osoba("Nowak", "Anna", "Biuro", "11223344", "Księgowa")
+            For Each Lp In {1, 2}
+                Dim Rs = Wiersz("zaloga", Lp)
+                Rs.Fields("Wazna").Value = Now.AddDays(If(Lp = 1, -1, 0)).ToString("yyyyMMdd")
+                Rs.Fields("L0").Value = "3E081605" : Rs.Fields("L1").Value = "3E081605" : Rs.Update()
+            Next
+            W_kartach(Sub(k) k.Klawisz_Zablokuj_niewazne.PerformClick())
+            Assert.Equal({"Polecenie wykonane"}, d.Komunikaty)
+            Assert.Equal({"00002400", "00002400", "3E081605", "3E081605"}, {Wiersz("zaloga", 1).Fields("L0").Value, Wiersz("zaloga", 1).Fields("L1").Value, Wiersz("zaloga", 2).Fields("L0").Value, Wiersz("zaloga", 2).Fields("L1").Value})
+            Assert.StartsWith("EBBBBF000A1B2C3D00002400", Assert.Single(s0.Zapytania("BF")))
+            Assert.StartsWith("EBBB560100000A1B2C3D" & "00000000" & "00002400", Assert.Single(s1.Zapytania("56")))
+        End Using
     End Sub
 
     ' The program's start on a new folder, then departments, lines and people as Konfiguracja and
@@ -332,12 +408,6 @@ Public Class KartyTesty
         f.Klawisz_Karty.PerformClick()
         f.Close()
         If Blad IsNot Nothing Then Blad.Throw()
-    End Sub
-
-    ' A click on a row of a grid (it has no PerformClick).
-    Private Sub Klik(Tabela As DataGridView, Wiersz As Integer)
-        Tabela.CurrentCell = Tabela.Rows(Wiersz).Cells(0)
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Tabela, {EventArgs.Empty})
     End Sub
 
     ' The days, hours and rooms checked, as "Pn Wt 08-16 Hala".

@@ -253,11 +253,11 @@ Public Class Lista_obecnosci
             Poslugiwacz = ""
             NumerKarty = ""
 
-            ' A card number shorter than 8 characters also ends the whole loop, so the rows after
-            ' it are never looked up. Rows are visited in grid order, which is the Lp order of the
+            ' A card number shorter than 8 characters is not looked up; the row keeps its "-" and
+            ' the list goes on. Rows are visited in grid order, which is the Lp order of the
             ' employee query.
             If Len(TabelaLO.Rows.Item(i).Cells.Item("NumKarty").Value) < 8 Then
-                Exit While
+                GoTo Nastepny
             End If
             ' The employee recordset is already closed, so the grid cell is the only source of the
             ' card number. The column name "NumKarty" must match the designer column.
@@ -291,10 +291,9 @@ Public Class Lista_obecnosci
             Zapytania = Nothing
 
 
-            ' Godzina is still empty when the card has no event that day. Len("") is 0, so this
-            ' Exit While ends the whole employee loop, not just this row, and every later row
-            ' keeps its "-" placeholders. A found time always has 5 characters ("07:45").
-            If Len(Godzina) <= 4 Then Exit While
+            ' Godzina is still empty when the card has no event that day: that row keeps its "-"
+            ' placeholders and the list goes on. A found time always has 5 characters ("07:45").
+            If Len(Godzina) <= 4 Then GoTo Nastepny
 
             ' WE and WY events show the card state instead of a gate name, so they skip the gate
             ' lookup entirely.
@@ -534,6 +533,7 @@ Public Class Lista_obecnosci
             TabelaLO.Rows.Item(i).Cells.Item("Zdarzenie").Value = Poslugiwacz
 
             Me.Refresh()
+Nastepny:
             i = i + 1
 
             If i > TabelaLO.Rows.Count - 1 Then
@@ -610,7 +610,10 @@ Public Class Lista_obecnosci
 
         Dim i As Integer
 
-        ev.Graphics.PageUnit = GraphicsUnit.Millimeter
+        ' Positions below are in millimetres, times mm to give points, the page unit: Mono's
+        ' printing places text in points whatever the page unit.
+        ev.Graphics.PageUnit = GraphicsUnit.Point
+        Dim mm As Single = 72 / 25.4
 
         i = 0
 
@@ -621,27 +624,27 @@ Public Class Lista_obecnosci
         ' branch.
         If Strona_Wydruku = 1 Then
             i = 10
-            ev.Graphics.DrawString("Lista obecności", New Font("Arial", 8, FontStyle.Bold), Brushes.Black, 20, i)
+            ev.Graphics.DrawString("Lista obecności", New Font("Arial", 8, FontStyle.Bold), Brushes.Black, 20 * mm, i * mm)
             ' The character positions expect the date text as yyyy-MM-dd and print it as
             ' dd-mm-yyyy. A regional short date in another layout shifts the pieces.
-            ev.Graphics.DrawString(Mid(Data_Listy.Value, 9, 2) + "-" + Mid(Data_Listy.Value, 6, 2) + "-" + Mid(Data_Listy.Value, 1, 4), New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 100, i)
+            ev.Graphics.DrawString(Mid(Data_Listy.Value, 9, 2) + "-" + Mid(Data_Listy.Value, 6, 2) + "-" + Mid(Data_Listy.Value, 1, 4), New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 100 * mm, i * mm)
             i = i + 5
-            ev.Graphics.DrawString("Lp", New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 20, i)
-            ev.Graphics.DrawString("Nazwisko", New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 30, i)
-            ev.Graphics.DrawString("Data", New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 100, i)
-            ev.Graphics.DrawString("Godzina", New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 120, i)
-            ev.Graphics.DrawString("Zdarzenie", New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 140, i)
+            ev.Graphics.DrawString("Lp", New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 20 * mm, i * mm)
+            ev.Graphics.DrawString("Nazwisko", New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 30 * mm, i * mm)
+            ev.Graphics.DrawString("Data", New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 100 * mm, i * mm)
+            ev.Graphics.DrawString("Godzina", New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 120 * mm, i * mm)
+            ev.Graphics.DrawString("Zdarzenie", New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 140 * mm, i * mm)
 
             i = i + 4
 
             While (1 = 1)
                 ' Cells 0 to 4 are Lp, Nazwisko, Data, Godzina and Zdarzenie in designer order;
                 ' NumKarty is not printed.
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(0).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 20, i)
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(1).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 30, i)
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(2).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 100, i)
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(3).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 120, i)
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(4).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 140, i)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(0).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 20 * mm, i * mm)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(1).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 30 * mm, i * mm)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(2).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 100 * mm, i * mm)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(3).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 120 * mm, i * mm)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(4).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 140 * mm, i * mm)
                 WierszDrukowany = WierszDrukowany + 1
 
                 i = i + 4
@@ -661,11 +664,11 @@ Public Class Lista_obecnosci
             i = 10
             While (1 = 1)
 
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(0).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 20, i)
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(1).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 30, i)
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(2).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 100, i)
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(3).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 120, i)
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(4).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 140, i)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(0).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 20 * mm, i * mm)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(1).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 30 * mm, i * mm)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(2).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 100 * mm, i * mm)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(3).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 120 * mm, i * mm)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(4).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 140 * mm, i * mm)
                 WierszDrukowany = WierszDrukowany + 1
 
                 i = i + 4

@@ -1,0 +1,105 @@
+Public Class ListaObecnosciTesty
+    Private Sub Dodaj(Tabela As String, ParamArray Pola() As String)
+        Dim Rs = Zapytanie("SELECT * FROM " & Tabela)
+        Rs.AddNew()
+        For i = 0 To Pola.Length - 1 Step 2
+            Rs.Fields(Pola(i)).Value = Pola(i + 1)
+        Next
+        Rs.Update()
+        Rs.Close()
+    End Sub
+
+    Private Sub Osoba(Nazwisko As String, Dzial As String, Karta As String)
+        Dodaj("zaloga", "Nazwisko", Nazwisko, "Imie", "Jan", "Dzial", Dzial, "NumKarty", Karta, "Przepustki", "nie")
+    End Sub
+
+    Private Sub Zdarzenie(Karta As String, Godzina As String, Zdarz As String, Optional Data As String = "")
+        Dodaj("raport", "NrKarty", Karta, "Data", If(Data = "", Format(Today, "yyyyMMdd"), Data), "Godzina", Godzina, "Linia", "0C", "GS", "2", "Zdarz", Zdarz, "Typ", "C1")
+    End Sub
+
+    Private Function Wiersze(l As DS3000.Lista_obecnosci) As String()
+        Return l.TabelaLO.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell).Take(5).Select(Function(c) CStr(c.Value)))).ToArray()
+    End Function
+
+    ''' <summary>Starts the program, fills the tables and runs the action in Lista_obecnosci opened
+    ''' from Start's button; Koniec closes it.</summary>
+    Private Sub Z_lista(Akcja As Action(Of DS3000.Lista_obecnosci))
+        NowyKatalog()
+        Dim f = Uruchom()
+        Dodaj("dzial", "Nazwa", "Biuro")
+        Dodaj("dzial", "Nazwa", "Hala")
+        Dodaj("gate", "Num", "12", "Nazwa", "Brama")
+        Osoba("Kos", "Hala", "123")
+        Osoba("Lis", "Biuro", "11111111")
+        Osoba("Nowak", "Biuro", "0A0B0C0D")
+        Osoba("Wrona", "Hala", "22222222")
+        Zdarzenie("0A0B0C0D", "1530", "01")
+        Zdarzenie("0A0B0C0D", "0712", "00")
+        Zdarzenie("11111111", "0800", "01", Format(Today.AddDays(-1), "yyyyMMdd"))
+        Zdarzenie("22222222", "0905", "WE")
+        Dim Blad As Exception = Nothing
+        W_trakcie(Sub()
+                      Dim l = DS3000.My.MyProject.Forms.Lista_obecnosci
+                      l.Data_Listy.Value = Today
+                      Try
+                          Akcja(l)
+                      Catch ex As Exception
+                          Blad = ex
+                      End Try
+                      l.Klawisz_Koniec.PerformClick()
+                  End Sub)
+        f.Klawisz_Lista_obecnosci.PerformClick()
+        If Blad IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Blad).Throw()
+        Assert.True(f.Visible)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Szukaj_pokazuje_ostatnie_zdarzenie_dnia_i_nie_konczy_listy_na_osobie_bez_zdarzen()
+        Z_lista(Sub(l)
+                    Dim Dzis As String = Format(Today, "yyyy-MM-dd")
+                    Assert.Equal({"Biuro", "Hala"}, l.TabelaDZ.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
+                    l.Klawisz_Szukaj.PerformClick()
+                    Assert.Equal({"1|Kos Jan|-|-|-", "2|Lis Jan|-|-|-", $"3|Nowak Jan|{Dzis}|15:30|Brama - wejście", $"4|Wrona Jan|{Dzis}|09:05|AKTYWNA"}, Wiersze(l))
+                    l.TabelaDZ.CurrentCell = l.TabelaDZ.Rows(0).Cells(0)
+                    GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(l.TabelaDZ, {EventArgs.Empty})
+                    l.Klawisz_Szukaj.PerformClick()
+                    Assert.Equal({"2|Lis Jan|-|-|-", $"3|Nowak Jan|{Dzis}|15:30|Brama - wejście"}, Wiersze(l))
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Drukuj_drukuje_liste_na_drukarce_PDF_w_milimetrach()
+        Dim Katalog As String = File.ReadLines("/etc/passwd").Select(Function(w) w.Split(":"c)).First(Function(p) p(0) = Environment.UserName)(5) & "/PDF"
+        Dim Bylo As New HashSet(Of String)(If(Directory.Exists(Katalog), Directory.GetFiles(Katalog), {}))
+        Z_lista(Sub(l)
+                    l.Klawisz_Szukaj.PerformClick()
+                    W_trakcie(Sub()
+                                  Dim Okno = Application.OpenForms.Cast(Of Form).Last()
+                                  Dim Przyciski As New List(Of Button)
+                                  Dim Szukaj As Action(Of Control) = Sub(c)
+                                                                         If TypeOf c Is Button Then Przyciski.Add(c)
+                                                                         For Each d As Control In c.Controls : Szukaj(d) : Next
+                                                                     End Sub
+                                  Szukaj(Okno)
+                                  Przyciski.First(Function(b) b.Text = "OK").PerformClick()
+                              End Sub)
+                    l.Klawisz_Drukuj.PerformClick()
+                End Sub)
+        Dim Tekst As String = ""
+        Czekaj(Function()
+                   For Each Plik In Directory.GetFiles(Katalog).Where(Function(p) Not Bylo.Contains(p))
+                       Dim p = Process.Start(New ProcessStartInfo("pdftotext", $"-bbox ""{Plik}"" -") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .StandardOutputEncoding = Text.Encoding.UTF8})
+                       Dim t = p.StandardOutput.ReadToEnd()
+                       If t.Contains(">Wrona<") Then Tekst = t
+                   Next
+                   Return Tekst <> ""
+               End Function, 30000)
+        For Each Slowo In {"Lista", "Nowak", "AKTYWNA", "Brama", "wejście"}
+            Assert.Contains(">" & Slowo & "<", Tekst)
+        Next
+        ' "Zdarzenie" stands at 140 mm from the left edge: 396.9 points.
+        Dim x = Val(Text.RegularExpressions.Regex.Match(Tekst, "xMin=""([0-9.]+)""[^>]*>Zdarzenie<").Groups(1).Value)
+        Assert.InRange(x, 396, 399)
+    End Sub
+End Class

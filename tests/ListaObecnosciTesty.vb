@@ -1,14 +1,4 @@
 Public Class ListaObecnosciTesty
-    Private Sub Dodaj(Tabela As String, ParamArray Pola() As String)
-        Dim Rs = Zapytanie("SELECT * FROM " & Tabela)
-        Rs.AddNew()
-        For i = 0 To Pola.Length - 1 Step 2
-            Rs.Fields(Pola(i)).Value = Pola(i + 1)
-        Next
-        Rs.Update()
-        Rs.Close()
-    End Sub
-
     Private Sub Osoba(Nazwisko As String, Dzial As String, Karta As String)
         Dodaj("zaloga", "Nazwisko", Nazwisko, "Imie", "Jan", "Dzial", Dzial, "NumKarty", Karta, "Przepustki", "nie")
     End Sub
@@ -37,19 +27,12 @@ Public Class ListaObecnosciTesty
         Zdarzenie("0A0B0C0D", "0712", "00")
         Zdarzenie("11111111", "0800", "01", Format(Today.AddDays(-1), "yyyyMMdd"))
         Zdarzenie("22222222", "0905", "WE")
-        Dim Blad As Exception = Nothing
-        W_trakcie(Sub()
-                      Dim l = DS3000.My.MyProject.Forms.Lista_obecnosci
-                      l.Data_Listy.Value = Today
-                      Try
-                          Akcja(l)
-                      Catch ex As Exception
-                          Blad = ex
-                      End Try
-                      l.Klawisz_Koniec.PerformClick()
-                  End Sub)
-        f.Klawisz_Lista_obecnosci.PerformClick()
-        If Blad IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Blad).Throw()
+        W_oknie(f.Klawisz_Lista_obecnosci, Sub()
+                                                Dim l = DS3000.My.MyProject.Forms.Lista_obecnosci
+                                                l.Data_Listy.Value = Today
+                                                Akcja(l)
+                                                l.Klawisz_Koniec.PerformClick()
+                                            End Sub)
         Assert.True(f.Visible)
         f.Close()
     End Sub
@@ -62,7 +45,7 @@ Public Class ListaObecnosciTesty
                     l.Klawisz_Szukaj.PerformClick()
                     Assert.Equal({"1|Kos Jan|-|-|-", "2|Lis Jan|-|-|-", $"3|Nowak Jan|{Dzis}|15:30|Brama - wejście", $"4|Wrona Jan|{Dzis}|09:05|AKTYWNA"}, Wiersze(l))
                     l.TabelaDZ.CurrentCell = l.TabelaDZ.Rows(0).Cells(0)
-                    GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(l.TabelaDZ, {EventArgs.Empty})
+                    Kliknij(l.TabelaDZ)
                     l.Klawisz_Szukaj.PerformClick()
                     Assert.Equal({"2|Lis Jan|-|-|-", $"3|Nowak Jan|{Dzis}|15:30|Brama - wejście"}, Wiersze(l))
                 End Sub)

@@ -45,7 +45,7 @@ Public Class ListaObecnosciTesty
                     l.Klawisz_Szukaj.PerformClick()
                     Assert.Equal({"1|Kos Jan|-|-|-", "2|Lis Jan|-|-|-", $"3|Nowak Jan|{Dzis}|15:30|Brama - wejście", $"4|Wrona Jan|{Dzis}|09:05|AKTYWNA"}, Wiersze(l))
                     l.TabelaDZ.CurrentCell = l.TabelaDZ.Rows(0).Cells(0)
-                    Kliknij(l.TabelaDZ)
+                    Klik(l.TabelaDZ)
                     l.Klawisz_Szukaj.PerformClick()
                     Assert.Equal({"2|Lis Jan|-|-|-", $"3|Nowak Jan|{Dzis}|15:30|Brama - wejście"}, Wiersze(l))
                 End Sub)
@@ -57,16 +57,7 @@ Public Class ListaObecnosciTesty
         Dim Bylo As New HashSet(Of String)(If(Directory.Exists(Katalog), Directory.GetFiles(Katalog), {}))
         Z_lista(Sub(l)
                     l.Klawisz_Szukaj.PerformClick()
-                    W_trakcie(Sub()
-                                  Dim Okno = Application.OpenForms.Cast(Of Form).Last()
-                                  Dim Przyciski As New List(Of Button)
-                                  Dim Szukaj As Action(Of Control) = Sub(c)
-                                                                         If TypeOf c Is Button Then Przyciski.Add(c)
-                                                                         For Each d As Control In c.Controls : Szukaj(d) : Next
-                                                                     End Sub
-                                  Szukaj(Okno)
-                                  Przyciski.First(Function(b) b.Text = "OK").PerformClick()
-                              End Sub)
+                    W_trakcie(Sub() Kliknij(Okno_dialogowe(), "OK"))
                     l.Klawisz_Drukuj.PerformClick()
                 End Sub)
         Dim Tekst As String = ""

@@ -12,7 +12,7 @@ Friend Module Okna
     End Sub
 
     ''' <summary>Clicks the control as the mouse does (its Click event).</summary>
-    Public Sub Kliknij(c As Control)
+    Public Sub Klik(c As Control)
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 

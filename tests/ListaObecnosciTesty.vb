@@ -1,4 +1,14 @@
 Public Class ListaObecnosciTesty
+    Implements IDisposable
+
+    ''' <summary>Closes the forms a test left open (Start too, after a failure), so the next
+    ''' test's start-up runs afresh.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f In Application.OpenForms.Cast(Of Form).ToList()
+            f.Close()
+        Next
+    End Sub
+
     Private Sub Osoba(Nazwisko As String, Dzial As String, Karta As String)
         Dodaj("zaloga", "Nazwisko", Nazwisko, "Imie", "Jan", "Dzial", Dzial, "NumKarty", Karta, "Przepustki", "nie")
     End Sub
@@ -44,8 +54,7 @@ Public Class ListaObecnosciTesty
                     Assert.Equal({"Biuro", "Hala"}, l.TabelaDZ.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
                     l.Klawisz_Szukaj.PerformClick()
                     Assert.Equal({"1|Kos Jan|-|-|-", "2|Lis Jan|-|-|-", $"3|Nowak Jan|{Dzis}|15:30|Brama - wejście", $"4|Wrona Jan|{Dzis}|09:05|AKTYWNA"}, Wiersze(l))
-                    l.TabelaDZ.CurrentCell = l.TabelaDZ.Rows(0).Cells(0)
-                    Klik(l.TabelaDZ)
+                    Kliknij(l.TabelaDZ, 0)
                     l.Klawisz_Szukaj.PerformClick()
                     Assert.Equal({"2|Lis Jan|-|-|-", $"3|Nowak Jan|{Dzis}|15:30|Brama - wejście"}, Wiersze(l))
                 End Sub)

@@ -1,8 +1,8 @@
 ''' <summary>
 ''' Konfiguracja as the start menu's "Konfiguracja" opens it: its settings, the list of lines, the
 ''' jobs that need no controller, and those on a line's controller against the controller
-''' stand-in (stubs/Sterownik) of each family (the line test, clock and "Zmień IP" are in
-''' SterownikTesty). Each test starts the program once on a fresh database.
+''' stand-in (stubs/Sterownik) of each family (the line test, the clock and an answered "Zmień IP"
+''' are in SterownikTesty). Each test starts the program once on a fresh database.
 ''' </summary>
 Public Class KonfiguracjaTesty
     Private Const Ustawienia As String = "Properties"
@@ -56,8 +56,9 @@ Public Class KonfiguracjaTesty
                            End Sub, Sub() Dodaj("gate", "Num", "3", "Nazwa", "Brama"))
             Assert.Equal({"Proszę wpisać nazwę linii.", "Proszę wpisać Adres IP"}, d.Komunikaty)
         End Using
-        Dim g = Zapytanie("SELECT * FROM gate WHERE [Num] = '4'")
-        Assert.Equal({"Garaż", "LAN", "127.0.0.9"}, {g.Fields("Nazwa").Value, g.Fields("Transmisja").Value, g.Fields("Adres").Value})
+        Dim g = Zapytanie("SELECT * FROM gate ORDER BY Lp")
+        g.MoveLast()
+        Assert.Equal({"4", "Garaż", "LAN", "127.0.0.9"}, {g.Fields("Num").Value, g.Fields("Nazwa").Value, g.Fields("Transmisja").Value, g.Fields("Adres").Value})
         Assert.Equal("L4", Zapytanie("zaloga").Fields("L4").Name)
     End Sub
 

@@ -1,14 +1,4 @@
 Public Class ArchiwumTesty
-    Private Sub Dodaj(Tabela As String, ParamArray Pola() As String)
-        Dim Rs = Zapytanie("SELECT * FROM " & Tabela)
-        Rs.AddNew()
-        For i = 0 To Pola.Length - 1 Step 2
-            Rs.Fields(Pola(i)).Value = Pola(i + 1)
-        Next
-        Rs.Update()
-        Rs.Close()
-    End Sub
-
     <Fact>
     Public Sub Archiwum_z_menu_pokazuje_zdarzenia_dnia_z_osoba_i_linia()
         NowyKatalog()

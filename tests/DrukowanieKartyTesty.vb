@@ -1,5 +1,3 @@
-Imports DS3000.Zmienne_publiczne
-
 ''' <summary>
 ''' Drukowanie_karty opened as Karty's "Drukowanie karty" opens it (Karty.5.vb): the edited person's
 ''' fields in Druk_karty_*, the photo name Z&lt;10000+Lp&gt;.jpg, then ShowDialog on the default instance.
@@ -81,21 +79,6 @@ Public Class DrukowanieKartyTesty
                       Kliknij(o, "OK")
                   End Sub)
     End Sub
-
-    ' The words, with their places in points, of the PDFs printed since Od in cups-pdf's folder
-    ' (~/PDF of the user in passwd).
-    Private Shared Function Wydrukowane(Od As Date) As String
-        Dim Dom As String = File.ReadAllLines("/etc/passwd").Select(Function(l) l.Split(":"c)).First(Function(p) p(0) = Environment.UserName)(5)
-        Dim Tekst As String = ""
-        If Not Directory.Exists(Dom & "/PDF") Then Return Tekst
-        For Each Pdf In Directory.GetFiles(Dom & "/PDF", "*.pdf").Where(Function(x) File.GetLastWriteTime(x) >= Od)
-            Using p = Process.Start(New ProcessStartInfo("pdftotext", "-bbox """ & Pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
-                Tekst &= p.StandardOutput.ReadToEnd()
-                p.WaitForExit()
-            End Using
-        Next
-        Return Tekst
-    End Function
 
     <Fact>
     Public Sub Otwarcie_pokazuje_osobe_uklad_z_foto_tla_i_zdjecie()

@@ -426,19 +426,4 @@ Public Class KartyTesty
         Rs.Open("Select * from [Arkusz1$]", Cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         Return Rs
     End Function
-
-    ' The words, with their places in points, of the PDFs printed since Od in cups-pdf's folder
-    ' (~/PDF of the user in passwd).
-    Private Function Wydrukowane(Od As Date) As String
-        Dim Dom As String = File.ReadAllLines("/etc/passwd").Select(Function(l) l.Split(":"c)).First(Function(p) p(0) = Environment.UserName)(5)
-        Dim Tekst As String = ""
-        If Not Directory.Exists(Dom & "/PDF") Then Return Tekst
-        For Each Pdf In Directory.GetFiles(Dom & "/PDF", "*.pdf").Where(Function(x) File.GetLastWriteTime(x) >= Od)
-            Using p = Process.Start(New ProcessStartInfo("pdftotext", "-bbox """ & Pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-                Tekst &= p.StandardOutput.ReadToEnd()
-                p.WaitForExit()
-            End Using
-        Next
-        Return Tekst
-    End Function
 End Class

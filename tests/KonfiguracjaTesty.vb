@@ -316,16 +316,6 @@ Public Class KonfiguracjaTesty
         Assert.Equal("127.0.0.32", Zapytanie("gate").Fields("Adres").Value)
     End Sub
 
-    Private Sub Dodaj(Tabela As String, ParamArray Pola() As String)
-        Dim Rs = Zapytanie("SELECT * FROM " & Tabela)
-        Rs.AddNew()
-        For i = 0 To Pola.Length - 1 Step 2
-            Rs.Fields(Pola(i)).Value = Pola(i + 1)
-        Next
-        Rs.Update()
-        Rs.Close()
-    End Sub
-
     ''' <summary>Starts the program (its start-up builds the tables), runs Przed, opens Konfiguracja
     ''' from the menu and runs the action once the form is shown (inside its dialog); closes it if
     ''' still open and the program too; a failed check in the action fails the test.</summary>

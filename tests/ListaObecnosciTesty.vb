@@ -1,13 +1,5 @@
 Public Class ListaObecnosciTesty
-    Implements IDisposable
-
-    ''' <summary>Closes the forms a test left open (Start too, after a failure), so the next
-    ''' test's start-up runs afresh.</summary>
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f In Application.OpenForms.Cast(Of Form).ToList()
-            f.Close()
-        Next
-    End Sub
+    Inherits Zamykanie_okien
 
     Private Sub Osoba(Nazwisko As String, Dzial As String, Karta As String)
         Dodaj("zaloga", "Nazwisko", Nazwisko, "Imie", "Jan", "Dzial", Dzial, "NumKarty", Karta, "Przepustki", "nie")
@@ -62,8 +54,7 @@ Public Class ListaObecnosciTesty
 
     <Fact>
     Public Sub Drukuj_drukuje_liste_na_drukarce_PDF_w_milimetrach()
-        Dim Katalog As String = File.ReadLines("/etc/passwd").Select(Function(w) w.Split(":"c)).First(Function(p) p(0) = Environment.UserName)(5) & "/PDF"
-        Dim Bylo As New HashSet(Of String)(If(Directory.Exists(Katalog), Directory.GetFiles(Katalog), {}))
+        Dim Od As Date = Now.AddSeconds(-1)
         Z_lista(Sub(l)
                     l.Klawisz_Szukaj.PerformClick()
                     W_trakcie(Sub() Kliknij(Okno_dialogowe(), "OK"))
@@ -71,12 +62,8 @@ Public Class ListaObecnosciTesty
                 End Sub)
         Dim Tekst As String = ""
         Czekaj(Function()
-                   For Each Plik In Directory.GetFiles(Katalog).Where(Function(p) Not Bylo.Contains(p))
-                       Dim p = Process.Start(New ProcessStartInfo("pdftotext", $"-bbox ""{Plik}"" -") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .StandardOutputEncoding = Text.Encoding.UTF8})
-                       Dim t = p.StandardOutput.ReadToEnd()
-                       If t.Contains(">Wrona<") Then Tekst = t
-                   Next
-                   Return Tekst <> ""
+                   Tekst = Wydrukowane(Od)
+                   Return Tekst.Contains(">Wrona<")
                End Function, 30000)
         For Each Slowo In {"Lista", "Nowak", "AKTYWNA", "Brama", "wejście"}
             Assert.Contains(">" & Slowo & "<", Tekst)

@@ -77,6 +77,32 @@ Public Module Pomocnik
         Rs.Open(Sql, Cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         Return Rs
     End Function
+
+    ''' <summary>Adds one row to the table: field name, value, field name, value, ...</summary>
+    Public Sub Dodaj(Tabela As String, ParamArray Pola() As String)
+        Dim Rs = Zapytanie("SELECT * FROM " & Tabela)
+        Rs.AddNew()
+        For i = 0 To Pola.Length - 1 Step 2
+            Rs.Fields(Pola(i)).Value = Pola(i + 1)
+        Next
+        Rs.Update()
+        Rs.Close()
+    End Sub
+
+    ''' <summary>The words, with their places in points, of the PDFs printed since Od in cups-pdf's
+    ''' folder (~/PDF of the user in passwd).</summary>
+    Public Function Wydrukowane(Od As Date) As String
+        Dim Dom As String = File.ReadAllLines("/etc/passwd").Select(Function(l) l.Split(":"c)).First(Function(p) p(0) = Environment.UserName)(5)
+        Dim Tekst As String = ""
+        If Not Directory.Exists(Dom & "/PDF") Then Return Tekst
+        For Each Pdf In Directory.GetFiles(Dom & "/PDF", "*.pdf").Where(Function(x) File.GetLastWriteTime(x) >= Od)
+            Using p = Process.Start(New ProcessStartInfo("pdftotext", "-bbox """ & Pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .StandardOutputEncoding = Text.Encoding.UTF8})
+                Tekst &= p.StandardOutput.ReadToEnd()
+                p.WaitForExit()
+            End Using
+        Next
+        Return Tekst
+    End Function
 End Module
 
 ''' <summary>
@@ -277,3 +303,15 @@ Public Module Warunki
                   End Sub, 100)
     End Sub
 End Module
+
+''' <summary>Closes the forms a test left open (Start too, after a failure), so that the next
+''' test's start-up runs afresh.</summary>
+Public MustInherit Class Zamykanie_okien
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f In Application.OpenForms.Cast(Of Form).ToList()
+            f.Close()
+        Next
+    End Sub
+End Class

@@ -4,15 +4,7 @@
 ''' E4/E5 (DS-2440, 25-byte frames). Each test has its own loopback address.
 ''' </summary>
 Public Class SterownikTesty
-    Implements IDisposable
-
-    ''' <summary>Closes the forms a test opened (Start included), also after a failure, so that the
-    ''' next test's start-up runs afresh.</summary>
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f In Application.OpenForms.Cast(Of Form).ToList()
-            f.Close()
-        Next
-    End Sub
+    Inherits Zamykanie_okien
 
     <Theory>
     <InlineData("127.0.0.2", "C0", "DS-2400")>

@@ -1,16 +1,5 @@
 ''' <summary>Helpers for the forms Start opens modally (Zdarzenia, Lista_obecnosci).</summary>
 Friend Module Okna
-    ''' <summary>Adds one row to the table: field name, value, field name, value, ...</summary>
-    Public Sub Dodaj(Tabela As String, ParamArray Pola() As String)
-        Dim Rs = Zapytanie("SELECT * FROM " & Tabela)
-        Rs.AddNew()
-        For i = 0 To Pola.Length - 1 Step 2
-            Rs.Fields(Pola(i)).Value = Pola(i + 1)
-        Next
-        Rs.Update()
-        Rs.Close()
-    End Sub
-
     ''' <summary>Presses Start's button and runs the action in the modal form it opens; closes that
     ''' form if the action left it open, and rethrows what the action threw.</summary>
     Public Sub W_oknie(Przycisk As Button, Akcja As Action)
@@ -30,15 +19,7 @@ Friend Module Okna
 End Module
 
 Public Class ZdarzeniaTesty
-    Implements IDisposable
-
-    ''' <summary>Closes the forms a test left open (Start too, after a failure), so the next
-    ''' test's start-up runs afresh.</summary>
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f In Application.OpenForms.Cast(Of Form).ToList()
-            f.Close()
-        Next
-    End Sub
+    Inherits Zamykanie_okien
 
     Private Sub Info(ParamArray Pola() As String)
         Dim Rs = Zapytanie("SELECT * FROM info ORDER BY Lp")

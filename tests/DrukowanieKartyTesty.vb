@@ -222,16 +222,10 @@ Public Class DrukowanieKartyTesty
                        End Sub)
             Assert.Empty(d.Komunikaty)
         End Using
-        Dim Slowo As Text.RegularExpressions.Match = Nothing
-        For i = 1 To 60
-            Slowo = Text.RegularExpressions.Regex.Match(Wydrukowane(Od), "<word xMin=""([0-9.]+)"" yMin=""([0-9.]+)""[^>]*>" & Nazwisko & "<")
-            If Slowo.Success Then Exit For
-            Threading.Thread.Sleep(500)
-        Next
-        Assert.True(Slowo.Success, "brak wydruku z " & Nazwisko)
+        Dim Miejsce = Miejsce_na_wydruku(Od, Nazwisko)
         ' Nazwisko (field 9) at 53 mm, 42 mm: 150 pt, 119 pt (its letters start a little right and below).
-        Assert.InRange(Double.Parse(Slowo.Groups(1).Value, Globalization.CultureInfo.InvariantCulture), 150, 153)
-        Assert.InRange(Double.Parse(Slowo.Groups(2).Value, Globalization.CultureInfo.InvariantCulture), 119, 125)
+        Assert.InRange(Miejsce(0), 150, 153)
+        Assert.InRange(Miejsce(1), 119, 125)
     End Sub
 
     <Fact>

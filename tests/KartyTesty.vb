@@ -243,16 +243,10 @@ Public Class KartyTesty
                       End Sub)
             Assert.Empty(d.Komunikaty)
         End Using
-        Dim Slowo As Text.RegularExpressions.Match = Nothing
-        For i = 1 To 60
-            Slowo = Text.RegularExpressions.Regex.Match(Wydrukowane(Od), "<word xMin=""([0-9.]+)"" yMin=""([0-9.]+)""[^>]*>" & Nazwisko & "<")
-            If Slowo.Success Then Exit For
-            Threading.Thread.Sleep(500)
-        Next
-        Assert.True(Slowo.Success, "brak wydruku z " & Nazwisko)
+        Dim Miejsce = Miejsce_na_wydruku(Od, Nazwisko)
         ' The second row's surname at 30 mm, 29 mm: 85 pt, 82 pt (its letters start a little right and below).
-        Assert.InRange(Double.Parse(Slowo.Groups(1).Value, Globalization.CultureInfo.InvariantCulture), 85, 88)
-        Assert.InRange(Double.Parse(Slowo.Groups(2).Value, Globalization.CultureInfo.InvariantCulture), 82, 86)
+        Assert.InRange(Miejsce(0), 85, 88)
+        Assert.InRange(Miejsce(1), 82, 86)
     End Sub
 
     <Fact>

@@ -160,7 +160,7 @@ Partial Public Class Karty
         If Od2A = "E4" Then
             'mamy do czynienia z kontrolerem
 
-            If Od6A & Od7A & Od8A & Od9A = Karta And Od13A & Od14A & Od15A & Od16A = Uprawnienia Then
+            If (Od6A & Od7A & Od8A & Od9A = Karta Or Od6A & Od7A & Od8A & Od9A & Od10A & Od11A & Od12A = Karta) And Od13A & Od14A & Od15A & Od16A = Uprawnienia Then
                 MsgBox("Polecenie wykonane", MsgBoxStyle.Information, "Zalvanix")
             Else
                 MsgBox("Karta nie została wpisana do urządzenia", MsgBoxStyle.Critical, "Zalvanix")

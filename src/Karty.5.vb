@@ -255,7 +255,7 @@ Partial Public Class Karty
             .Fields("Imie").Value = edycjaImie.Text
             .Fields("Dzial").Value = cboDzial.Text
             .Fields("Stanow").Value = edycjaStanowisko.Text
-            .Fields("NumKarty").Value = edycjaKarta.Text
+            .Fields("NumKarty").Value = UCase(edycjaKarta.Text)
             .Fields("PopKarta").Value = edycjaPoprzednia.Text
             .Fields("Pesel").Value = edycjaPesel.Text
             .Fields("Telefon").Value = edycjaTelefon.Text

@@ -295,6 +295,29 @@ Public Class KartyTesty
         End Using
     End Sub
 
+    <Theory>
+    <InlineData("127.0.0.46", "C0", "1234abcd", "BF")>
+    <InlineData("127.0.0.47", "E4", "0a1b2c3d4e5f60", "56")>
+    Public Sub Wpisz_karte_przyjmuje_karte_pisana_malymi_literami_i_z_14_cyfr(Adres As String, Typ As String, Karta As String, Zapis As String)
+        NowyKatalog()
+        Uruchom().Close()
+        Using s As New Sterownik(Adres, Typ), d As New Dialogi(DialogResult.OK)
+            s.Linia(0, Typ)
+            W_kartach(Sub(k)
+                          k.Klawisz_Nowa_pozycja.PerformClick()
+                          k.edycjaNazwisko.Text = "Nowak"
+                          k.edycjaKarta.Text = Karta
+                          k.Klawisz_Zapisz.PerformClick()
+                          Kliknij(k.TabelaZa, 0)
+                          Kliknij(k.Parametr, 0)
+                          k.Klawisz_Wpisz_karte.PerformClick()
+                      End Sub)
+            Assert.Equal(UCase(Karta), Wiersz("zaloga", 1).Fields("NumKarty").Value)
+            Assert.Contains(UCase(Karta), Assert.Single(s.Zapytania(Zapis)))
+            Assert.Equal("Polecenie wykonane", d.Komunikaty.Last())
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Identyczne_jak_Lp_kopiuje_uprawnienia_do_wszystkich_linii()
         NowyKatalog()

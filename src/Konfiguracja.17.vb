@@ -251,9 +251,8 @@ Petla:
         On Error Resume Next
         cboWejscie.Enabled = False
         cboWyjscie.Enabled = False
-        Klawisz_Aktywuj.Enabled = False
-        ' Blank the ports while activation is off. The disabled button means they are not saved in
-        ' that state.
+        Klawisz_Aktywuj.Enabled = True
+        ' Blank the ports while activation is off; "Zapisz" then saves AktywacjaWyl with them blank.
         cboWejscie.Text = ""
         cboWyjscie.Text = ""
     End Sub

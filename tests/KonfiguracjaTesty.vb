@@ -116,7 +116,7 @@ Public Class KonfiguracjaTesty
     End Sub
 
     <Fact>
-    Public Sub Aktywuj_zapisuje_porty_a_wyl_je_wylacza()
+    Public Sub Aktywuj_zapisuje_porty_a_wyl_i_Aktywuj_wylacza_aktywacje()
         NowyKatalog()
         File.WriteAllText("C:\Zalvanix/DS3000/aktywacja_kart.txt", "")
         SaveSetting("Zalvanix", Ustawienia, "Aktywacja", "AktywacjaWyl")
@@ -131,11 +131,13 @@ Public Class KonfiguracjaTesty
                                k.Klawisz_Aktywuj.PerformClick()
                                k.AktywacjaWyl.PerformClick()
                                Stan.Add($"{k.cboWejscie.Enabled} {k.Klawisz_Aktywuj.Enabled} {k.cboWejscie.Text}{k.cboWyjscie.Text}")
+                               Stan.AddRange({"Aktywacja", "cboWejscie", "cboWyjscie"}.Select(Function(n) GetSetting("Zalvanix", Ustawienia, n, "?")))
+                               k.Klawisz_Aktywuj.PerformClick()
                            End Sub)
-            Assert.Equal({"Polecenie wykonane"}, d.Komunikaty)
+            Assert.Equal({"Polecenie wykonane", "Polecenie wykonane"}, d.Komunikaty)
         End Using
-        Assert.Equal({"False False", "True True", "False False "}, Stan)
-        Assert.Equal({"AktywacjaUSB", "COM4", "COM5"}, {"Aktywacja", "cboWejscie", "cboWyjscie"}.Select(Function(n) GetSetting("Zalvanix", Ustawienia, n, "?")))
+        Assert.Equal({"False False", "True True", "False True ", "AktywacjaUSB", "COM4", "COM5"}, Stan)
+        Assert.Equal({"AktywacjaWyl", "", ""}, {"Aktywacja", "cboWejscie", "cboWyjscie"}.Select(Function(n) GetSetting("Zalvanix", Ustawienia, n, "?")))
     End Sub
 
     <Fact>

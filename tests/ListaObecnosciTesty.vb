@@ -72,4 +72,29 @@ Public Class ListaObecnosciTesty
         Dim x = Val(Text.RegularExpressions.Regex.Match(Tekst, "xMin=""([0-9.]+)""[^>]*>Zdarzenie<").Groups(1).Value)
         Assert.InRange(x, 396, 399)
     End Sub
+
+    <Fact>
+    Public Sub Zdarzenie_odczytane_z_linii_C0_pokazuje_jej_nazwe_i_drzwi()
+        NowyKatalog()
+        Using d As New Dialogi(), s As New Sterownik("127.0.0.50", "C0", $"0A0B0C0D {Today:yyyy-MM-dd} 12:00 01 00")
+            Dim f = Uruchom()
+            s.Linia(0, "C0")
+            Dim Brama = Zapytanie("gate")
+            Brama.Fields("Ln1").Value = "&1Wejście boczne" : Brama.Update()
+            Osoba("Nowak", "Biuro", "0A0B0C0D")
+            W_oknie(f.Klawisz_Zdarzenia, Sub()
+                                             Kliknij(DS3000.My.MyProject.Forms.Zdarzenia.Parametr, 0)
+                                             DS3000.My.MyProject.Forms.Zdarzenia.Klawisz_Czytaj_wszystkie.PerformClick()
+                                         End Sub)
+            Dim Lista As String() = Nothing
+            W_oknie(f.Klawisz_Lista_obecnosci, Sub()
+                                                   Dim l = DS3000.My.MyProject.Forms.Lista_obecnosci
+                                                   l.Data_Listy.Value = Today
+                                                   l.Klawisz_Szukaj.PerformClick()
+                                                   Lista = Wiersze(l)
+                                               End Sub)
+            Assert.Equal({$"1|Nowak Jan|{Today:yyyy-MM-dd}|12:00|Brama  Wejście boczne - wejście"}, Lista)
+            f.Close()
+        End Using
+    End Sub
 End Class

@@ -115,7 +115,7 @@ Public Class ZdarzeniaTesty
                 Raport.MoveNext()
             End While
             Dim Data = Today.AddDays(-1).ToString("yyyyMMdd")
-            Assert.Equal({$"0A0B0C0D|{Data}|0712|01|{GS}|{Typ}", $"0A0B0C0D|{Data}|1530|01|{If(Typ = "C0", "0", GS)}|{Typ}"}, Wiersze)
+            Assert.Equal({$"0A0B0C0D|{Data}|0712|01|{GS}|{Typ}", $"0A0B0C0D|{Data}|1530|01|{GS}|{Typ}"}, Wiersze)
             Assert.Equal(2, File.ReadAllLines("C:\Zalvanix/Rptxt/" & Now.ToString("yyyyMMdd") & ".txt").Length)
             Assert.Contains("zegar " & Now.ToString("yyyy-MM-dd"), s1.Wydruk)
             Assert.DoesNotContain("zegar", s0.Wydruk)

@@ -6,8 +6,8 @@
 ' the older 18-byte frames (replies of 36 bytes, one hex digit each), E4, E0, E5 the DS-2440
 ' 25-byte frames. It keeps clock, parameters, cards by address and events in memory and computes
 ' each reply from the request and that state; the events come from the file, one a line:
-' card (8 or 14 hex digits), date yyyy-MM-dd, time HH:mm, door (older types) or lane (DS-2440) and
-' status as two hex digits. Each request and reply is printed as hex.
+' card (8 or 14 hex digits), date yyyy-MM-dd, time HH:mm, door (C0, CD: the status's last digit) or
+' lane (DS-2440) and status as two hex digits. Each request and reply is printed as hex.
 Module Sterownik
     Private Typ As Byte
     Private Dwa440 As Boolean
@@ -122,10 +122,11 @@ Module Sterownik
                 r(0) = &HEB : r(1) = Typ
                 If i < Zdarzenia.Count Then
                     Dim z = Zdarzenia(i)
-                    r(2) = z(12)
+                    ' Byte 2 is the line asked for; C0 and CD carry the door in the status's last digit.
+                    r(2) = q(3)
                     Array.Copy(z, 0, r, 3, 4)
                     Array.Copy(z, 7, r, 7, 5)
-                    r(12) = z(13)
+                    r(12) = If(Typ = &HC0 Or Typ = &HCD, (z(13) And &HF0) Or (z(12) And &HF), z(13))
                 End If
                 Return Cyfry(Ramka(r))
             Case &HB0

@@ -320,7 +320,7 @@ Kopiowanie:
 
         ' Coordinates below are in millimetres, times mm to give points, the page unit. Mono's
         ' printing places text, and sizes three-point images, in points whatever the page unit.
-        ' Fonts keep their own unit, points by default.
+        ' Font sizes are in World units, the page's points: Mono prints a point-unit font 4/3 too big.
         ev.Graphics.PageUnit = GraphicsUnit.Point
         Dim mm As Single = 72 / 25.4
 
@@ -364,127 +364,127 @@ Kopiowanie:
                 ' Any style other than "Bold" prints as Regular. These are the only two values
                 ' Klawisz_Dane_Czcionka_Click writes.
                 If Styl1 = "Bold" Then
-                    ev.Graphics.DrawString(T1.Text, New Font(Font1, CType(Size1, Single), FontStyle.Bold), Brushes.Black, X1 * mm, Y1 * mm)
+                    ev.Graphics.DrawString(T1.Text, New Font(Font1, CType(Size1, Single), FontStyle.Bold, GraphicsUnit.World), Brushes.Black, X1 * mm, Y1 * mm)
                 Else
-                    ev.Graphics.DrawString(T1.Text, New Font(Font1, CType(Size1, Single), FontStyle.Regular), Brushes.Black, X1 * mm, Y1 * mm)
+                    ev.Graphics.DrawString(T1.Text, New Font(Font1, CType(Size1, Single), FontStyle.Regular, GraphicsUnit.World), Brushes.Black, X1 * mm, Y1 * mm)
                 End If
             End If
 
             If ch2.Checked = True Then
                 If Styl2 = "Bold" Then
-                    ev.Graphics.DrawString(T2.Text, New Font(Font2, CType(Size2, Single), FontStyle.Bold), Brushes.Black, X2 * mm, Y2 * mm)
+                    ev.Graphics.DrawString(T2.Text, New Font(Font2, CType(Size2, Single), FontStyle.Bold, GraphicsUnit.World), Brushes.Black, X2 * mm, Y2 * mm)
                 Else
-                    ev.Graphics.DrawString(T2.Text, New Font(Font2, CType(Size2, Single), FontStyle.Regular), Brushes.Black, X2 * mm, Y2 * mm)
+                    ev.Graphics.DrawString(T2.Text, New Font(Font2, CType(Size2, Single), FontStyle.Regular, GraphicsUnit.World), Brushes.Black, X2 * mm, Y2 * mm)
                 End If
             End If
 
             If ch3.Checked = True Then
                 If Styl3 = "Bold" Then
-                    ev.Graphics.DrawString(T3.Text, New Font(Font3, CType(Size3, Single), FontStyle.Bold), Brushes.Black, X3 * mm, Y3 * mm)
+                    ev.Graphics.DrawString(T3.Text, New Font(Font3, CType(Size3, Single), FontStyle.Bold, GraphicsUnit.World), Brushes.Black, X3 * mm, Y3 * mm)
                 Else
-                    ev.Graphics.DrawString(T3.Text, New Font(Font3, CType(Size3, Single), FontStyle.Regular), Brushes.Black, X3 * mm, Y3 * mm)
+                    ev.Graphics.DrawString(T3.Text, New Font(Font3, CType(Size3, Single), FontStyle.Regular, GraphicsUnit.World), Brushes.Black, X3 * mm, Y3 * mm)
                 End If
             End If
 
             If ch4.Checked = True Then
                 If Styl4 = "Bold" Then
-                    ev.Graphics.DrawString(T4.Text, New Font(Font4, CType(Size4, Single), FontStyle.Bold), Brushes.Black, X4 * mm, Y4 * mm)
+                    ev.Graphics.DrawString(T4.Text, New Font(Font4, CType(Size4, Single), FontStyle.Bold, GraphicsUnit.World), Brushes.Black, X4 * mm, Y4 * mm)
                 Else
-                    ev.Graphics.DrawString(T4.Text, New Font(Font4, CType(Size4, Single), FontStyle.Regular), Brushes.Black, X4 * mm, Y4 * mm)
+                    ev.Graphics.DrawString(T4.Text, New Font(Font4, CType(Size4, Single), FontStyle.Regular, GraphicsUnit.World), Brushes.Black, X4 * mm, Y4 * mm)
                 End If
             End If
 
             If ch5.Checked = True Then
                 If Styl5 = "Bold" Then
-                    ev.Graphics.DrawString(T5.Text, New Font(Font5, CType(Size5, Single), FontStyle.Bold), Brushes.Black, X5 * mm, Y5 * mm)
+                    ev.Graphics.DrawString(T5.Text, New Font(Font5, CType(Size5, Single), FontStyle.Bold, GraphicsUnit.World), Brushes.Black, X5 * mm, Y5 * mm)
                 Else
-                    ev.Graphics.DrawString(T5.Text, New Font(Font5, CType(Size5, Single), FontStyle.Regular), Brushes.Black, X5 * mm, Y5 * mm)
+                    ev.Graphics.DrawString(T5.Text, New Font(Font5, CType(Size5, Single), FontStyle.Regular, GraphicsUnit.World), Brushes.Black, X5 * mm, Y5 * mm)
                 End If
             End If
 
             If ch6.Checked = True Then
                 If Styl6 = "Bold" Then
-                    ev.Graphics.DrawString(T6.Text, New Font(Font6, CType(Size6, Single), FontStyle.Bold), Brushes.Black, X6 * mm, Y6 * mm)
+                    ev.Graphics.DrawString(T6.Text, New Font(Font6, CType(Size6, Single), FontStyle.Bold, GraphicsUnit.World), Brushes.Black, X6 * mm, Y6 * mm)
                 Else
-                    ev.Graphics.DrawString(T6.Text, New Font(Font6, CType(Size6, Single), FontStyle.Regular), Brushes.Black, X6 * mm, Y6 * mm)
+                    ev.Graphics.DrawString(T6.Text, New Font(Font6, CType(Size6, Single), FontStyle.Regular, GraphicsUnit.World), Brushes.Black, X6 * mm, Y6 * mm)
                 End If
             End If
 
             If ch7.Checked = True Then
                 If Styl7 = "Bold" Then
-                    ev.Graphics.DrawString(T7.Text, New Font(Font7, CType(Size7, Single), FontStyle.Bold), Brushes.Black, X7 * mm, Y7 * mm)
+                    ev.Graphics.DrawString(T7.Text, New Font(Font7, CType(Size7, Single), FontStyle.Bold, GraphicsUnit.World), Brushes.Black, X7 * mm, Y7 * mm)
                 Else
-                    ev.Graphics.DrawString(T7.Text, New Font(Font7, CType(Size7, Single), FontStyle.Regular), Brushes.Black, X7 * mm, Y7 * mm)
+                    ev.Graphics.DrawString(T7.Text, New Font(Font7, CType(Size7, Single), FontStyle.Regular, GraphicsUnit.World), Brushes.Black, X7 * mm, Y7 * mm)
                 End If
             End If
 
             If ch8.Checked = True Then
                 If Styl8 = "Bold" Then
-                    ev.Graphics.DrawString(T8.Text, New Font(Font8, CType(Size8, Single), FontStyle.Bold), Brushes.Black, X8 * mm, Y8 * mm)
+                    ev.Graphics.DrawString(T8.Text, New Font(Font8, CType(Size8, Single), FontStyle.Bold, GraphicsUnit.World), Brushes.Black, X8 * mm, Y8 * mm)
                 Else
-                    ev.Graphics.DrawString(T8.Text, New Font(Font8, CType(Size8, Single), FontStyle.Regular), Brushes.Black, X8 * mm, Y8 * mm)
+                    ev.Graphics.DrawString(T8.Text, New Font(Font8, CType(Size8, Single), FontStyle.Regular, GraphicsUnit.World), Brushes.Black, X8 * mm, Y8 * mm)
                 End If
             End If
             If ch9.Checked = True Then
                 If Styl9 = "Bold" Then
-                    ev.Graphics.DrawString(T9.Text, New Font(Font9, CType(Size9, Single), FontStyle.Bold), Brushes.Black, X9 * mm, Y9 * mm)
+                    ev.Graphics.DrawString(T9.Text, New Font(Font9, CType(Size9, Single), FontStyle.Bold, GraphicsUnit.World), Brushes.Black, X9 * mm, Y9 * mm)
                 Else
-                    ev.Graphics.DrawString(T9.Text, New Font(Font9, CType(Size9, Single), FontStyle.Regular), Brushes.Black, X9 * mm, Y9 * mm)
+                    ev.Graphics.DrawString(T9.Text, New Font(Font9, CType(Size9, Single), FontStyle.Regular, GraphicsUnit.World), Brushes.Black, X9 * mm, Y9 * mm)
                 End If
             End If
 
             If ch10.Checked = True Then
                 If Styl10 = "Bold" Then
-                    ev.Graphics.DrawString(T10.Text, New Font(Font10, CType(Size10, Single), FontStyle.Bold), Brushes.Black, X10 * mm, Y10 * mm)
+                    ev.Graphics.DrawString(T10.Text, New Font(Font10, CType(Size10, Single), FontStyle.Bold, GraphicsUnit.World), Brushes.Black, X10 * mm, Y10 * mm)
                 Else
-                    ev.Graphics.DrawString(T10.Text, New Font(Font10, CType(Size10, Single), FontStyle.Regular), Brushes.Black, X10 * mm, Y10 * mm)
+                    ev.Graphics.DrawString(T10.Text, New Font(Font10, CType(Size10, Single), FontStyle.Regular, GraphicsUnit.World), Brushes.Black, X10 * mm, Y10 * mm)
                 End If
             End If
 
             If ch11.Checked = True Then
                 If Styl11 = "Bold" Then
-                    ev.Graphics.DrawString(T11.Text, New Font(Font11, CType(Size11, Single), FontStyle.Bold), Brushes.Black, X11 * mm, Y11 * mm)
+                    ev.Graphics.DrawString(T11.Text, New Font(Font11, CType(Size11, Single), FontStyle.Bold, GraphicsUnit.World), Brushes.Black, X11 * mm, Y11 * mm)
                 Else
-                    ev.Graphics.DrawString(T11.Text, New Font(Font11, CType(Size11, Single), FontStyle.Regular), Brushes.Black, X11 * mm, Y11 * mm)
+                    ev.Graphics.DrawString(T11.Text, New Font(Font11, CType(Size11, Single), FontStyle.Regular, GraphicsUnit.World), Brushes.Black, X11 * mm, Y11 * mm)
                 End If
             End If
 
             If ch12.Checked = True Then
                 If Styl12 = "Bold" Then
-                    ev.Graphics.DrawString(T12.Text, New Font(Font12, CType(Size12, Single), FontStyle.Bold), Brushes.Black, X12 * mm, Y12 * mm)
+                    ev.Graphics.DrawString(T12.Text, New Font(Font12, CType(Size12, Single), FontStyle.Bold, GraphicsUnit.World), Brushes.Black, X12 * mm, Y12 * mm)
                 Else
-                    ev.Graphics.DrawString(T12.Text, New Font(Font12, CType(Size12, Single), FontStyle.Regular), Brushes.Black, X12 * mm, Y12 * mm)
+                    ev.Graphics.DrawString(T12.Text, New Font(Font12, CType(Size12, Single), FontStyle.Regular, GraphicsUnit.World), Brushes.Black, X12 * mm, Y12 * mm)
                 End If
             End If
 
             If ch13.Checked = True Then
                 If Styl13 = "Bold" Then
-                    ev.Graphics.DrawString(T13.Text, New Font(Font13, CType(Size13, Single), FontStyle.Bold), Brushes.Black, X13 * mm, Y13 * mm)
+                    ev.Graphics.DrawString(T13.Text, New Font(Font13, CType(Size13, Single), FontStyle.Bold, GraphicsUnit.World), Brushes.Black, X13 * mm, Y13 * mm)
                 Else
-                    ev.Graphics.DrawString(T13.Text, New Font(Font13, CType(Size13, Single), FontStyle.Regular), Brushes.Black, X13 * mm, Y13 * mm)
+                    ev.Graphics.DrawString(T13.Text, New Font(Font13, CType(Size13, Single), FontStyle.Regular, GraphicsUnit.World), Brushes.Black, X13 * mm, Y13 * mm)
                 End If
             End If
 
             If ch14.Checked = True Then
                 If Styl14 = "Bold" Then
-                    ev.Graphics.DrawString(T14.Text, New Font(Font14, CType(Size14, Single), FontStyle.Bold), Brushes.Black, X14 * mm, Y14 * mm)
+                    ev.Graphics.DrawString(T14.Text, New Font(Font14, CType(Size14, Single), FontStyle.Bold, GraphicsUnit.World), Brushes.Black, X14 * mm, Y14 * mm)
                 Else
-                    ev.Graphics.DrawString(T14.Text, New Font(Font14, CType(Size14, Single), FontStyle.Regular), Brushes.Black, X14 * mm, Y14 * mm)
+                    ev.Graphics.DrawString(T14.Text, New Font(Font14, CType(Size14, Single), FontStyle.Regular, GraphicsUnit.World), Brushes.Black, X14 * mm, Y14 * mm)
                 End If
             End If
             If ch15.Checked = True Then
                 If Styl15 = "Bold" Then
-                    ev.Graphics.DrawString(T15.Text, New Font(Font15, CType(Size15, Single), FontStyle.Bold), Brushes.Black, X15 * mm, Y15 * mm)
+                    ev.Graphics.DrawString(T15.Text, New Font(Font15, CType(Size15, Single), FontStyle.Bold, GraphicsUnit.World), Brushes.Black, X15 * mm, Y15 * mm)
                 Else
-                    ev.Graphics.DrawString(T15.Text, New Font(Font15, CType(Size15, Single), FontStyle.Regular), Brushes.Black, X15 * mm, Y15 * mm)
+                    ev.Graphics.DrawString(T15.Text, New Font(Font15, CType(Size15, Single), FontStyle.Regular, GraphicsUnit.World), Brushes.Black, X15 * mm, Y15 * mm)
                 End If
             End If
 
             If ch16.Checked = True Then
                 If Styl16 = "Bold" Then
-                    ev.Graphics.DrawString(T16.Text, New Font(Font16, CType(Size16, Single), FontStyle.Bold), Brushes.Black, X16 * mm, Y16 * mm)
+                    ev.Graphics.DrawString(T16.Text, New Font(Font16, CType(Size16, Single), FontStyle.Bold, GraphicsUnit.World), Brushes.Black, X16 * mm, Y16 * mm)
                 Else
-                    ev.Graphics.DrawString(T16.Text, New Font(Font16, CType(Size16, Single), FontStyle.Regular), Brushes.Black, X16 * mm, Y16 * mm)
+                    ev.Graphics.DrawString(T16.Text, New Font(Font16, CType(Size16, Single), FontStyle.Regular, GraphicsUnit.World), Brushes.Black, X16 * mm, Y16 * mm)
                 End If
             End If
         End If

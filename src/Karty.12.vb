@@ -301,7 +301,8 @@ Partial Public Class Karty
     Private Sub DrukujKarty(ByVal sender As System.Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
         On Error Resume Next
         ' Positions below are in millimetres, times mm to give points, the page unit: Mono's
-        ' printing places text in points whatever the page unit.
+        ' printing places text in points whatever the page unit. Font sizes are in World units, the
+        ' page's points: Mono prints a point-unit font 4/3 too big.
         ev.Graphics.PageUnit = GraphicsUnit.Point
         Dim mm As Single = 72 / 25.4
         Dim W As Integer = 0
@@ -312,21 +313,21 @@ Partial Public Class Karty
         ' only advances them. Any value other than 1 means a continuation page.
         If (Strona_Wydruku = 1) Then
             W = 10
-            ev.Graphics.DrawString("Zestawienie kart", New Drawing.Font("Arial", 8, FontStyle.Bold), Brushes.Black, 20 * mm, W * mm)
+            ev.Graphics.DrawString("Zestawienie kart", New Drawing.Font("Arial", 8, FontStyle.Bold, GraphicsUnit.World), Brushes.Black, 20 * mm, W * mm)
             W = W + 9
             ' Header positions match cell indices 0 to 4 drawn below; a column change needs both.
-            ev.Graphics.DrawString("Lp", New Drawing.Font("Arial", 8, FontStyle.Regular), Brushes.Black, 20 * mm, W * mm)
-            ev.Graphics.DrawString("Nazwisko", New Drawing.Font("Arial", 8, FontStyle.Regular), Brushes.Black, 30 * mm, W * mm)
-            ev.Graphics.DrawString("Dzial", New Drawing.Font("Arial", 8, FontStyle.Regular), Brushes.Black, 90 * mm, W * mm)
-            ev.Graphics.DrawString("Ważna", New Drawing.Font("Arial", 8, FontStyle.Regular), Brushes.Black, 130 * mm, W * mm)
-            ev.Graphics.DrawString("Karta", New Drawing.Font("Arial", 8, FontStyle.Regular), Brushes.Black, 150 * mm, W * mm)
+            ev.Graphics.DrawString("Lp", New Drawing.Font("Arial", 8, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 20 * mm, W * mm)
+            ev.Graphics.DrawString("Nazwisko", New Drawing.Font("Arial", 8, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 30 * mm, W * mm)
+            ev.Graphics.DrawString("Dzial", New Drawing.Font("Arial", 8, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 90 * mm, W * mm)
+            ev.Graphics.DrawString("Ważna", New Drawing.Font("Arial", 8, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 130 * mm, W * mm)
+            ev.Graphics.DrawString("Karta", New Drawing.Font("Arial", 8, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 150 * mm, W * mm)
             W = W + 6
             Do
-                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(0).Value, New Drawing.Font("Arial", 8, FontStyle.Regular), Brushes.Black, 20 * mm, W * mm)
-                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(1).Value, New Drawing.Font("Arial", 8, FontStyle.Regular), Brushes.Black, 30 * mm, W * mm)
-                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(2).Value, New Drawing.Font("Arial", 8, FontStyle.Regular), Brushes.Black, 90 * mm, W * mm)
-                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(3).Value, New Drawing.Font("Arial", 8, FontStyle.Regular), Brushes.Black, 130 * mm, W * mm)
-                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(4).Value, New Drawing.Font("Arial", 8, FontStyle.Regular), Brushes.Black, 150 * mm, W * mm)
+                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(0).Value, New Drawing.Font("Arial", 8, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 20 * mm, W * mm)
+                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(1).Value, New Drawing.Font("Arial", 8, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 30 * mm, W * mm)
+                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(2).Value, New Drawing.Font("Arial", 8, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 90 * mm, W * mm)
+                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(3).Value, New Drawing.Font("Arial", 8, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 130 * mm, W * mm)
+                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(4).Value, New Drawing.Font("Arial", 8, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 150 * mm, W * mm)
                 NrRecDruk = NrRecDruk + 1
                 W = W + 4
                 If (NrRecDruk >= Ilosc_rekordow_do_wydrukowania) Then
@@ -344,11 +345,11 @@ Partial Public Class Karty
             ' Continuation pages start at 10 mm and hold 66 rows, the last at 270 mm.
             W = 10
             Do
-                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(0).Value, New Drawing.Font("Arial", 8, FontStyle.Regular), Brushes.Black, 20 * mm, W * mm)
-                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(1).Value, New Drawing.Font("Arial", 8, FontStyle.Regular), Brushes.Black, 30 * mm, W * mm)
-                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(2).Value, New Drawing.Font("Arial", 8, FontStyle.Regular), Brushes.Black, 90 * mm, W * mm)
-                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(3).Value, New Drawing.Font("Arial", 8, FontStyle.Regular), Brushes.Black, 130 * mm, W * mm)
-                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(4).Value, New Drawing.Font("Arial", 8, FontStyle.Regular), Brushes.Black, 150 * mm, W * mm)
+                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(0).Value, New Drawing.Font("Arial", 8, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 20 * mm, W * mm)
+                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(1).Value, New Drawing.Font("Arial", 8, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 30 * mm, W * mm)
+                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(2).Value, New Drawing.Font("Arial", 8, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 90 * mm, W * mm)
+                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(3).Value, New Drawing.Font("Arial", 8, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 130 * mm, W * mm)
+                ev.Graphics.DrawString(TabelaZa.Rows(NrRecDruk).Cells(4).Value, New Drawing.Font("Arial", 8, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 150 * mm, W * mm)
                 NrRecDruk = NrRecDruk + 1
                 W = W + 4
                 If (NrRecDruk >= Ilosc_rekordow_do_wydrukowania) Then

@@ -611,7 +611,8 @@ Nastepny:
         Dim i As Integer
 
         ' Positions below are in millimetres, times mm to give points, the page unit: Mono's
-        ' printing places text in points whatever the page unit.
+        ' printing places text in points whatever the page unit. Font sizes are in World units, the
+        ' page's points: Mono prints a point-unit font 4/3 too big.
         ev.Graphics.PageUnit = GraphicsUnit.Point
         Dim mm As Single = 72 / 25.4
 
@@ -624,27 +625,27 @@ Nastepny:
         ' branch.
         If Strona_Wydruku = 1 Then
             i = 10
-            ev.Graphics.DrawString("Lista obecności", New Font("Arial", 8, FontStyle.Bold), Brushes.Black, 20 * mm, i * mm)
+            ev.Graphics.DrawString("Lista obecności", New Font("Arial", 8, FontStyle.Bold, GraphicsUnit.World), Brushes.Black, 20 * mm, i * mm)
             ' The character positions expect the date text as yyyy-MM-dd and print it as
             ' dd-mm-yyyy. A regional short date in another layout shifts the pieces.
-            ev.Graphics.DrawString(Mid(Data_Listy.Value, 9, 2) + "-" + Mid(Data_Listy.Value, 6, 2) + "-" + Mid(Data_Listy.Value, 1, 4), New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 100 * mm, i * mm)
+            ev.Graphics.DrawString(Mid(Data_Listy.Value, 9, 2) + "-" + Mid(Data_Listy.Value, 6, 2) + "-" + Mid(Data_Listy.Value, 1, 4), New Font("Arial", 7, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 100 * mm, i * mm)
             i = i + 5
-            ev.Graphics.DrawString("Lp", New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 20 * mm, i * mm)
-            ev.Graphics.DrawString("Nazwisko", New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 30 * mm, i * mm)
-            ev.Graphics.DrawString("Data", New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 100 * mm, i * mm)
-            ev.Graphics.DrawString("Godzina", New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 120 * mm, i * mm)
-            ev.Graphics.DrawString("Zdarzenie", New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 140 * mm, i * mm)
+            ev.Graphics.DrawString("Lp", New Font("Arial", 7, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 20 * mm, i * mm)
+            ev.Graphics.DrawString("Nazwisko", New Font("Arial", 7, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 30 * mm, i * mm)
+            ev.Graphics.DrawString("Data", New Font("Arial", 7, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 100 * mm, i * mm)
+            ev.Graphics.DrawString("Godzina", New Font("Arial", 7, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 120 * mm, i * mm)
+            ev.Graphics.DrawString("Zdarzenie", New Font("Arial", 7, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 140 * mm, i * mm)
 
             i = i + 4
 
             While (1 = 1)
                 ' Cells 0 to 4 are Lp, Nazwisko, Data, Godzina and Zdarzenie in designer order;
                 ' NumKarty is not printed.
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(0).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 20 * mm, i * mm)
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(1).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 30 * mm, i * mm)
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(2).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 100 * mm, i * mm)
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(3).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 120 * mm, i * mm)
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(4).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 140 * mm, i * mm)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(0).Value, New Font("Arial", 7, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 20 * mm, i * mm)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(1).Value, New Font("Arial", 7, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 30 * mm, i * mm)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(2).Value, New Font("Arial", 7, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 100 * mm, i * mm)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(3).Value, New Font("Arial", 7, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 120 * mm, i * mm)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(4).Value, New Font("Arial", 7, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 140 * mm, i * mm)
                 WierszDrukowany = WierszDrukowany + 1
 
                 i = i + 4
@@ -664,11 +665,11 @@ Nastepny:
             i = 10
             While (1 = 1)
 
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(0).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 20 * mm, i * mm)
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(1).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 30 * mm, i * mm)
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(2).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 100 * mm, i * mm)
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(3).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 120 * mm, i * mm)
-                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(4).Value, New Font("Arial", 7, FontStyle.Regular), Brushes.Black, 140 * mm, i * mm)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(0).Value, New Font("Arial", 7, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 20 * mm, i * mm)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(1).Value, New Font("Arial", 7, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 30 * mm, i * mm)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(2).Value, New Font("Arial", 7, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 100 * mm, i * mm)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(3).Value, New Font("Arial", 7, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 120 * mm, i * mm)
+                ev.Graphics.DrawString(TabelaLO.Rows.Item(WierszDrukowany).Cells(4).Value, New Font("Arial", 7, FontStyle.Regular, GraphicsUnit.World), Brushes.Black, 140 * mm, i * mm)
                 WierszDrukowany = WierszDrukowany + 1
 
                 i = i + 4

@@ -212,6 +212,8 @@ Public Class DrukowanieKartyTesty
     Public Sub Drukuj_drukuje_karte_na_drukarce_PDF()
         Dim Nazwisko As String = "Wydruk" & Environment.TickCount Mod 100000
         Osoba(zFoto:=True, Nazwisko)
+        Dim Pole = Zapytanie("SELECT * FROM foto WHERE Num = '9'")
+        Pole.Fields("Czcionka").Value = "Arial" : Pole.Update()
         Dim Od As Date = Now.AddSeconds(-1)
         Using d As New Dialogi()
             Drukowanie(Sub(f)
@@ -226,6 +228,9 @@ Public Class DrukowanieKartyTesty
         ' Nazwisko (field 9) at 53 mm, 42 mm: 150 pt, 119 pt (its letters start a little right and below).
         Assert.InRange(Miejsce(0), 150, 153)
         Assert.InRange(Miejsce(1), 119, 125)
+        ' In 10-point Arial (Helvetica's widths) "Wydruk" is 33.89 pt wide and each digit 5.56 pt.
+        Dim Szerokosc = 33.89 + 5.56 * (Len(Nazwisko) - 6)
+        Assert.InRange(Miejsce(2), Szerokosc * 0.95, Szerokosc * 1.05)
     End Sub
 
     <Fact>

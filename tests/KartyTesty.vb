@@ -247,6 +247,8 @@ Public Class KartyTesty
         ' The second row's surname at 30 mm, 29 mm: 85 pt, 82 pt (its letters start a little right and below).
         Assert.InRange(Miejsce(0), 85, 88)
         Assert.InRange(Miejsce(1), 82, 86)
+        ' "Nazwisko" in 8-point Arial (Helvetica's widths) is 34.2 pt wide.
+        Assert.InRange(Miejsce_na_wydruku(Od, "Nazwisko")(2), 32.5, 36)
     End Sub
 
     <Fact>

@@ -68,9 +68,11 @@ Public Class ListaObecnosciTesty
         For Each Slowo In {"Lista", "Nowak", "AKTYWNA", "Brama", "wejście"}
             Assert.Contains(">" & Slowo & "<", Tekst)
         Next
-        ' "Zdarzenie" stands at 140 mm from the left edge: 396.9 points.
-        Dim x = Val(Text.RegularExpressions.Regex.Match(Tekst, "xMin=""([0-9.]+)""[^>]*>Zdarzenie<").Groups(1).Value)
-        Assert.InRange(x, 396, 399)
+        ' "Zdarzenie" stands at 140 mm from the left edge: 396.9 points; in 7-point Arial (Helvetica's
+        ' widths) it is 31.1 pt wide.
+        Dim Miejsce = Miejsce_na_wydruku(Od, "Zdarzenie")
+        Assert.InRange(Miejsce(0), 396, 399)
+        Assert.InRange(Miejsce(2), 29.5, 32.7)
     End Sub
 
     <Fact>

@@ -103,15 +103,15 @@ Public Module Pomocnik
         Next
         Return Tekst
     End Function
-    ''' <summary>Where the word stands (x, y in points) on a page printed since Od; waits up to 30 s
-    ''' for the printer.</summary>
+    ''' <summary>Where the word stands (x, y in points) and its width on a page printed since Od;
+    ''' waits up to 30 s for the printer.</summary>
     Public Function Miejsce_na_wydruku(Od As Date, Slowo As String) As Double()
         Dim m As Text.RegularExpressions.Match = Nothing
         Czekaj(Function()
-                   m = Text.RegularExpressions.Regex.Match(Wydrukowane(Od), "<word xMin=""([0-9.]+)"" yMin=""([0-9.]+)""[^>]*>" & Slowo & "<")
+                   m = Text.RegularExpressions.Regex.Match(Wydrukowane(Od), "<word xMin=""([0-9.]+)"" yMin=""([0-9.]+)"" xMax=""([0-9.]+)""[^>]*>" & Slowo & "<")
                    Return m.Success
                End Function, 30000)
-        Return {Val(m.Groups(1).Value), Val(m.Groups(2).Value)}
+        Return {Val(m.Groups(1).Value), Val(m.Groups(2).Value), Val(m.Groups(3).Value) - Val(m.Groups(1).Value)}
     End Function
 End Module
 

@@ -21,6 +21,8 @@ Partial Public Class Drukowanie_karty
         ' Error Resume Next.
         If Tabela.State = "0" Then
             MsgBox("Nie można otworzyć tabeli Foto", MsgBoxStyle.Critical, "Zalvanix")
+            Baza.Close()
+            Baza = Nothing
             Exit Sub
         End If
         Dim test As String

@@ -8,9 +8,9 @@ Partial Public Class Drukowanie_karty
     ''' enabled box wins, so each click writes only one row.
     ''' </summary>
     Private Sub Klawisz_Da_Zapisz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Dane_Zapisz.Click
-        ' With On Error Resume Next every failing step is skipped and the next one runs, so the
-        ' panel reset and reload below happen whether or not the write went through.
-        On Error Resume Next
+        ' Any failing step jumps to Blad, so the panel reset and reload below happen only when
+        ' the write went through.
+        On Error GoTo Blad
         Dim DB As New ADODB.Connection
         Dim Zapytanie As String
         DB.Open(string_bazy)
@@ -195,6 +195,9 @@ Partial Public Class Drukowanie_karty
         ' Runs after DB.Close, so the settings are read after the connection used for the write
         ' has been released.
         Wczytywanie_parametrow_drukowania()
+        Exit Sub
+Blad:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
     ''' <summary>
@@ -210,7 +213,7 @@ Partial Public Class Drukowanie_karty
     ''' for it. It has no font, size or style.
     ''' </summary>
     Private Sub Klawisz_Zd_Koniec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Zdjecie_Zapisz.Click
-        On Error Resume Next
+        On Error GoTo Blad
         ' The panel is hidden first, so it closes even when a later step fails.
         frmZdjecie.Visible = False
         Dim DB As New ADODB.Connection
@@ -232,6 +235,9 @@ Partial Public Class Drukowanie_karty
         RS.Close()
         DB.Close()
         Wczytywanie_parametrow_drukowania()
+        Exit Sub
+Blad:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
     ''' <summary>
@@ -289,7 +295,7 @@ Partial Public Class Drukowanie_karty
                 Lab1.Location = New Point(CInt(X1 * 5), CInt(Y1 * 5))
                 ' Any Styl value other than "Bold" is drawn Regular, matching the two values the
                 ' font dialog writes.
-                If Styl1 = "Bold" Then Lab1.Font = New Font(Font1, Size1, FontStyle.Bold) Else Lab1.Font = New Font(Font1, Size1, FontStyle.Regular)
+                Ustaw_czcionke(Lab1, Font1, Size1, Styl1)
                 ' The label shows the current text of the matching T box, so the preview uses the
                 ' field's own text in the stored font.
                 Lab1.Text = T1.Text
@@ -299,7 +305,7 @@ Partial Public Class Drukowanie_karty
             If ch2.Checked = True Then
                 Lab2.Visible = True
                 Lab2.Location = New Point(CInt(X2 * 5), CInt(Y2 * 5))
-                If Styl2 = "Bold" Then Lab2.Font = New Font(Font2, Size2, FontStyle.Bold) Else Lab2.Font = New Font(Font2, Size2, FontStyle.Regular)
+                Ustaw_czcionke(Lab2, Font2, Size2, Styl2)
                 Lab2.Text = T2.Text
             Else
                 Lab2.Visible = False
@@ -307,7 +313,7 @@ Partial Public Class Drukowanie_karty
             If ch3.Checked = True Then
                 Lab3.Visible = True
                 Lab3.Location = New Point(CInt(X3 * 5), CInt(Y3 * 5))
-                If Styl3 = "Bold" Then Lab3.Font = New Font(Font3, Size3, FontStyle.Bold) Else Lab3.Font = New Font(Font3, Size3, FontStyle.Regular)
+                Ustaw_czcionke(Lab3, Font3, Size3, Styl3)
                 Lab3.Text = T3.Text
             Else
                 Lab3.Visible = False
@@ -315,7 +321,7 @@ Partial Public Class Drukowanie_karty
             If ch4.Checked = True Then
                 Lab4.Visible = True
                 Lab4.Location = New Point(CInt(X4 * 5), CInt(Y4 * 5))
-                If Styl4 = "Bold" Then Lab4.Font = New Font(Font4, Size4, FontStyle.Bold) Else Lab4.Font = New Font(Font4, Size4, FontStyle.Regular)
+                Ustaw_czcionke(Lab4, Font4, Size4, Styl4)
                 Lab4.Text = T4.Text
             Else
                 Lab4.Visible = False
@@ -323,7 +329,7 @@ Partial Public Class Drukowanie_karty
             If ch5.Checked = True Then
                 Lab5.Visible = True
                 Lab5.Location = New Point(CInt(X5 * 5), CInt(Y5 * 5))
-                If Styl5 = "Bold" Then Lab5.Font = New Font(Font5, Size5, FontStyle.Bold) Else Lab5.Font = New Font(Font5, Size5, FontStyle.Regular)
+                Ustaw_czcionke(Lab5, Font5, Size5, Styl5)
                 Lab5.Text = T5.Text
             Else
                 Lab5.Visible = False
@@ -331,7 +337,7 @@ Partial Public Class Drukowanie_karty
             If ch6.Checked = True Then
                 Lab6.Visible = True
                 Lab6.Location = New Point(CInt(X6 * 5), CInt(Y6 * 5))
-                If Styl6 = "Bold" Then Lab6.Font = New Font(Font6, Size6, FontStyle.Bold) Else Lab6.Font = New Font(Font6, Size6, FontStyle.Regular)
+                Ustaw_czcionke(Lab6, Font6, Size6, Styl6)
                 Lab6.Text = T6.Text
             Else
                 Lab6.Visible = False
@@ -339,7 +345,7 @@ Partial Public Class Drukowanie_karty
             If ch7.Checked = True Then
                 Lab7.Visible = True
                 Lab7.Location = New Point(CInt(X7 * 5), CInt(Y7 * 5))
-                If Styl7 = "Bold" Then Lab7.Font = New Font(Font7, Size7, FontStyle.Bold) Else Lab7.Font = New Font(Font7, Size7, FontStyle.Regular)
+                Ustaw_czcionke(Lab7, Font7, Size7, Styl7)
                 Lab7.Text = T7.Text
             Else
                 Lab7.Visible = False
@@ -347,7 +353,7 @@ Partial Public Class Drukowanie_karty
             If ch8.Checked = True Then
                 Lab8.Visible = True
                 Lab8.Location = New Point(CInt(X8 * 5), CInt(Y8 * 5))
-                If Styl8 = "Bold" Then Lab8.Font = New Font(Font8, Size8, FontStyle.Bold) Else Lab8.Font = New Font(Font8, Size8, FontStyle.Regular)
+                Ustaw_czcionke(Lab8, Font8, Size8, Styl8)
                 Lab8.Text = T8.Text
             Else
                 Lab8.Visible = False
@@ -355,7 +361,7 @@ Partial Public Class Drukowanie_karty
             If ch9.Checked = True Then
                 Lab9.Visible = True
                 Lab9.Location = New Point(CInt(X9 * 5), CInt(Y9 * 5))
-                If Styl9 = "Bold" Then Lab9.Font = New Font(Font9, Size9, FontStyle.Bold) Else Lab9.Font = New Font(Font9, Size9, FontStyle.Regular)
+                Ustaw_czcionke(Lab9, Font9, Size9, Styl9)
                 Lab9.Text = T9.Text
             Else
                 Lab9.Visible = False
@@ -363,7 +369,7 @@ Partial Public Class Drukowanie_karty
             If ch10.Checked = True Then
                 Lab10.Visible = True
                 Lab10.Location = New Point(CInt(X10 * 5), CInt(Y10 * 5))
-                If Styl10 = "Bold" Then Lab10.Font = New Font(Font10, Size10, FontStyle.Bold) Else Lab10.Font = New Font(Font10, Size10, FontStyle.Regular)
+                Ustaw_czcionke(Lab10, Font10, Size10, Styl10)
                 Lab10.Text = T10.Text
             Else
                 Lab10.Visible = False
@@ -371,7 +377,7 @@ Partial Public Class Drukowanie_karty
             If ch11.Checked = True Then
                 Lab11.Visible = True
                 Lab11.Location = New Point(CInt(X11 * 5), CInt(Y11 * 5))
-                If Styl11 = "Bold" Then Lab11.Font = New Font(Font11, Size11, FontStyle.Bold) Else Lab11.Font = New Font(Font11, Size11, FontStyle.Regular)
+                Ustaw_czcionke(Lab11, Font11, Size11, Styl11)
                 Lab11.Text = T11.Text
             Else
                 Lab11.Visible = False
@@ -379,7 +385,7 @@ Partial Public Class Drukowanie_karty
             If ch12.Checked = True Then
                 Lab12.Visible = True
                 Lab12.Location = New Point(CInt(X12 * 5), CInt(Y12 * 5))
-                If Styl12 = "Bold" Then Lab12.Font = New Font(Font12, Size12, FontStyle.Bold) Else Lab12.Font = New Font(Font12, Size12, FontStyle.Regular)
+                Ustaw_czcionke(Lab12, Font12, Size12, Styl12)
                 Lab12.Text = T12.Text
             Else
                 Lab12.Visible = False
@@ -387,7 +393,7 @@ Partial Public Class Drukowanie_karty
             If ch13.Checked = True Then
                 Lab13.Visible = True
                 Lab13.Location = New Point(CInt(X13 * 5), CInt(Y13 * 5))
-                If Styl13 = "Bold" Then Lab13.Font = New Font(Font13, Size13, FontStyle.Bold) Else Lab13.Font = New Font(Font13, Size13, FontStyle.Regular)
+                Ustaw_czcionke(Lab13, Font13, Size13, Styl13)
                 Lab13.Text = T13.Text
             Else
                 Lab13.Visible = False
@@ -395,7 +401,7 @@ Partial Public Class Drukowanie_karty
             If ch14.Checked = True Then
                 Lab14.Visible = True
                 Lab14.Location = New Point(CInt(X14 * 5), CInt(Y14 * 5))
-                If Styl14 = "Bold" Then Lab14.Font = New Font(Font14, Size14, FontStyle.Bold) Else Lab14.Font = New Font(Font14, Size14, FontStyle.Regular)
+                Ustaw_czcionke(Lab14, Font14, Size14, Styl14)
                 Lab14.Text = T14.Text
             Else
                 Lab14.Visible = False
@@ -403,7 +409,7 @@ Partial Public Class Drukowanie_karty
             If ch15.Checked = True Then
                 Lab15.Visible = True
                 Lab15.Location = New Point(CInt(X15 * 5), CInt(Y15 * 5))
-                If Styl15 = "Bold" Then Lab15.Font = New Font(Font15, Size15, FontStyle.Bold) Else Lab15.Font = New Font(Font15, Size15, FontStyle.Regular)
+                Ustaw_czcionke(Lab15, Font15, Size15, Styl15)
                 Lab15.Text = T15.Text
             Else
                 Lab15.Visible = False
@@ -411,7 +417,7 @@ Partial Public Class Drukowanie_karty
             If ch16.Checked = True Then
                 Lab16.Visible = True
                 Lab16.Location = New Point(CInt(X16 * 5), CInt(Y16 * 5))
-                If Styl16 = "Bold" Then Lab16.Font = New Font(Font16, Size16, FontStyle.Bold) Else Lab16.Font = New Font(Font16, Size16, FontStyle.Regular)
+                Ustaw_czcionke(Lab16, Font16, Size16, Styl16)
                 Lab16.Text = T16.Text
             Else
                 Lab16.Visible = False
@@ -437,6 +443,15 @@ Partial Public Class Drukowanie_karty
             Lab16.Visible = False
         End If
         Refresh()
+    End Sub
+
+    Private Sub Ustaw_czcionke(ByVal Etykieta As Label, ByVal Nazwa As String, ByVal Wielkosc As Single, ByVal Styl As String)
+        Dim Styl_czcionki As FontStyle = FontStyle.Regular
+        If Styl = "Bold" Then Styl_czcionki = FontStyle.Bold
+        Dim Stara As Font = Etykieta.Font
+        If Stara.Name = Nazwa AndAlso Stara.Size = Wielkosc AndAlso Stara.Style = Styl_czcionki Then Exit Sub
+        Etykieta.Font = New Font(Nazwa, Wielkosc, Styl_czcionki)
+        If Stara IsNot Etykieta.Parent.Font Then Stara.Dispose()
     End Sub
 
     ''' <summary>

@@ -162,7 +162,7 @@ Partial Public Class Karty
             Client.Send(Tmp, Tmp.Length, anRemoteEndPoint)
             ' CzasStart holds whole seconds, so the wait lasts roughly 1.5 to 2.5 seconds.
             CzasStart = DateAndTime.Timer
-            Do While CzasStart + 2 > DateAndTime.Timer
+            Do While CzasStart + 2 > DateAndTime.Timer + If(DateAndTime.Timer < CzasStart - 1, 86400, 0)
                 ' Keeps the form responsive and lets the receiving thread fill Przyszlo_LAN.
                 Application.DoEvents()
                 ' A reply is used only once at least 25 characters have arrived and the first one

@@ -7,8 +7,8 @@ Partial Public Class Karty
     ''' row, then reloads the staff table.
     ''' </summary>
     Private Sub Klawisz_Zablokuj_niewazne_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Klawisz_Zablokuj_niewazne.Click
-        ' With On Error Resume Next, a failing step is skipped and the loop carries on.
-        On Error Resume Next
+        ' A failing open stops the work and its error is shown instead of the completion message.
+        On Error GoTo Blad
 
         ' Only rows whose Wazna starts with "20" (dates written as yyyymmdd) are read; rows with
         ' any other value are never checked or blocked.
@@ -20,6 +20,8 @@ Partial Public Class Karty
             .ActiveConnection = Baza0
             .Open(wyraz1, Baza0, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         End With
+        ' From here a failing step is skipped and the loop carries on.
+        On Error Resume Next
         If Ab0.RecordCount > 0 Then
             Do While Ab0.EOF = False
                 Dim Atrybut_daty As DateTime = Date.Now
@@ -77,6 +79,9 @@ Partial Public Class Karty
         Sleep(300)
         Wpisywanie_tabeli_zaloga()
         MsgBox("Polecenie wykonane", MsgBoxStyle.Information, "Zalvanix")
+        Exit Sub
+Blad:
+        MsgBox(Err.Description, MsgBoxStyle.Critical, "Zalvanix")
     End Sub
     ''' <summary>
     ''' Writes one card to one controller using Karta, Uprawnienia, Autonumer, TypBR and TransmBR as
@@ -158,7 +163,7 @@ Partial Public Class Karty
     ''' checkboxes.
     ''' </summary>
     Private Sub Eksport_danych_zbiorczych_jako_XLS()
-        On Error Resume Next
+        On Error GoTo Blad
 
         ' OpenFile in the dialog has already created the chosen file, so it is deleted before the
         ' template Wz.xls from the current directory is copied in its place.
@@ -223,7 +228,6 @@ Partial Public Class Karty
         Rekord_licznik = 1
         If Ab_pytanie.RecordCount > 0 Then
             Ab.Open("Select * from [Arkusz1$]", Baza1, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
-            Ab.AddNew()
             Do While (Ab_pytanie.EOF = False)
                 Licznik_wczytywania.Location = New Point(475, 70)
                 Licznik_wczytywania.Visible = True
@@ -264,11 +268,15 @@ Partial Public Class Karty
                 Ab_pytanie.MoveNext()
             Loop
         End If
-        Ab.Close()
+        If Ab.State = ADODB.ObjectStateEnum.adStateOpen Then Ab.Close()
         Baza1.Close()
         Ab_pytanie.Close()
         Obiekt.Close()
         Licznik_wczytywania.Visible = False
         MsgBox("Dane zostały zapisane", MsgBoxStyle.Information, "Zalvanix")
+        Exit Sub
+Blad:
+        Licznik_wczytywania.Visible = False
+        MsgBox(Err.Description, MsgBoxStyle.Critical, "Zalvanix")
     End Sub
 End Class

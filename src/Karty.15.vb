@@ -2,14 +2,14 @@ Partial Public Class Karty
     Inherits System.Windows.Forms.Form
 
     Private Sub edycjaPrzepustki_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles edycjaPrzepustki.CheckedChanged
-        ' Any change to this box, checked or cleared, clears edycjaRCP.
+        ' Checking this box clears edycjaRCP; clearing it leaves edycjaRCP as it is.
         On Error Resume Next
-        edycjaRCP.Checked = False
+        If edycjaPrzepustki.Checked Then edycjaRCP.Checked = False
     End Sub
 
     Private Sub edycjaRCP_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles edycjaRCP.CheckedChanged
         On Error Resume Next
-        edycjaPrzepustki.Checked = False
+        If edycjaRCP.Checked Then edycjaPrzepustki.Checked = False
     End Sub
 
     ''' <summary>
@@ -88,7 +88,7 @@ Partial Public Class Karty
     ''' Autonumer and sends them to the gates.
     ''' </summary>
     Private Sub Klawisz_Identyczne_Wpisz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Identyczne_Wpisz.Click
-        On Error Resume Next
+        On Error GoTo Blad_Identyczne
         If Len(edycjaIdentyczneText.Text) = "0" Then
             MsgBox("Proszę wpisać Lp z tabeli po lewej stronie.", MsgBoxStyle.Critical, "Zalvanix")
             Exit Sub
@@ -212,6 +212,10 @@ Partial Public Class Karty
         Lp.Close()
         connection.Close()
         MsgBox("polecenie wykonane", MsgBoxStyle.Information, "Zalvanix")
+        Exit Sub
+Blad_Identyczne:
+        If connection.State = ADODB.ObjectStateEnum.adStateOpen Then connection.Close()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, "Zalvanix")
     End Sub
 
 

@@ -64,6 +64,7 @@ Public Class KartyTesty
                           k.cboDzial.SelectedIndex = 1
                           k.edycjaStanowisko.Text = "Magazynier"
                           k.edycjaKarta.Text = "A1B2C3D4"
+                          k.edycjaPrzepustki.Checked = True
                           k.edycjaRCP.Checked = True
                           k.cboWazna.SelectedIndex = 3
                           k.Klawisz_Zapisz.PerformClick()

@@ -52,6 +52,7 @@ odpowiedzTAK:
         Dim RS_BR As New ADODB.Recordset
         RS_BR.ActiveConnection = Conn
         RS_BR.Open(SQLzapytanie, Conn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
+        If Err.Number <> 0 Then GoTo Blad_bazy
         ' Settings load only when exactly one gate row matches. Otherwise TypBR and the other BR
         ' fields keep whatever a previous run left.
         If RS_BR.RecordCount = 1 Then
@@ -71,7 +72,12 @@ odpowiedzTAK:
             ' loop on the next pass without any summary.
             Application.DoEvents()
 
-            If Koniec = "tak" Then Exit Sub
+            If Koniec = "tak" Then
+                Conn.Close()
+                Exit Sub
+            End If
+
+            Err.Clear()
 
             Dim SQLzapytanieZmiana As String
             ' Cards are fetched by Lp counting up from 1, so the first missing Lp ends the scan
@@ -80,6 +86,7 @@ odpowiedzTAK:
             Dim RS_Zmiana As New ADODB.Recordset
             RS_Zmiana.ActiveConnection = Conn
             RS_Zmiana.Open(SQLzapytanieZmiana, Conn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
+            If Err.Number <> 0 Then GoTo Blad_bazy
             If RS_Zmiana.RecordCount = 1 Then
                 Karta = RS_Zmiana.Fields("NumKarty").Value
                 ' Permissions are kept in one column per controller line, so Ktora 3 reads column
@@ -185,6 +192,11 @@ Koniec:
             MsgBox("Sprawdzanie kart zostało zakończone " & vbCrLf & vbCrLf & "ilość kart sprawdzonych   " & Wpisywany_rekord.Text & vbCrLf & "ilość błędów   " & Wpisywany_blad.Text, MsgBoxStyle.Information, "Sprawdzanie wykazu kart")
 
         End If
+        Exit Sub
+
+Blad_bazy:
+        Conn.Close()
+        MsgBox("Błąd odczytu bazy danych", MsgBoxStyle.Critical, "Zalvanix")
 
     End Sub
 

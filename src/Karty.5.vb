@@ -90,6 +90,8 @@ Partial Public Class Karty
                 End If
                 i = i + 1
             End While
+            Karta = UCase(Zmienna)
+            edycjaKarta.Text = Karta
         Else
             ' 14-character numbers go through the same per-character check as the 8-character
             ' ones.
@@ -157,6 +159,8 @@ Partial Public Class Karty
                     End If
                     i = i + 1
                 End While
+                Karta = UCase(Zmienna)
+                edycjaKarta.Text = Karta
 
             Else
                 ' Any length other than 8 or 14, including an empty box, is replaced by FFFFFFFF.
@@ -189,11 +193,14 @@ Partial Public Class Karty
                 .ActiveConnection = Connection2
                 .Open(Wyr, Connection2, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
                 If .RecordCount > 0 Then
-                    ' Only the first match in Lp order is compared. A match on the record being
+                    ' Every match is compared. A match on the record being
                     ' edited (Lp = Autonumer) is its own number and is not a conflict.
-                    If .Fields("Lp").Value <> Autonumer Then
-                        Czy_takaKarta = .Fields("Nazwisko").Value & " " & .Fields("Imie").Value
-                    End If
+                    Do While Not .EOF
+                        If .Fields("Lp").Value <> Autonumer Then
+                            Czy_takaKarta = .Fields("Nazwisko").Value & " " & .Fields("Imie").Value
+                        End If
+                        .MoveNext()
+                    Loop
                 End If
                 .Close()
             End With
@@ -357,7 +364,7 @@ L1:
 
         TabelaZa.RowsDefaultCellStyle.SelectionBackColor = Color.White
 
-        If Jaka_czynnosc = "nowa" Then
+        If Jaka_czynnosc = "nowa" AndAlso Czy_takaKarta = "nie" Then
             MsgBox("Karta została wpisana do bazy w komputerze, aby mogła otwierać drzwi konieczne jest wpisanie jej do pamięci urządzeń " & vbCrLf & "Prosze wskazać kolejno linie a nastepnie wcisnąć klawisz Wpisz kartę", 64, "Zalvanix")
         End If
         ' Clearing the mode means the next save is treated as an edit unless a new record is
@@ -441,6 +448,7 @@ L1:
 
     Private Sub Klawisz_Druk_karty_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Druk_karty.Click
         On Error Resume Next
+        If Image1.Image IsNot Nothing Then Image1.Image.Dispose()
         Image1.Image = Nothing
         Image1.Refresh()
 

@@ -152,7 +152,7 @@ Bit:
     End Sub
 
     Private Sub Wpisz_nazwy_bramek()
-        On Error Resume Next
+        On Error GoTo Blad
         Parametr.Rows.Clear()
 
         Dim sql As String = "SELECT * FROM gate ORDER BY Lp"
@@ -189,6 +189,10 @@ koniec:
 
         RS.Close()
         cn.Close()
+        Exit Sub
+Blad:
+        If cn IsNot Nothing AndAlso cn.State <> 0 Then cn.Close()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, "Zalvanix")
     End Sub
 
 

@@ -76,6 +76,13 @@ Partial Public Class Konfiguracja
             Od16A = ""
             Od17A = ""
             Od18A = ""
+            Od19A = ""
+            Od20A = ""
+            Od21A = ""
+            Od22A = ""
+            Od23A = ""
+            Od24A = ""
+            Od25A = ""
             Przyszlo_LAN = ""
 
 
@@ -160,6 +167,7 @@ Partial Public Class Konfiguracja
             Chr(Hex_Dec(Bajt21))
 
             EndPoint = New IPEndPoint(IPAddress.Parse(AdresBR), 1007)
+            Przyszlo_LAN = ""
             ' The receiving thread starts before the send. As a background thread it does not keep
             ' the process alive.
             Odbieranie = New System.Threading.Thread(AddressOf Receivedata)
@@ -170,12 +178,10 @@ Partial Public Class Konfiguracja
             myByte = System.Text.Encoding.Default.GetBytes(Polecenie)
             Client.Send(myByte, myByte.Length, EndPoint)
 
-            Przyszlo_LAN = ""
-
             ' Timer is seconds since midnight and the Integer rounds it, so the wait for a reply
             ' lasts about 1.5 to 2.5 seconds. DoEvents keeps the window responsive meanwhile.
             CzasStart = DateAndTime.Timer
-            Do While CzasStart + 2 > DateAndTime.Timer
+            Do While CzasStart + 2 > DateAndTime.Timer AndAlso DateAndTime.Timer > CzasStart - 1
                 System.Windows.Forms.Application.DoEvents()
                 ' obsluga paczki z LAN
                 If Len(Przyszlo_LAN) > 24 Then

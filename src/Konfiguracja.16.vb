@@ -89,6 +89,7 @@ Partial Public Class Konfiguracja
             Pakiet_do_wyslania = Chr(Hex_Dec(Typ_sondy)) + Chr(Hex_Dec(NrProduktu)) + Chr(Hex_Dec(Cont)) + Chr(Hex_Dec(Nau)) + Chr(Hex_Dec(Nau1)) + Chr(Hex_Dec(Nau2)) + Chr(Hex_Dec(Nau3)) + Chr(Hex_Dec(Nau4)) + Chr(Hex_Dec(Nau5)) + Chr(Hex_Dec(Dane1)) + Chr(Hex_Dec(Dane2)) + Chr(Hex_Dec(Dane3)) + Chr(Hex_Dec(Dane4)) + Chr(Hex_Dec(Dane5)) + Chr(Hex_Dec(Dane6)) + Chr(Hex_Dec(Dane7)) + Chr(Hex_Dec(Dane8)) + Chr(Hex_Dec(Dane9)) + Chr(Hex_Dec(Dane10)) + Chr(Hex_Dec(Dane11)) + Chr(Hex_Dec(Dane12)) + Chr(Hex_Dec(Dane13)) + Chr(Hex_Dec(Dane14)) + Chr(Hex_Dec(Dane15)) + Chr(Hex_Dec(Dane16))
             EP = New IPEndPoint(IPAddress.Parse(AdresBR), 1007)
             ' The receive thread starts before Send so that a fast reply is not missed.
+            Przyszlo_LAN = ""
             Watek_odbioru = New Thread(AddressOf Receivedata)
             Watek_odbioru.IsBackground = True
             Watek_odbioru.Start()
@@ -97,7 +98,6 @@ Partial Public Class Konfiguracja
             Buffer = System.Text.Encoding.Default.GetBytes(Pakiet_do_wyslania)
             Client.[Send](Buffer, Buffer.Length, EP)
 
-            Przyszlo_LAN = ""
             CzasStart = DateAndTime.Timer
             ' Waits up to 2 seconds. DoEvents keeps the form responsive while the reply arrives.
             While CzasStart + 2 > DateAndTime.Timer

@@ -49,16 +49,16 @@ Petla:
 
         Dim RemoteIpEndPoint As New System.Net.IPEndPoint(System.Net.IPAddress.Parse(AdresBR), 1007)
         ' Start the receiver before sending so a fast reply is not lost.
+        Przyszlo_LAN = ""
         Dim ReceiveDataTask As New Threading.Thread(AddressOf Receivedata)
         ReceiveDataTask.IsBackground = True
         ReceiveDataTask.Start()
         buf = System.Text.Encoding.Default.GetBytes(Wysylam)
         Client.Send(buf, buf.Length, RemoteIpEndPoint)
-        Przyszlo_LAN = ""
         ' CInt rounds, so the wait is about 1.5 to 2.5 s. For example, Timer 100.6 gives a start
         ' of 101, and polling stops at 103.
         CzasStart = CInt(DateAndTime.Timer)
-        Do While CInt(CzasStart + 2) > DateAndTime.Timer
+        Do While CInt(CzasStart + 2) > DateAndTime.Timer AndAlso DateAndTime.Timer >= CzasStart - 1
             Application.DoEvents()
             ' A reply counts only once it has at least 25 characters and starts with 0xEB. Asc
             ' reads just the first character of the Mid result.
@@ -227,6 +227,7 @@ Petla:
         connect.Open(string_bazy)
         Dim mth As String = "ALTER TABLE zaloga ADD " & NumerNowejLinijki & " NVarChar(8) NULL"
         connect.Execute(mth)
+        connect.Close()
 
 
     End Sub
@@ -315,7 +316,12 @@ Petla:
         connect1.Open(Zmienne_publiczne.string_bazy)
         rs = New ADODB.Recordset
         rs.ActiveConnection = connect1
+        Err.Clear()
         rs.Open(zapytanie, connect1, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
+        If Err.Number <> 0 Then
+            connect1.Close()
+            Exit Sub
+        End If
         ' The +2 headroom keeps Value within Maximum while it counts deleted rows.
         Tasma.Maximum = rs.RecordCount + 2
         Tasma.Value = 0

@@ -7,8 +7,8 @@ Partial Public Class Konfiguracja
 
     Private Sub Klawisz_Export_XLS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Export_XLS.Click
 
-        ' Errors in this handler and in the export it calls are swallowed. Execution continues
-        ' with the next statement of this handler.
+        ' Errors in this handler are swallowed. An error in the export it calls returns here and
+        ' is reported after the call.
         On Error Resume Next
 
         Dim Plik As SaveFileDialog = New SaveFileDialog()
@@ -42,7 +42,9 @@ Partial Public Class Konfiguracja
         ' An empty path means the dialog was cancelled or the file could not be opened, so nothing
         ' is exported.
         If Len(Scieszka_do_XLS) > 0 Then
+            Err.Clear()
             Eksport_danych_jako_XLS()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, "Zalvanix")
         End If
 
     End Sub
@@ -118,7 +120,6 @@ Partial Public Class Konfiguracja
         ' The template sheet is filled only when the query reports rows.
         If rsGlob.RecordCount > 0 Then
             rs2.Open("Select * from [Arkusz1$]", MyConnection, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
-            rs2.AddNew()
             Do While Not rsGlob.EOF
                 rs2.AddNew()
                 ' Indices follow the CREATE TABLE order above. Source fields are read by name, so
@@ -154,7 +155,7 @@ Partial Public Class Konfiguracja
         End If
 
         ' The workbook connection is closed before the message is shown.
-        rs2.Close()
+        If rs2.State <> ADODB.ObjectStateEnum.adStateClosed Then rs2.Close()
         MyConnection.Close()
         rsGlob.Close()
         MyConnection2.Close()
@@ -193,7 +194,7 @@ Partial Public Class Konfiguracja
 
         ' Every sheet row is appended as a new record. Existing records are neither matched nor
         ' removed, so importing the same file twice doubles them.
-        Do While Not Import_RS2.EOF
+        Do While Import_RS2.State <> ADODB.ObjectStateEnum.adStateClosed AndAlso Not Import_RS2.EOF
 
             Dim a1, a2, a3, a4, a5, a6, a7, a8, a9, a10, a11, a12, a13, a14, a15, a16, a17, a18, a19, a20, a21, a22, a23 As String
 

@@ -77,9 +77,9 @@ Partial Public Class Konfiguracja
                 Connek.Open(string_bazy)
                 Dim Zapyt As String
                 Dim Rec As ADODB.Recordset
-                ' Ktora is an Integer here, so line "05" builds the pattern '5%'. The trailing %
-                ' matches every Num that begins with those digits.
-                Zapyt = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "%' "
+                ' A LIKE pattern with no wildcard matches only the line's own Num, so line 1 does not
+                ' also pick 10 to 19.
+                Zapyt = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "' "
                 Rec = New ADODB.Recordset
                 Rec.ActiveConnection = Connek
                 Rec.Open(Zapyt, Connek, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
@@ -136,7 +136,7 @@ Partial Public Class Konfiguracja
                     ' The same query is opened again to write back. This must happen before Connek
                     ' is closed below. Typ stores the code the device reported, not the one read
                     ' from the table.
-                    Zapyt = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "%' "
+                    Zapyt = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "' "
                     Rec = New ADODB.Recordset
                     Rec.ActiveConnection = Connek
                     Rec.Open(Zapyt, Connek, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)

@@ -70,9 +70,9 @@ Partial Public Class Konfiguracja
 
         If TypBR = "E4" Then
             If Frame2440.Visible = True Then
-                ' Rows are picked by a Num prefix, so Ktora 1 also matches Num 10, 11 and so on.
-                ' Every field write and the Update below go to the first row returned.
-                Dim Table_Line As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "%' "
+                ' The row is picked by its exact Num, so Ktora 1 does not also match Num 10, 11 and so
+                ' on. Every field write and the Update below go to that row.
+                Dim Table_Line As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "' "
                 Dim Connection_Line As ADODB.Connection = New Connection
                 Connection_Line.Open(string_bazy)
                 Dim Record_Line As ADODB.Recordset = New Recordset
@@ -111,7 +111,13 @@ Partial Public Class Konfiguracja
                     ' the value. For example, 7 becomes "107" and then "07". This only holds for
                     ' 0–99: 150 gives "250" and then "50", and a non-numeric entry makes CDec
                     ' fail.
+                    Err.Clear()
                     Par2 = Mid(100 + CDec(DS2440_przek.Text), 2, 2)
+                    If Err.Number <> 0 Then
+                        MsgBox("Przekaźnik - error", vbCritical, "Zalvanix")
+                        Zamknij_polaczenie(Record_Line, Connection_Line)
+                        Exit Sub
+                    End If
                 End If
 
                 Par3 = "00"
@@ -134,10 +140,12 @@ Partial Public Class Konfiguracja
                             Par9 = Mid(DS2440Ln0pin.Text, 3, 2)
                         Else
                             MsgBox("L0 PIN - error", vbCritical, "Zalvanix")
+                            Zamknij_polaczenie(Record_Line, Connection_Line)
                             Exit Sub
                         End If
                     Else
                         MsgBox("L0 PIN - error", vbCritical, "Zalvanix")
+                        Zamknij_polaczenie(Record_Line, Connection_Line)
                         Exit Sub
                     End If
                 End If
@@ -152,10 +160,12 @@ Partial Public Class Konfiguracja
                             Par11 = Mid(DS2440Ln1pin.Text, 3, 2)
                         Else
                             MsgBox("L1 PIN - error", vbCritical, "Zalvanix")
+                            Zamknij_polaczenie(Record_Line, Connection_Line)
                             Exit Sub
                         End If
                     Else
                         MsgBox("L1 PIN - error", vbCritical, "Zalvanix")
+                        Zamknij_polaczenie(Record_Line, Connection_Line)
                         Exit Sub
                     End If
                 End If
@@ -170,10 +180,12 @@ Partial Public Class Konfiguracja
                             Par13 = Mid(DS2440Ln2pin.Text, 3, 2)
                         Else
                             MsgBox("L2 PIN - error", vbCritical, "Zalvanix")
+                            Zamknij_polaczenie(Record_Line, Connection_Line)
                             Exit Sub
                         End If
                     Else
                         MsgBox("L2 PIN - error", vbCritical, "Zalvanix")
+                        Zamknij_polaczenie(Record_Line, Connection_Line)
                         Exit Sub
                     End If
                 End If
@@ -187,10 +199,12 @@ Partial Public Class Konfiguracja
                             Par15 = Mid(DS2440Ln3pin.Text, 3, 2)
                         Else
                             MsgBox("L3 PIN - error", vbCritical, "Zalvanix")
+                            Zamknij_polaczenie(Record_Line, Connection_Line)
                             Exit Sub
                         End If
                     Else
                         MsgBox("L3 PIN - error", vbCritical, "Zalvanix")
+                        Zamknij_polaczenie(Record_Line, Connection_Line)
                         Exit Sub
                     End If
                 End If
@@ -211,7 +225,7 @@ Partial Public Class Konfiguracja
             End If
 
         ElseIf TypBR = "C0" Or TypBR = "CD" Then
-            Dim Table_Line As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "%' "
+            Dim Table_Line As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "' "
             Dim Connection_Line As ADODB.Connection = New Connection
             Connection_Line.Open(string_bazy)
             Dim Record_Line As ADODB.Recordset = New Recordset
@@ -231,7 +245,13 @@ Partial Public Class Konfiguracja
             Record_Line.Fields.Item("Typ").Value = TypBR
 
             ' The relay field is stored one lower than entered: "3" becomes 2.
+            Err.Clear()
             Par_Prz = CDbl(DS2400_przek.Text) - 1
+            If Err.Number <> 0 Then
+                MsgBox("Przekaźnik - error", vbCritical, "Zalvanix")
+                Zamknij_polaczenie(Record_Line, Connection_Line)
+                Exit Sub
+            End If
             Par_Max = 0
             Par_Rez = 0
             ' Par_Rez is a sum of flags: apb adds 1 and nieupr adds 2, giving 0–3.
@@ -267,7 +287,7 @@ Partial Public Class Konfiguracja
 
 
         ElseIf TypBR = "C1" Then
-            Dim Table_Line As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "%' "
+            Dim Table_Line As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "' "
             Dim Connection_Line As ADODB.Connection = New Connection
             Connection_Line.Open(string_bazy)
             Dim Record_Line As ADODB.Recordset = New Recordset
@@ -305,7 +325,7 @@ Partial Public Class Konfiguracja
 
             Ustaw_Czas_LAN()
         ElseIf TypBR = "C4" Then 'DS2401
-            Dim Table_Line As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "%' "
+            Dim Table_Line As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "' "
             Dim Connection_Line As ADODB.Connection = New Connection
             Connection_Line.Open(string_bazy)
             Dim Record_Line As ADODB.Recordset = New Recordset
@@ -326,7 +346,13 @@ Partial Public Class Konfiguracja
             Par_Prz = "0"
             ' The display value is stored one lower than entered, so "4" becomes "3". An empty or
             ' non-numeric field makes CInt fail.
+            Err.Clear()
             Par_Max = CStr(CInt(DS2401_wyswietlanie.Text) - 1)
+            If Err.Number <> 0 Then
+                MsgBox("Wyświetlanie - error", vbCritical, "Zalvanix")
+                Zamknij_polaczenie(Record_Line, Connection_Line)
+                Exit Sub
+            End If
 
             If DS2401_przekazniki.Checked = True Then
                 ' Checking the relay box sets both flag values at once (3). When it is unchecked
@@ -353,7 +379,7 @@ Partial Public Class Konfiguracja
             Ustaw_Czas_LAN()
 
         ElseIf TypBR = "C5" Then 'DS2405
-            Dim Table_Line As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "%' "
+            Dim Table_Line As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "' "
             Dim Connection_Line As ADODB.Connection = New Connection
             Connection_Line.Open(string_bazy)
             Dim Record_Line As ADODB.Recordset = New Recordset
@@ -372,7 +398,13 @@ Partial Public Class Konfiguracja
 
             Record_Line.Fields.Item("Typ").Value = TypBR
 
+            Err.Clear()
             Par_Prz = CDbl(DS2405_przek.Text) - 1
+            If Err.Number <> 0 Then
+                MsgBox("Przekaźnik - error", vbCritical, "Zalvanix")
+                Zamknij_polaczenie(Record_Line, Connection_Line)
+                Exit Sub
+            End If
             Par_Max = 0
             Par_Rez = 0
             If DS2405_apb.Checked = True Then Par_Rez = CDbl(Par_Rez) + 1
@@ -399,7 +431,7 @@ Partial Public Class Konfiguracja
 
             ' Unknown types only get their name and blocked status saved. Address, type and
             ' parameters stay as they are.
-            Dim Table_Line As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "%' "
+            Dim Table_Line As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "' "
             Dim Connection_Line As ADODB.Connection = New Connection
             Connection_Line.Open(string_bazy)
             Dim Record_Line As ADODB.Recordset = New Recordset
@@ -533,6 +565,13 @@ Jump2:
 
         Ktora = "999" 'żądanie nowego testu
         Exit Sub
+    End Sub
+
+    Private Sub Zamknij_polaczenie(ByVal Record_Line As ADODB.Recordset, ByVal Connection_Line As ADODB.Connection)
+        On Error Resume Next
+        Record_Line.CancelUpdate()
+        Record_Line.Close()
+        Connection_Line.Close()
     End Sub
 
 End Class

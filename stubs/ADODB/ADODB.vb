@@ -170,6 +170,7 @@ Public Class Recordset
         Public Values() As Object
         Public Key As Long = -1                   ' rowid or sheet row number; -1 until an added row is saved
         Public Changed As New HashSet(Of Integer) ' fields set since the row was last written
+        Public Read As New Dictionary(Of Integer, Object) ' their values before that
         Public Deleted As Boolean
     End Class
 
@@ -399,6 +400,20 @@ Public Class Recordset
         If row.Key = -1 OrElse row.Changed.Count > 0 Then Write(row)
     End Sub
 
+    ' Drops the current row's pending edits; a row begun by AddNew and not yet saved goes away.
+    Public Sub CancelUpdate()
+        Dim row As Row = Current()
+        If row.Key = -1 Then
+            Rows.RemoveAt(Pos)
+            Pos = Rows.Count
+            Return
+        End If
+        For Each i As Integer In row.Changed
+            row.Values(i) = row.Read(i)
+        Next
+        row.Changed.Clear()
+    End Sub
+
     Public Sub Delete(Optional AffectRecords As AffectEnum = AffectEnum.adAffectCurrent)
         CheckUpdatable()
         Dim row As Row = Current()
@@ -531,8 +546,8 @@ Public Class Recordset
                 Throw New Runtime.InteropServices.COMException("Multiple-step operation generated errors. Check each status value.", &H80040E21)
             End If
         End If
+        If row.Changed.Add(i) Then row.Read(i) = row.Values(i)
         row.Values(i) = v
-        row.Changed.Add(i)
     End Sub
 End Class
 

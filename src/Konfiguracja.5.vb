@@ -71,8 +71,8 @@ Partial Public Class Konfiguracja
         Dim Wyslane As String
         Dim i As Integer
 
-        ' Text of exactly seven characters passes this check but fails the "> 7" test below, so it
-        ' skips the device exchange and goes straight to the database write.
+        ' Text of seven characters or more passes this check and goes on to the device exchange
+        ' below.
         If Len(KodIP.Text) < 7 Then
             MsgBox("proszę wpisać Adres IP", MsgBoxStyle.Critical, "Zalvanix")
             Exit Sub
@@ -84,7 +84,7 @@ Partial Public Class Konfiguracja
             Shell("arp -d " & AdresArp.ToString())
         End If
 
-        If Len(KodIP.Text) > 7 Then
+        If Len(KodIP.Text) >= 7 Then
 
             Dim iOdp As String
             iOdp = MsgBox("Czy zwora na płytce jest w pozycji PROG ?", MsgBoxStyle.OkCancel, "Zalvanix")
@@ -330,6 +330,7 @@ Partial Public Class Konfiguracja
 
             Else
                 MsgBox("Adres IP nie został wpisany do sterownika", MsgBoxStyle.Critical, "Zalvanix")
+                GoTo KONIEC
 
             End If
 
@@ -337,10 +338,10 @@ Partial Public Class Konfiguracja
 
         Dim sSQL As String
         sSQL = "SELECT * FROM gate WHERE [Nazwa] LIKE 'centrala' "
-        ' With Ktora from 0 to 250 the row is picked by a Num prefix, so 1 also matches 10 and 12;
+        ' With Ktora from 0 to 250 the row is picked by its exact Num;
         ' otherwise the row named centrala is used. Only the first matching row is updated.
         If Ktora >= 0 And Ktora <= 250 Then
-            sSQL = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "%' "
+            sSQL = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "' "
         End If
 
         Dim dbConnection = New ADODB.Connection
@@ -354,7 +355,7 @@ Partial Public Class Konfiguracja
                  ADODB.CursorTypeEnum.adOpenStatic,
                  ADODB.LockTypeEnum.adLockOptimistic)
 
-        ' The transport and address are stored whatever the device reply was.
+        ' The transport and address are stored only after the device confirmed the change.
         oRS.Fields("Transmisja").Value = "LAN"
         oRS.Fields("Adres").Value = KodIP.Text
         oRS.Update()

@@ -306,6 +306,7 @@ Public Class KonfiguracjaTesty
             Prog.Zatrzymaj()
             W_konfiguracji(Sub(k)
                                Kliknij(k.Parametr, 0)
+                               k.KodIP.Text = "127.0.0.34"
                                k.Klawisz_Zmien_IP.PerformClick()
                            End Sub, Sub() s.Linia(0, "E4"))
             Assert.Equal({"Czy zwora na płytce jest w pozycji PROG ?", "Adres IP nie został wpisany do sterownika"}, d.Komunikaty)

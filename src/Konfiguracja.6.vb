@@ -128,7 +128,7 @@ PONOW_WYSLANIE:
         [Do] = "0"
         CzasStart = DateAndTime.Timer
         ' Waits up to two seconds. DoEvents keeps the window responsive meanwhile.
-        Do While CzasStart + 2 > DateAndTime.Timer
+        Do While CzasStart + 2 > DateAndTime.Timer AndAlso DateAndTime.Timer >= CzasStart - 1
             Application.DoEvents()
 
             ' A full reply needs 36 characters after offset Do. Otherwise the offset stays put

@@ -41,6 +41,7 @@ Partial Public Class Konfiguracja
             Wyslano = Chr(S1) & Chr(S2) & Chr(S3) & Chr(S4) & Chr(S5) & Chr(S6) & Chr(S7) & Chr(S8) & Chr(S9) & Chr(S10) & Chr(S11) & Chr(S12) & Chr(S13) & Chr(S14) & Chr(S15) & Chr(S16) & Chr(CRC_H) & Chr(CRC_L)
 
             Dim PC As New IPEndPoint(IPAddress.Parse(AdresBR), 1007)
+            Przyszlo_LAN = ""
             ' The receive thread starts before Send, so it is already running when the reply
             ' arrives.
             Dim Odb As New Thread(AddressOf Receivedata)
@@ -52,9 +53,9 @@ Partial Public Class Konfiguracja
 
             Dim Idx As Integer
             Idx = "0"
-            Przyszlo_LAN = ""
             CzasStart = DateAndTime.Timer
-            While CzasStart + 2 > DateAndTime.Timer
+            Dim Zegar As System.Diagnostics.Stopwatch = System.Diagnostics.Stopwatch.StartNew()
+            While Zegar.ElapsedMilliseconds < 2000
                 ' This keeps the form responsive during the busy wait.
                 Application.DoEvents()
                 ' At least 36 characters must follow position Idx before a frame is parsed, one

@@ -66,8 +66,13 @@ Partial Public Class Konfiguracja
 
 		' Only the first record in Lp order is read; any further rows in info are ignored.
 		sql = "SELECT * FROM info ORDER By Lp"
+		Err.Clear()
 		cn.Open(string_bazy)
 		rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
+		If Err.Number <> 0 Then
+			MsgBox(Err.Description, MsgBoxStyle.Critical)
+			Err.Clear()
+		End If
 		' Prefixing "A" means a Null CzytaProgram becomes just "A" and matches none of the three
 		' codes, so no radio button is checked.
 		If "A" & rs.Fields("CzytaProgram").Value = "ATRX" Then

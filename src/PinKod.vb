@@ -63,7 +63,7 @@ Public Class PinKod
         Dim RSSQLSTR1 As New ADODB.Recordset
         RSSQLSTR1.ActiveConnection = CONN1
         RSSQLSTR1.Open(SQL1TXT, CONN1, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
-        While Not RSSQLSTR1.EOF
+        While RSSQLSTR1.State = 1 AndAlso Not RSSQLSTR1.EOF
             ' Only this first load shows surname and first name. F1 and search list surname only.
             TabelaZA.Rows.Add(RSSQLSTR1.Fields("Lp").Value, RSSQLSTR1.Fields("Nazwisko").Value & " " & RSSQLSTR1.Fields("Imie").Value, RSSQLSTR1.Fields("Dzial").Value, RSSQLSTR1.Fields("PinStatus").Value, RSSQLSTR1.Fields("Lp").Value)
             RSSQLSTR1.MoveNext()
@@ -157,7 +157,7 @@ Public Class PinKod
             Dim RSSQLSTR1 As New ADODB.Recordset
             RSSQLSTR1.ActiveConnection = CONN1
             RSSQLSTR1.Open(SQL1TXT, CONN1, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
-            While Not RSSQLSTR1.EOF
+            While RSSQLSTR1.State = 1 AndAlso Not RSSQLSTR1.EOF
                 TabelaZA.Rows.Add(RSSQLSTR1.Fields("Lp").Value, RSSQLSTR1.Fields("Nazwisko").Value, RSSQLSTR1.Fields("Dzial").Value, RSSQLSTR1.Fields("PinStatus").Value, RSSQLSTR1.Fields("Lp").Value)
                 RSSQLSTR1.MoveNext()
             End While
@@ -167,13 +167,14 @@ Public Class PinKod
             TabelaZA.RowsDefaultCellStyle.SelectionBackColor = Color.White
             TabelaZA.Rows.Clear()
             TabelaZA.Refresh()
-            Dim SQL1TXT As String = "SELECT * FROM zaloga WHERE [PinStatus] LIKE " & 0 &
+            Dim SQL1TXT As String = "SELECT * FROM zaloga WHERE ([PinStatus] LIKE " & 0 &
             "  or [PinStatus] LIKE " & 1 &
             "  or [PinStatus] LIKE " & 2 &
             " or [PinStatus] LIKE " & 3 &
             " or [PinStatus] LIKE " & 4 &
             " or [PinStatus] LIKE " & 5 &
-            " AND [Przepustki] = 'nie' ORDER BY Lp"
+            " or [PinStatus] LIKE " & 6 &
+            ") AND [Przepustki] = 'nie' ORDER BY Lp"
             Dim CONN1 As New ADODB.Connection
             CONN1.Open(string_bazy)
             Dim RSSQLSTR1 As New ADODB.Recordset

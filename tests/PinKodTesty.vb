@@ -28,10 +28,11 @@ Public Class PinKodTesty
         Assert.Equal("", f.SzukajNazwisko.Text)
         Klawisz(f, Keys.F5)
         Assert.Equal(0, f.TabelaZA.Rows.Count)
+        Osoba("Lis", "6", "7777")
         Klawisz(f, Keys.F2)
-        Assert.Equal("Nowak,Nowakowski", Nazwiska(f))
+        Assert.Equal("Nowak,Nowakowski,Lis", Nazwiska(f))
         Klawisz(f, Keys.F1)
-        Assert.Equal("Kowalski,Nowak,Nowakowski", Nazwiska(f))
+        Assert.Equal("Kowalski,Nowak,Nowakowski,Lis", Nazwiska(f))
         f.Close()
     End Sub
 

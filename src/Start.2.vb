@@ -40,8 +40,9 @@ Partial Public Class Start
         'Pod Win7 - tradycyjne Windows - na podzespoły Windows.Klient-URUCHAMIANIE-Ustawienia ekranu zmienić na małe czcionki
         Dim Klucz As RegistryKey
         Dim Wartosc As String
-        Klucz = Registry.CurrentUser.OpenSubKey("Control Panel\Desktop\", True)
+        Klucz = Registry.CurrentUser.OpenSubKey("Control Panel\Desktop\", False)
         Wartosc = Klucz.GetValue("LogPixels")
+        Klucz.Close()
         ' LogPixels 96 means 100% scaling, 120 means 125% and 144 means 150%. Any other value
         ' shows no message.
         If Wartosc = "96" Then

@@ -86,6 +86,20 @@ Partial Public Class Start
                     Klawisz_Archiwum.Enabled = False
                     Klawisz_Pin.Enabled = False
                     Klawisz_Konfiguracja.Enabled = False
+                ElseIf StatusPin = "8" Then
+                    Klawisz_Karty.Enabled = False
+                    Klawisz_Zdarzenia.Enabled = False
+                    Klawisz_Lista_obecnosci.Enabled = False
+                    Klawisz_Archiwum.Enabled = False
+                    Klawisz_Pin.Enabled = False
+                    Klawisz_Konfiguracja.Enabled = False
+                ElseIf StatusPin = "9" Then
+                    Klawisz_Karty.Enabled = False
+                    Klawisz_Zdarzenia.Enabled = False
+                    Klawisz_Lista_obecnosci.Enabled = False
+                    Klawisz_Archiwum.Enabled = False
+                    Klawisz_Pin.Enabled = False
+                    Klawisz_Konfiguracja.Enabled = False
                 End If
                 NapisZalogowany.Text = "zalogowany: " & Osoba_zalogowana_nazwisko
                 RamkaPIN.Visible = False
@@ -108,6 +122,7 @@ Partial Public Class Start
                     sday = "SELECT * FROM zaloga WHERE [PinKod] = '" & Replace(SzyfrowaniePin(TextPin.Text), "'", "''") & "' AND [Nazwisko] LIKE '" & Replace(DoslownyWzorzec(Text_Nazwisko.Text), "'", "''") & "%' "
                 Else
                     MsgBox("Pole nazwisko musi zawierać minimum 3 znaki", MsgBoxStyle.Critical, "Zalvanix")
+                    cn.Close()
                     Exit Sub
                 End If
             End If
@@ -140,6 +155,8 @@ Partial Public Class Start
                     ElseIf StatusPin = "1" Then
                         Klawisz_Konfiguracja.Enabled = False
                     ElseIf StatusPin = "4" Then
+                        Klawisz_Karty.Enabled = False
+                        Klawisz_Archiwum.Enabled = False
                         Klawisz_OnLine.Enabled = False
                         Klawisz_Pin.Enabled = False
                         Klawisz_Konfiguracja.Enabled = False
@@ -235,6 +252,12 @@ Partial Public Class Start
             TextNowyPin.Refresh()
             TextPowtorzPin.Text = ""
             TextPowtorzPin.Refresh()
+            ZapiszPIN_prosze_czekac.Visible = False
+            Exit Sub
+        End If
+        If Len(TextNowyPin.Text) < 4 Then
+            MsgBox("Proszę wpisać PIN - minimum 4 znaki", MsgBoxStyle.Critical, "Zalvanix")
+            ZapiszPIN_prosze_czekac.Visible = False
             Exit Sub
         End If
         cn = New ADODB.Connection
@@ -291,10 +314,29 @@ Partial Public Class Start
                 RamkaNowyPin.Visible = False
                 TimerPinKod.Enabled = False
                 NapisZalogowany.Text = "zalogowany: " & Osoba_zalogowana_nazwisko
-            ElseIf StatusPin = "2" Then
-            ElseIf StatusPin = "3" Then
-            ElseIf StatusPin = "5" Then
-            ElseIf StatusPin = "6" Then
+            ElseIf StatusPin = "2" Or StatusPin = "3" Or StatusPin = "5" Or StatusPin = "6" Then
+                Klawisz_Karty.Enabled = False
+                Klawisz_OnLine.Enabled = False
+                Klawisz_Zdarzenia.Enabled = False
+                Klawisz_Lista_obecnosci.Enabled = False
+                Klawisz_Archiwum.Enabled = False
+                Klawisz_Pin.Enabled = False
+                Klawisz_Konfiguracja.Enabled = False
+                RamkaPIN.Visible = False
+                RamkaNowyPin.Visible = False
+                TimerPinKod.Enabled = False
+                NapisZalogowany.Text = "zalogowany: " & Osoba_zalogowana_nazwisko
+            ElseIf StatusPin = "7" Or StatusPin = "8" Or StatusPin = "9" Then
+                Klawisz_Karty.Enabled = False
+                Klawisz_Zdarzenia.Enabled = False
+                Klawisz_Lista_obecnosci.Enabled = False
+                Klawisz_Archiwum.Enabled = False
+                Klawisz_Pin.Enabled = False
+                Klawisz_Konfiguracja.Enabled = False
+                RamkaPIN.Visible = False
+                RamkaNowyPin.Visible = False
+                TimerPinKod.Enabled = False
+                NapisZalogowany.Text = "zalogowany: " & Osoba_zalogowana_nazwisko
             End If
             rs.Fields("PinKod").Value = SzyfrowaniePin(TextNowyPin.Text)
             rs.Update()

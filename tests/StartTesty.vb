@@ -92,7 +92,7 @@ Public Class StartTesty
                          Assert.Equal("zalogowany: Nowak Jan", f.NapisZalogowany.Text)
                          Assert.False(f.Klawisz_Pin.Enabled)
                          Assert.False(f.Klawisz_Konfiguracja.Enabled)
-                         Assert.True(f.Klawisz_Karty.Enabled)
+                         Assert.False(f.Klawisz_Karty.Enabled)
                      End Sub)
     End Sub
 
@@ -110,12 +110,12 @@ Public Class StartTesty
                          Assert.True(f.RamkaNowyPin.Visible)
                          Assert.False(f.RamkaPIN.Visible)
                          Using d As New Dialogi()
-                             For Each Para In {({"5555", "5556"}), ({"8884", "8884"}), ({"4321", "4321"})}
+                             For Each Para In {({"5555", "5556"}), ({"8884", "8884"}), ({"12", "12"}), ({"4321", "4321"})}
                                  f.TextNowyPin.Text = Para(0)
                                  f.TextPowtorzPin.Text = Para(1)
                                  f.Klawisz_Zapisz_Pin.PerformClick()
                              Next
-                             Assert.Equal({"Kod i powtórzenie są różne", "Pin powtarza się, proszę wprowadzić inny"}, d.Komunikaty)
+                             Assert.Equal({"Kod i powtórzenie są różne", "Pin powtarza się, proszę wprowadzić inny", "Proszę wpisać PIN - minimum 4 znaki"}, d.Komunikaty)
                          End Using
                          Assert.Equal(DS3000.Zmienne_publiczne.SzyfrowaniePin("4321"), Wiersz("zaloga", Lp).Fields("PinKod").Value)
                          Assert.Equal("zalogowany: Nowak Jan", f.NapisZalogowany.Text)

@@ -287,6 +287,11 @@ kopiowanie_plikow:
         rs.ActiveConnection = cn
         ' A forward-only cursor is enough because only EOF is read.
         rs.Open(sql_string, cn, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical, "Zalvanix")
+            cn.Close()
+            Exit Sub
+        End If
 
         ' EOF being False right after Open means at least one row matched.
         If rs.EOF = False Then

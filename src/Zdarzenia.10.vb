@@ -95,14 +95,15 @@ TEST:
         ' Chr and Encoding.Default both go through the system ANSI code page, so each value
         ' becomes one byte only on a single-byte code page.
         Dim SendBuffer As [Byte]() = Encoding.Default.GetBytes(tekst)
+        Przyszlo_LAN = ""
         Client.Send(SendBuffer, SendBuffer.Length, RemoteIpEndPoint)
 
 
         Dim KTORA_POZYCJA As Integer
         KTORA_POZYCJA = "0"
-        Przyszlo_LAN = ""
         CzasStart = DateAndTime.Timer
-        Do While CzasStart + 2 > DateAndTime.Timer
+        Dim Zegar As Stopwatch = Stopwatch.StartNew()
+        Do While Zegar.ElapsedMilliseconds < 2000
             ' Keeps the form and progress bar responsive during the wait of about two seconds.
             Application.DoEvents()
             ' Reads start only once 36 characters exist from the scan position, enough for all

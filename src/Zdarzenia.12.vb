@@ -106,6 +106,8 @@ Partial Public Class Zdarzenia
             CzasStart = DateAndTime.Timer
 
             Do Until CzasStart + 2 <= DateAndTime.Timer
+                ' Timer restarts from zero at midnight, so the start is moved back by one day.
+                If DateAndTime.Timer < CzasStart - 1 Then CzasStart = CzasStart - 86400
                 ' This keeps the form and the progress bar responsive while waiting.
                 Application.DoEvents()
                 If Len(Przyszlo_LAN) > 35 + III4 Then

@@ -82,14 +82,14 @@ X:
         EndPoint = New System.Net.IPEndPoint(Net.IPAddress.Parse(AdresBR), 1007)
         ' The receiver starts before Send so a fast reply cannot arrive before anything is
         ' listening.
+        Przyszlo_LAN = ""
         Odbieranie = New System.Threading.Thread(AddressOf Receivedata) : Odbieranie.IsBackground = True : Odbieranie.Start()
         Ip = System.Text.Encoding.Default.GetBytes(PoraniaXX)
         Client.Send(Ip, Ip.Length, EndPoint)
-        Przyszlo_LAN = ""
         CzasStart = DateAndTime.Timer
         ' Polls for about two seconds and keeps the form responsive while the background thread
         ' waits for one datagram.
-        Do While CzasStart + 2 > DateAndTime.Timer
+        Do While CzasStart + 2 > DateAndTime.Timer AndAlso DateAndTime.Timer >= CzasStart - 1
             Application.DoEvents()
             ' A full reply is at least 25 bytes, one character per byte, and only bytes 1 to 25
             ' are read.
@@ -187,12 +187,17 @@ Z:      Tasma.Value = 0
         Dim connection As ADODB.Connection
         Dim recordset As ADODB.Recordset
         sql = "SELECT * FROM gate ORDER BY Lp"
+        Err.Clear()
         connection = New ADODB.Connection
         connection.Open(string_bazy)
         recordset = New ADODB.Recordset
         recordset.ActiveConnection = connection
         ' 3, 3 are adOpenStatic and adLockOptimistic.
         recordset.Open(sql, connection, 3, 3)
+        If Err.Number <> 0 Then
+            connection.Close()
+            Exit Sub
+        End If
         Do Until recordset.EOF = True
             ' Concatenating with "A" turns a DBNull or empty Num into "A", so those rows are
             ' skipped.

@@ -247,6 +247,7 @@ Partial Public Class Zdarzenia
     End Sub
 
 
+    Private Ostatni_odczyt_godz As String = ""
     Private Sub Timer_online_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer_online.Tick
         On Error Resume Next
         If Kiedy_czytanie_0.Checked Then
@@ -275,9 +276,10 @@ Partial Public Class Zdarzenia
                 If Hour(TimeOfDay) < 10 Then Godz = "0" & Hour(TimeOfDay) Else Godz = Hour(TimeOfDay)
                 If Minute(TimeOfDay) < 10 Then Min = "0" & Minute(TimeOfDay) Else Min = Minute(TimeOfDay)
                 If Godz = Mid(cboGodzina.Text, 1, 2) Then
-                    ' Any tick in minutes 00 and 01 of the chosen hour starts a reading, so more
-                    ' than one tick in that window reads more than once.
-                    If Min = "00" Or Min = "01" Then
+                    ' The first tick in minutes 00 and 01 of the chosen hour starts a reading, and
+                    ' later ticks in that window for the same date and hour are skipped.
+                    If (Min = "00" Or Min = "01") And Ostatni_odczyt_godz <> Now.ToString("yyyyMMddHH") Then
+                        Ostatni_odczyt_godz = Now.ToString("yyyyMMddHH")
                         Timer_online.Enabled = False
                         Czytanie_wszystkich_linii()
                         Timer_online.Enabled = True

@@ -78,7 +78,10 @@ CzytajPonownie:
 
             ' Exactly one matching row is required. No row or a duplicate Num ends the whole pass,
             ' not just this gate.
-            If .RecordCount = 1 Then
+            Dim Jeden_Rekord As Boolean
+            Jeden_Rekord = False
+            Jeden_Rekord = (.RecordCount = 1)
+            If Jeden_Rekord Then
                 TransmBR = .Fields("Transmisja").Value
                 AdresBR = .Fields("Adres").Value
                 TypBR = .Fields("Typ").Value

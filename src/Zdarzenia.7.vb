@@ -34,7 +34,7 @@ Partial Public Class Zdarzenia
         Blad_Odczytu_Danych = "nie"
 
         Dim Liczba_Powtorzen As Integer = 10
-        Tasma.Maximum = 4 'Maksymalna wartość progressa
+        Tasma.Maximum = 11 'Maksymalna wartość progressa
         Tasma.Value = CInt("0") 'Minimalna wartość progressa
         Adres_HHI = CShort("0")
         Adres_HI = CShort("0")
@@ -116,18 +116,18 @@ ponow:
         ' The receive thread is started before the request is sent.
         ReceiveThread = New Thread(New ThreadStart(AddressOf Receivedata))
         ReceiveThread.IsBackground = True
+        Przyszlo_LAN = ""
         ReceiveThread.Start()
 
         sendBytes = System.Text.Encoding.Default.GetBytes(Suma)
 
         Client.Send(sendBytes, sendBytes.Length, ReadFormCanStruct)
-        Przyszlo_LAN = ""
 
 
         ' Timer counts seconds since midnight, and storing it in an Integer rounds it, so the wait
         ' lasts between about 1.5 and 2.5 s.
         CzasStart = DateAndTime.Timer
-        While (CzasStart + 2) > DateAndTime.Timer
+        While (CzasStart + 2) > DateAndTime.Timer AndAlso DateAndTime.Timer >= CzasStart - 1
             ' Keeps the form responsive while Przyszlo_LAN is filled by the receive thread.
             Application.DoEvents()
             ' All 25 byte positions are read below, so shorter data is ignored until more arrives
@@ -224,6 +224,7 @@ ponow:
             GoTo ponow
         End If
         Tasma.Value = 0
+        Liczba_Powtorzen = 10
 
 
         ' The end is reached when the second byte's hex text starts with E, bytes 7 to 13 are all

@@ -141,7 +141,7 @@ ZnowuZnow:
         CzasStart = DateAndTime.Timer
 
 CzekajCzekaj:
-        Do While CzasStart + 2 > DateAndTime.Timer
+        Do While ((DateAndTime.Timer - CzasStart + 86401) Mod 86400) < 3
             Application.DoEvents()
 
             ' Each received character carries one hex digit (0–15), and two characters make one

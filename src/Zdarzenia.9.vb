@@ -176,6 +176,8 @@ Wyslij_Znowu:
         ' to 2.5 s.
         CzasStart = DateAndTime.Timer
 Poczekaj:
+        ' Timer restarts from 0 at midnight, so the start is moved back by one day when that happens.
+        If DateAndTime.Timer + 43200 < CzasStart Then CzasStart = CzasStart - 86400
         If (CzasStart + 2) > DateAndTime.Timer Then
             ' DoEvents keeps the form responsive and lets Tasma repaint during the busy wait.
             Application.DoEvents()

@@ -100,6 +100,7 @@ Partial Public Class Konfiguracja
             Chr(Hex_Dec(Ponad3)) & Chr(Hex_Dec(Ponad4)) & Chr(Hex_Dec(Ponad5)) & Chr(Hex_Dec(Ponad6)) & Chr(Hex_Dec(Ponad7)) & Chr(Hex_Dec(Mo11)) & Chr(Hex_Dec(Mo12)) & Chr(Hex_Dec(Mo13)) & Chr(Hex_Dec(Mo14)) & Chr(Hex_Dec(Mo15)) & Chr(Hex_Dec(Mo16)) & Chr(Hex_Dec(Mo17)) & Chr(Hex_Dec(Mo18)) & _
             Chr(Hex_Dec(Mo21)) & Chr(Hex_Dec(Mo22)) & Chr(Hex_Dec(Mo23)) & Chr(Hex_Dec(Mo24)) & Chr(Hex_Dec(Mo25)) & Chr(Hex_Dec(Mo26)) & Chr(Hex_Dec(Mo27)) & Chr(Hex_Dec(Mo28))
             EP = New IPEndPoint(IPAddress.Parse(AdresBR), 1007)
+            Przyszlo_LAN = ""
             Nasluch = New Thread(AddressOf Receivedata)
             ' As a background thread, the listener does not keep the process alive after the form
             ' closes.
@@ -109,7 +110,6 @@ Partial Public Class Konfiguracja
             ' pages each character becomes the byte value it was built from.
             A = Encoding.Default.GetBytes(Wsio)
             Client.Send(A, A.Length, EP)
-            Przyszlo_LAN = ""
             'wyslano dane czekamy na odpowiedz
             CzasStart = DateAndTime.Timer
             ' Timer counts seconds since midnight, but CzasStart is an Integer, so it is rounded.

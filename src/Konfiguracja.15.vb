@@ -104,6 +104,9 @@ Partial Public Class Konfiguracja
 
             ' The receiving thread starts before the send so that an early reply is not missed. A
             ' new thread is started on every attempt.
+            ' Cleared before the thread starts, so data from an earlier exchange cannot satisfy
+            ' the check below and a fast reply is kept.
+            Przyszlo_LAN = ""
             Dim WatekOdbioru As New Threading.Thread(AddressOf Receivedata)
             WatekOdbioru.IsBackground = True
             WatekOdbioru.Start()
@@ -112,9 +115,6 @@ Partial Public Class Konfiguracja
             b = System.Text.Encoding.Default.GetBytes(Komunikat)
             Client.Send(b, b.Length, PunktIP)
 
-            ' Cleared just before timing starts, so data from an earlier exchange cannot satisfy
-            ' the check below.
-            Przyszlo_LAN = ""
             CzasStart = DateAndTime.Timer
             ' Timer counts seconds, so each attempt waits about 2 seconds. DoEvents keeps the
             ' window responsive while it polls.

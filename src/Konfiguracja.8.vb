@@ -161,13 +161,13 @@ Partial Public Class Konfiguracja
 
         Dim remoteEP As New System.Net.IPEndPoint(System.Net.IPAddress.Parse(AdresBR), 1007)
         ' Started before Send so the listener is already running when the reply can arrive.
+        ' Cleared first, so only text arriving from here on is decoded.
+        Przyszlo_LAN = ""
         Dim ReceiveThread As New System.Threading.Thread(AddressOf Receivedata)
         ReceiveThread.IsBackground = True
         ReceiveThread.Start()
         Buffer = System.Text.Encoding.Default.GetBytes(Wysylana_ramka_txt)
         Client.Send(Buffer, Buffer.Length, remoteEP)
-        ' Cleared after Send, so only text arriving from here on is decoded.
-        Przyszlo_LAN = ""
         CzasStart = DateAndTime.Timer
 
 

@@ -141,6 +141,7 @@ Partial Public Class Zdarzenia
 
             ' The receiver thread starts before the send. The loop below polls Przyszlo_LAN for
             ' what arrives.
+            Przyszlo_LAN = ""
             t1 = New Threading.Thread(AddressOf Receivedata)
             t1.IsBackground = True
             t1.Start()
@@ -148,7 +149,6 @@ Partial Public Class Zdarzenia
             Client.Send(Send_Buffer, Send_Buffer.Length, ipFrom)
 
 
-            Przyszlo_LAN = ""
             ' Timer counts seconds since midnight, and storing it in an Integer rounds it. The
             ' wait is therefore about 1.5 to 2.5 seconds. Across midnight Timer drops to 0 and the
             ' wait ends at once.

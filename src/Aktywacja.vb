@@ -192,7 +192,7 @@ Public Class Aktywacja
       ' CzasStart is an Integer, so Timer is rounded when stored. The wait therefore lasts roughly
       ' 1.5 to 2.5 seconds rather than exactly 2.
       CzasStart = DateAndTime.Timer
-      Do While CzasStart + 2 > DateAndTime.Timer
+      Do While CzasStart + 2 > DateAndTime.Timer AndAlso DateAndTime.Timer >= CzasStart - 1
         System.Windows.Forms.Application.DoEvents()
         ' m only moves on when a poll sees more than 35 + m characters without the expected start
         ' at position m + 1. A match reads 36 characters from there, two per value, into
@@ -300,7 +300,7 @@ Public Class Aktywacja
       Dim data() As Byte = System.Text.Encoding.Default.GetBytes(Wiadomosc)
       Client.Send(data, data.Length, endpoint)
       CzasStart = DateAndTime.Timer
-      Do While CzasStart + 2 > DateAndTime.Timer
+      Do While CzasStart + 2 > DateAndTime.Timer AndAlso DateAndTime.Timer >= CzasStart - 1
         System.Windows.Forms.Application.DoEvents()
         ' A reply counts only once more than 24 characters have arrived and its first byte equals
         ' the header byte sent.
@@ -390,7 +390,7 @@ Public Class Aktywacja
     Dim bytes() As Byte = System.Text.Encoding.Default.GetBytes(a)
     PortWejscie.Write(bytes, 0, bytes.Length)
     CzasStart = DateAndTime.Timer
-    Do While CzasStart + 2 > DateAndTime.Timer
+    Do While CzasStart + 2 > DateAndTime.Timer AndAlso DateAndTime.Timer >= CzasStart - 1
       ' Nothing is read until 16 bytes are waiting. A first byte other than EB is dropped and the
       ' check repeats with the next one, for up to about 2 seconds.
       If PortWejscie.BytesToRead >= 16 Then

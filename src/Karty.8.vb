@@ -118,8 +118,7 @@ ponow:
         ' Timer is seconds since midnight, and CzasStart is rounded to a whole number, so the wait
         ' lasts between 1.5 and 2.5 seconds.
         CzasStart = DateAndTime.Timer
-        Do Until CzasStart + 2 <= DateAndTime.Timer
-
+        Do Until CzasStart + 2 <= DateAndTime.Timer OrElse DateAndTime.Timer < CzasStart - 1
             ' Keeps the form and the progress bar responsive while polling.
             Application.DoEvents()
             ' All 36 reply bytes from offset IleZnakow+1 must be present before they are read. The

@@ -114,7 +114,7 @@ Partial Public Class Konfiguracja
             CzasStart = DateAndTime.Timer
             ' Timer counts seconds since midnight, but CzasStart is an Integer, so it is rounded.
             ' The wait is therefore about 1.5 to 2.5 seconds, not exactly 2.
-            Do While CzasStart + 2 > DateAndTime.Timer
+            Do While CzasStart + 2 > DateAndTime.Timer AndAlso DateAndTime.Timer >= CzasStart - 1
                 ' This keeps the form responsive during the wait. Przyszlo_LAN is polled here and
                 ' was cleared just after sending.
                 Application.DoEvents()

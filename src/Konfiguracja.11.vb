@@ -92,7 +92,7 @@ Partial Public Class Konfiguracja
             ' Timer counts seconds, so each attempt waits at most about 2 seconds. DoEvents keeps
             ' the form responsive meanwhile.
             CzasStart = DateAndTime.Timer
-            Do While CzasStart + 2 > DateAndTime.Timer
+            Do While CzasStart + 2 > DateAndTime.Timer AndAlso DateAndTime.Timer >= CzasStart - 1
                 Application.DoEvents()
                 ' Eighteen two-character fields are read from the offset, so at least 36
                 ' characters must follow it. Licznik_1 moves forward one character per pass until

@@ -79,7 +79,7 @@ Partial Public Class Konfiguracja
             Zmienne_publiczne.Client.Send(Pakiet_LAN_Out, Pakiet_LAN_Out.Length, IPEndPoint) 'wysłanie bajtów na w. w. ip i port 
             Dim j As Integer = "0"
             CzasStart = DateAndTime.Timer
-            Do Until CzasStart + 2 <= DateAndTime.Timer
+            Do Until CzasStart + 2 <= DateAndTime.Timer OrElse DateAndTime.Timer < CzasStart - 1
                 Application.DoEvents()
                 If Len(Przyszlo_LAN) > 35 + j Then
                     If Hex(Asc(Mid(Przyszlo_LAN, j + 1, 1))) + Hex(Asc(Mid(Przyszlo_LAN, j + 2, 1))) + Hex(Asc(Mid(Przyszlo_LAN, j + 3, 1))) = "EBC" Then

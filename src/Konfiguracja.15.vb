@@ -118,7 +118,7 @@ Partial Public Class Konfiguracja
             CzasStart = DateAndTime.Timer
             ' Timer counts seconds, so each attempt waits about 2 seconds. DoEvents keeps the
             ' window responsive while it polls.
-            Do While CzasStart + 2 > DateAndTime.Timer
+            Do While CzasStart + 2 > DateAndTime.Timer AndAlso DateAndTime.Timer >= CzasStart - 1
                 Application.DoEvents()
                 ' At least 25 characters must arrive, matching the 25-byte frame, before any byte
                 ' is read.

@@ -100,7 +100,7 @@ Partial Public Class Konfiguracja
 
             CzasStart = DateAndTime.Timer
             ' Waits up to 2 seconds. DoEvents keeps the form responsive while the reply arrives.
-            While CzasStart + 2 > DateAndTime.Timer
+            While CzasStart + 2 > DateAndTime.Timer AndAlso DateAndTime.Timer >= CzasStart - 1
                 Application.DoEvents()
                 ' At least 25 characters are needed. Anything past the 25th is ignored.
                 If Len(Przyszlo_LAN) > 24 Then

@@ -187,8 +187,7 @@ Partial Public Class Konfiguracja
             Wyslane = ""
             ' Waits at most 2 seconds; DoEvents keeps the form responsive while Przyszlo_LAN is
             ' polled.
-            Do While CzasStart + 2 > DateAndTime.Timer
-
+            Do While CzasStart + 2 > DateAndTime.Timer AndAlso DateAndTime.Timer >= CzasStart - 1
                 Application.DoEvents()
 
 

@@ -124,7 +124,7 @@ Partial Public Class Konfiguracja
             ' Timer counts seconds since midnight, which gives a wait window of about 2 seconds
             ' per attempt.
             CzasStart = DateAndTime.Timer
-            While CzasStart + 2 > DateAndTime.Timer
+            While CzasStart + 2 > DateAndTime.Timer AndAlso DateAndTime.Timer >= CzasStart - 1
                 ' Keeps the form and progress bar responsive during the busy wait.
                 Application.DoEvents()
                 ' Bytes 1 to 25 are read below, so at least 25 characters must have arrived.

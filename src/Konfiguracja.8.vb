@@ -176,7 +176,7 @@ Partial Public Class Konfiguracja
         ' Timer counts seconds since midnight. The loop runs about two seconds unless a decoded
         ' frame ends it with Exit Do, and DoEvents keeps the form and progress bar responsive
         ' while it waits.
-        Do While CzasStart + 2 > DateAndTime.Timer
+        Do While CzasStart + 2 > DateAndTime.Timer AndAlso DateAndTime.Timer >= CzasStart - 1
             Application.DoEvents()
 
             ' More than 24 characters means at least 25, the length of the frame that was sent.

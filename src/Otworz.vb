@@ -736,7 +736,7 @@ Ponownie1:
             ' messages meanwhile so the window keeps repainting.
             CzasStart = DateAndTime.Timer
 Jeszcze_raz:
-            If (CzasStart + 10) > DateAndTime.Timer Then
+            If (CzasStart + 10) > DateAndTime.Timer AndAlso DateAndTime.Timer >= CzasStart - 1 Then
                 Application.DoEvents()
                 ' Receivedata reads only one datagram per press. A reply that is too short or does
                 ' not start with EB leaves the loop waiting out the rest of the 10 seconds.

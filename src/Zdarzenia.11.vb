@@ -154,7 +154,7 @@ Partial Public Class Zdarzenia
             ' wait ends at once.
             CzasStart = DateAndTime.Timer
 
-            Do While CzasStart + 2 > DateAndTime.Timer
+            Do While CzasStart + 2 > DateAndTime.Timer AndAlso DateAndTime.Timer >= CzasStart - 1
                 ' Keeps the form responsive and lets the receiver's data be seen while polling.
                 System.Windows.Forms.Application.DoEvents()
 

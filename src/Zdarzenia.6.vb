@@ -92,7 +92,7 @@ Zlicz_Sume_Kontrolna:
         ' Timer counts seconds since midnight and CzasStart rounds it to a whole second, so each
         ' attempt waits about 1.5 to 2.5 seconds. A start of 10.6 becomes 11 and the wait ends at
         ' 13.
-        Do Until (CzasStart + 2) <= DateAndTime.Timer
+        Do Until (CzasStart + 2) <= DateAndTime.Timer OrElse DateAndTime.Timer < CzasStart - 1
             System.Windows.Forms.Application.DoEvents()
             ' Odliczanie only advances while at least 36 characters remain from it, so a match
             ' always has all the bytes Od1A to Od18A read.

@@ -134,9 +134,8 @@ Partial Public Class Zdarzenia
     ''' </summary>
     Private Sub Ustaw_czas_jedna()
         On Error Resume Next
-        ' LIKE with a trailing % is a prefix match, so Ktora = 1 also matches 10 to 19. Only the
-        ' first row returned is read, and there is no ORDER BY.
-        Dim sSQL As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "%' "
+        ' LIKE with no wildcard matches the exact Num, so Ktora = 1 does not also match 10 to 19.
+        Dim sSQL As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "' "
         Blad_Odczytu_Danych = "nie"
         Dim db As New ADODB.Connection
         db.Open(Zmienne_publiczne.string_bazy)
@@ -246,7 +245,7 @@ Partial Public Class Zdarzenia
     Private Sub Sprawdz_jedna()
         On Error Resume Next
         Blad_Odczytu_Danych = "nie"
-        Dim sSQL As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "%' "
+        Dim sSQL As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "' "
         Dim db As New ADODB.Connection
         db.Open(Zmienne_publiczne.string_bazy)
         Dim rs As New ADODB.Recordset

@@ -280,7 +280,7 @@ Partial Public Class Drukowanie_karty
     ''' Saves the one text field open for editing to its own row of foto, then closes editing for
     ''' all text fields.
     ''' </summary>
-    Private Sub Klawisz_Te_Koniec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Teksty_Zapisz.Click
+    Private Sub Klawisz_Teksty_Zapisz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Teksty_Zapisz.Click
         On Error Resume Next
         '******************* Zapisanie wpisanego tekstu do bazy
         Dim con3 As New ADODB.Connection    'zapisanie do bazy

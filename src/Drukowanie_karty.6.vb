@@ -7,7 +7,7 @@ Partial Public Class Drukowanie_karty
     ''' field is marked by which of T9 to T16 is enabled. The checks run from 9 to 16 and the first
     ''' enabled box wins, so each click writes only one row.
     ''' </summary>
-    Private Sub Klawisz_Da_Zapisz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Dane_Zapisz.Click
+    Private Sub Klawisz_Dane_Zapisz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Dane_Zapisz.Click
         ' Any failing step jumps to Blad, so the panel reset and reload below happen only when
         ' the write went through.
         On Error GoTo Blad
@@ -201,7 +201,7 @@ Blad:
     End Sub
 
     ''' <summary>
-    ''' Opens the photo settings panel. Its values are saved by Klawisz_Zd_Koniec_Click.
+    ''' Opens the photo settings panel. Its values are saved by Klawisz_Zdjecie_Zapisz_Click.
     ''' </summary>
     Private Sub K0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles K0.Click
         On Error Resume Next
@@ -212,7 +212,7 @@ Blad:
     ''' Saves the photo settings. The photo is the row with Num 0, and only Stan, X and Y are stored
     ''' for it. It has no font, size or style.
     ''' </summary>
-    Private Sub Klawisz_Zd_Koniec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Zdjecie_Zapisz.Click
+    Private Sub Klawisz_Zdjecie_Zapisz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Zdjecie_Zapisz.Click
         On Error GoTo Blad
         ' The panel is hidden first, so it closes even when a later step fails.
         frmZdjecie.Visible = False

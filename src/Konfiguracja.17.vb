@@ -247,7 +247,7 @@ Petla:
 
     End Sub
 
-    Private Sub AktywacjaWyl_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles AktywacjaWyl.Click
+    Private Sub AktywacjaWyl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AktywacjaWyl.Click
 
         On Error Resume Next
         cboWejscie.Enabled = False
@@ -258,7 +258,7 @@ Petla:
         cboWyjscie.Text = ""
     End Sub
 
-    Private Sub AktywacjaUSB_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles AktywacjaUSB.Click
+    Private Sub AktywacjaUSB_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AktywacjaUSB.Click
 
         On Error Resume Next
         cboWejscie.Enabled = True

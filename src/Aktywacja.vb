@@ -687,7 +687,7 @@ Public Class Aktywacja
         Dim Cnn As New Connection
         Cnn.Open(string_bazy)
         Dim rsZal As New Recordset
-        rsZal.ActiveConnection = Cnn : rsZal.Open(a, Cnn, 3, 3)
+        rsZal.ActiveConnection = Cnn : rsZal.Open(a, Cnn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         txtOsoba.Visible = True
         txtOsoba.Text = rsZal.Fields("Nazwisko").Value & " " & rsZal.Fields("Imie").Value
         '------------------------------------------------------------------------------      Zdjęcie pracownika
@@ -729,9 +729,9 @@ Public Class Aktywacja
         '------------------------------------------------------------------------------      Programowanie
         Dim Zapytanie As String = "SELECT * FROM gate ORDER By Lp"
         Dim rsGate As New Recordset
-        rsGate.ActiveConnection = Cnn : rsGate.Open(Zapytanie, Cnn, 3, 3)
-        ' RecordCount gives a usable count here only because the recordset is opened with cursor
-        ' type 3 (static). A forward-only cursor reports -1.
+        rsGate.ActiveConnection = Cnn : rsGate.Open(Zapytanie, Cnn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
+        ' RecordCount gives a usable count here only because the recordset is opened with a
+        ' static cursor. A forward-only cursor reports -1.
         Tasma.Maximum = rsGate.RecordCount
         Tasma.Value = 0
         rsGate.Close()
@@ -745,7 +745,7 @@ Public Class Aktywacja
           ' than one row, sets Ktora to 999 and ends the pass. A gap in the numbering therefore
           ' leaves every later line unprogrammed.
           Dim KtoraTekst As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "' ORDER By Lp"
-          rsGate_Do_Ustawienia.ActiveConnection = Cnn : rsGate_Do_Ustawienia.Open(KtoraTekst, Cnn, 3, 3)
+          rsGate_Do_Ustawienia.ActiveConnection = Cnn : rsGate_Do_Ustawienia.Open(KtoraTekst, Cnn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
           If rsGate_Do_Ustawienia.RecordCount = 1 Then
             TypBR = rsGate_Do_Ustawienia.Fields("Typ").Value
             TransmBR = rsGate_Do_Ustawienia.Fields("Transmisja").Value
@@ -826,7 +826,7 @@ Public Class Aktywacja
         Dim Cnn As New Connection
         Cnn.Open(string_bazy)
         Dim rsZal As New Recordset
-        rsZal.ActiveConnection = Cnn : rsZal.Open(a, Cnn, 3, 3)
+        rsZal.ActiveConnection = Cnn : rsZal.Open(a, Cnn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         txtOsoba.Visible = True
         txtOsoba.Text = rsZal.Fields("Nazwisko").Value & " " & rsZal.Fields("Imie").Value
         '------------------------------------------------------------------------------      Zdjęcie pracownika
@@ -863,7 +863,7 @@ Public Class Aktywacja
         '------------------------------------------------------------------------------      Programowanie
         Dim Zapytanie As String = "SELECT * FROM gate ORDER By Lp"
         Dim rsGate As New Recordset
-        rsGate.ActiveConnection = Cnn : rsGate.Open(Zapytanie, Cnn, 3, 3)
+        rsGate.ActiveConnection = Cnn : rsGate.Open(Zapytanie, Cnn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         Tasma.Maximum = rsGate.RecordCount
         Tasma.Value = 0
         rsGate.Close()
@@ -874,7 +874,7 @@ Public Class Aktywacja
           Dim rsGate_Do_Ustawienia As New Recordset
           Par6 = ""
           Dim KtoraTekst As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Ktora & "' ORDER By Lp"
-          rsGate_Do_Ustawienia.ActiveConnection = Cnn : rsGate_Do_Ustawienia.Open(KtoraTekst, Cnn, 3, 3)
+          rsGate_Do_Ustawienia.ActiveConnection = Cnn : rsGate_Do_Ustawienia.Open(KtoraTekst, Cnn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
           If rsGate_Do_Ustawienia.RecordCount = 1 Then
             TypBR = rsGate_Do_Ustawienia.Fields("Typ").Value
             TransmBR = rsGate_Do_Ustawienia.Fields("Transmisja").Value

@@ -14,12 +14,10 @@ Partial Public Class Drukowanie_karty
         Baza.Open(string_bazy)
         Dim Tabela As New ADODB.Recordset
         Tabela.ActiveConnection = Baza
-        ' Cursor type 3 is a static cursor and lock type 3 is optimistic locking. The static
-        ' cursor supports the MoveNext walk below.
-        Tabela.Open(Polecenie_sql, Baza, 3, 3)
-        ' State 0 means the recordset is closed, which is what remains when Open failed under On
-        ' Error Resume Next.
-        If Tabela.State = "0" Then
+        ' The static cursor supports the MoveNext walk below.
+        Tabela.Open(Polecenie_sql, Baza, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
+        ' A closed recordset is what remains when Open failed under On Error Resume Next.
+        If Tabela.State = ADODB.ObjectStateEnum.adStateClosed Then
             MsgBox("Nie można otworzyć tabeli Foto", MsgBoxStyle.Critical, "Zalvanix")
             Baza.Close()
             Baza = Nothing

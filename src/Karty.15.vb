@@ -114,8 +114,8 @@ Partial Public Class Karty
 
         Dim CIS As Integer
         CIS = MsgBox("Czy chcesz wpisać takie same uprawnienia" & Chr(13) & Chr(10) & "jakie posiada: " & czyta, MsgBoxStyle.OkCancel, "Zalvanix")
-        ' MsgBox returns 1 only for OK. Cancel or closing the box leaves before any change.
-        If CIS <> "1" Then
+        ' Cancel or closing the box leaves before any change.
+        If CIS <> MsgBoxResult.Ok Then
             connection.Close()
             Exit Sub
         End If

@@ -206,8 +206,7 @@ Partial Public Class Karty
         POLACZENIE.Open(Zmienne_publiczne.string_bazy)
         Dim polecenie3 As New ADODB.Recordset
         polecenie3.ActiveConnection = POLACZENIE
-        ' 3, 3 are adOpenStatic and adLockOptimistic.
-        polecenie3.Open(SQL, POLACZENIE, 3, 3)
+        polecenie3.Open(SQL, POLACZENIE, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
 
         TypBR = polecenie3.Fields("Typ").Value
         RodzajBR = polecenie3.Fields("Par2").Value
@@ -359,7 +358,7 @@ Partial Public Class Karty
         SQL2 = "SELECT * FROM zaloga WHERE [Lp] LIKE '" & Autonumer & "' ORDER BY Lp"
         Dim polecenie2 As New ADODB.Recordset
         polecenie2.ActiveConnection = POLACZENIE
-        polecenie2.Open(SQL2, POLACZENIE, 3, 3)
+        polecenie2.Open(SQL2, POLACZENIE, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         ' Each gate has its own column in zaloga, named "L" plus the gate number. For example,
         ' gate 5 reads L5.
         Uprawnienia = polecenie2.Fields("L" & Ktora).Value
@@ -421,7 +420,7 @@ Partial Public Class Karty
         POLACZENIE.Open(Zmienne_publiczne.string_bazy)
         Dim polecenie As New ADODB.Recordset
         polecenie.ActiveConnection = POLACZENIE
-        polecenie.Open(SQL, POLACZENIE, 3, 3)
+        polecenie.Open(SQL, POLACZENIE, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
 
         ' RecordCount is only filled because the cursor is static. The loop alone would also stop
         ' on an empty result.

@@ -362,8 +362,7 @@ Partial Public Class Karty
 
         wynik = MsgBox("Czy chcesz usunąć kartę z urządzenia", MsgBoxStyle.OkCancel, "Zalvanix")
 
-        ' MsgBox returns 1 for OK.
-        If wynik = "1" Then
+        If wynik = MsgBoxResult.Ok Then
 
             'wstawić uprawnienia do tabeli
 
@@ -467,7 +466,7 @@ Partial Public Class Karty
 
         wynik = MsgBox("Czy chcesz wpisać karty i uprawnienia do pamięci kontrolera?", MsgBoxStyle.OkCancel, "Zalvanix")
 
-        If wynik = "1" Then
+        If wynik = MsgBoxResult.Ok Then
 
             Ramka_Wykaz.Visible = True
             Wpisywany_rekord.Enabled = True

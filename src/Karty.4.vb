@@ -24,8 +24,8 @@ Partial Public Class Karty
         Dim odpowiedz As Integer
         odpowiedz = MsgBox("Czy chcesz sprawdzić zgodność zapisów w pamięci kontrolera i bazie programu?", MsgBoxStyle.OkCancel, "Zalvanix")
 
-        ' OK returns 1 in an OkCancel box, and Cancel leaves before the controller is read.
-        If odpowiedz = "1" Then GoTo odpowiedzTAK
+        ' Cancel leaves before the controller is read.
+        If odpowiedz = MsgBoxResult.Ok Then GoTo odpowiedzTAK
         Exit Sub
 odpowiedzTAK:
 

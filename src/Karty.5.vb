@@ -78,7 +78,7 @@ Partial Public Class Karty
                                             ' Any character outside 0-9, A-F and a-f aborts the
                                             ' save here, before L1. The form stays in edit mode so
                                             ' the number can be corrected.
-                                            MsgBox("Dopuszczalne znaki 0,1,2,3,4,5,6,7,8,9,A,B,C,D,E,F", 16, "Zalvanix")
+                                            MsgBox("Dopuszczalne znaki 0,1,2,3,4,5,6,7,8,9,A,B,C,D,E,F", MsgBoxStyle.Critical, "Zalvanix")
                                             Exit Sub
                                         End If
                                     End If
@@ -147,7 +147,7 @@ Partial Public Class Karty
                                                     Karta = "F" & Mid(Zmienna, i + 1, 8 - i)
                                                 End If
                                             Else
-                                                MsgBox("Dopuszczalne znaki 0,1,2,3,4,5,6,7,8,9,A,B,C,D,E,F", 16, "Zalvanix")
+                                                MsgBox("Dopuszczalne znaki 0,1,2,3,4,5,6,7,8,9,A,B,C,D,E,F", MsgBoxStyle.Critical, "Zalvanix")
                                                 Exit Sub
                                             End If
                                         End If
@@ -208,7 +208,7 @@ Partial Public Class Karty
 
             If Czy_takaKarta = "nie" Then
             Else
-                MsgBox("W wykazie jest już karta o takim numerze, posiada ją " & Czy_takaKarta, 16, "Zalvanix")
+                MsgBox("W wykazie jest już karta o takim numerze, posiada ją " & Czy_takaKarta, MsgBoxStyle.Critical, "Zalvanix")
                 ' The jump skips the save but still runs the reset below, so the typed data is not
                 ' stored and the form returns to browse mode.
                 GoTo L1
@@ -365,7 +365,7 @@ L1:
         TabelaZa.RowsDefaultCellStyle.SelectionBackColor = Color.White
 
         If Jaka_czynnosc = "nowa" AndAlso Czy_takaKarta = "nie" Then
-            MsgBox("Karta została wpisana do bazy w komputerze, aby mogła otwierać drzwi konieczne jest wpisanie jej do pamięci urządzeń " & vbCrLf & "Prosze wskazać kolejno linie a nastepnie wcisnąć klawisz Wpisz kartę", 64, "Zalvanix")
+            MsgBox("Karta została wpisana do bazy w komputerze, aby mogła otwierać drzwi konieczne jest wpisanie jej do pamięci urządzeń " & vbCrLf & "Prosze wskazać kolejno linie a nastepnie wcisnąć klawisz Wpisz kartę", MsgBoxStyle.Information, "Zalvanix")
         End If
         ' Clearing the mode means the next save is treated as an edit unless a new record is
         ' started again.
@@ -385,7 +385,7 @@ L1:
         If RodzajCzytnika = "3" Then
             Czytnik_kart_USB_odczyt_karty()
         Else
-            MsgBox("Czytnik kart nie jest zainstalowany", 16, "Zalvanix")
+            MsgBox("Czytnik kart nie jest zainstalowany", MsgBoxStyle.Critical, "Zalvanix")
         End If
         ' A short read or an all-zero value is treated as no card. Both end in the "cannot read
         ' card" message below.
@@ -396,7 +396,7 @@ L1:
         Tasma.Value = 0
 
         If Not Len(KartaX) = 8 Then
-            MsgBox("Nie można odczytać karty", 64, "Zalvanix")
+            MsgBox("Nie można odczytać karty", MsgBoxStyle.Information, "Zalvanix")
             Exit Sub
         End If
         Karta = KartaX
@@ -441,7 +441,7 @@ L1:
 
         TabelaZa.RowsDefaultCellStyle.SelectionBackColor = Color.White
         If Czyjestkarta = "nie" Then
-            MsgBox("Brak takiej karty w zestawieniu", 64, "Zalvanix")
+            MsgBox("Brak takiej karty w zestawieniu", MsgBoxStyle.Information, "Zalvanix")
         End If
 
     End Sub

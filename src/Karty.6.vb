@@ -8,8 +8,8 @@ Partial Public Class Karty
         On Error Resume Next
         Dim Pytanie1 As Integer
         Pytanie1 = MsgBox("Czy zablokować wszystkie karty, którym upłynął termin ważności", MsgBoxStyle.YesNo, "Zalvanix")
-        ' MsgBox returns 7 for No, and answering No leaves every card unchanged.
-        If Pytanie1 = 7 Then Exit Sub
+        ' Answering No leaves every card unchanged.
+        If Pytanie1 = MsgBoxResult.No Then Exit Sub
 
         Dim Baza_Zaloga As New ADODB.Connection
         Dim Tab_Zaloga As ADODB.Recordset

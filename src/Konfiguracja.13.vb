@@ -163,8 +163,7 @@ Bit:
         RS = New ADODB.Recordset
 
         RS.ActiveConnection = cn
-        ' 3, 3 are adOpenStatic and adLockOptimistic.
-        RS.Open(sql, cn, 3, 3)
+        RS.Open(sql, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
 
         'Czytanie
         While (RS.EOF = False)
@@ -191,7 +190,7 @@ koniec:
         cn.Close()
         Exit Sub
 Blad:
-        If cn IsNot Nothing AndAlso cn.State <> 0 Then cn.Close()
+        If cn IsNot Nothing AndAlso cn.State <> ADODB.ObjectStateEnum.adStateClosed Then cn.Close()
         MsgBox(Err.Description, MsgBoxStyle.Critical, "Zalvanix")
     End Sub
 
@@ -236,8 +235,8 @@ Blad:
         Dim ok As Int32 = 0
         ok = MsgBox("UWAGA:" & vbNewLine & "program skasuje pamięć kart kontrolera" & vbNewLine & _
                     "konieczne będzie ponowne wpisanie kart", MsgBoxStyle.OkCancel, "Zalvanix")
-        ' 1 is the OK result; Cancel leaves the card memory untouched.
-        If ok = 1 Then
+        ' Cancel leaves the card memory untouched.
+        If ok = MsgBoxResult.Ok Then
             X_Kasowanie_Kart() ' Kasowanie kart 
         End If
     End Sub

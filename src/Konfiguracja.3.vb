@@ -500,8 +500,8 @@ Jump2:
 
         Dim Odpowiedz As Integer = 0
         Odpowiedz = MsgBox("Czy chcesz usunąc ostatnią linię", vbOKCancel, "Zalvanix")
-        ' 1 is the OK button's return value. Cancel leaves the table unchanged.
-        If Odpowiedz = 1 Then
+        ' Cancel leaves the table unchanged.
+        If Odpowiedz = MsgBoxResult.Ok Then
             '-------------------------------------------------------------------
             Dim Rejestr_table As String = "SELECT * FROM gate ORDER By Lp"
             Dim Rejestr_cnt As ADODB.Connection = New Connection

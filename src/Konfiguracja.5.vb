@@ -88,9 +88,9 @@ Partial Public Class Konfiguracja
 
             Dim iOdp As String
             iOdp = MsgBox("Czy zwora na płytce jest w pozycji PROG ?", MsgBoxStyle.OkCancel, "Zalvanix")
-            ' MsgBox returns Cancel as 2, which matches "2" here; Cancel skips both the device and
-            ' the database steps but still resets Ktora at KONIEC.
-            If iOdp = "2" Then
+            ' Cancel skips both the device and the database steps but still resets Ktora at
+            ' KONIEC.
+            If iOdp = MsgBoxResult.Cancel Then
                 GoTo KONIEC
             End If
 

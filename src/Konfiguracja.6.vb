@@ -20,7 +20,7 @@ Partial Public Class Konfiguracja
         Dim Paczka As New Recordset
         ' Cursor 3 and lock 3 are adOpenStatic and adLockOptimistic. Only the current row, the
         ' lowest Lp, is written.
-        Paczka.ActiveConnection = Baza : Paczka.Open(SQL, Baza, 3, 3)
+        Paczka.ActiveConnection = Baza : Paczka.Open(SQL, Baza, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         If zdarzenia_Rcp_Txt.Checked Then
             Paczka.Fields("CzytaProgram").Value = "TRX"
         ElseIf zdarzenia_DS3000.Checked Then

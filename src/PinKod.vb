@@ -63,7 +63,7 @@ Public Class PinKod
         Dim RSSQLSTR1 As New ADODB.Recordset
         RSSQLSTR1.ActiveConnection = CONN1
         RSSQLSTR1.Open(SQL1TXT, CONN1, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
-        While RSSQLSTR1.State = 1 AndAlso Not RSSQLSTR1.EOF
+        While RSSQLSTR1.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not RSSQLSTR1.EOF
             ' Only this first load shows surname and first name. F1 and search list surname only.
             TabelaZA.Rows.Add(RSSQLSTR1.Fields("Lp").Value, RSSQLSTR1.Fields("Nazwisko").Value & " " & RSSQLSTR1.Fields("Imie").Value, RSSQLSTR1.Fields("Dzial").Value, RSSQLSTR1.Fields("PinStatus").Value, RSSQLSTR1.Fields("Lp").Value)
             RSSQLSTR1.MoveNext()
@@ -87,11 +87,11 @@ Public Class PinKod
         Dim CONN1 As New ADODB.Connection
         CONN1.Open(string_bazy)
         ' 1 is ADO's open state. When the connection fails, the form keeps the values reset above.
-        If CONN1.State = "1" Then
+        If CONN1.State = ADODB.ObjectStateEnum.adStateOpen Then
             Dim RSSQLSTR1 As New ADODB.Recordset
             RSSQLSTR1.ActiveConnection = CONN1
             RSSQLSTR1.Open(SQL1TXT, CONN1, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
-            If RSSQLSTR1.State = "1" Then
+            If RSSQLSTR1.State = ADODB.ObjectStateEnum.adStateOpen Then
                 If RSSQLSTR1.RecordCount > 0 Then
                     Dim PinStatus As String = "X"
                     PinStatus = RSSQLSTR1.Fields("PinStatus").Value
@@ -145,9 +145,9 @@ Public Class PinKod
         Dim KeyCode As Short = eventArgs.KeyCode
         Dim Shift As Short = eventArgs.KeyData \ &H10000
 
-        ' KeyPreview is on, so these keys work from any control. F1 (112) lists everyone, F2 (113)
-        ' lists people with a level, and F5 (116) empties the grid.
-        If KeyCode = 112 Then
+        ' KeyPreview is on, so these keys work from any control. F1 lists everyone, F2 lists
+        ' people with a level, and F5 empties the grid.
+        If KeyCode = Keys.F1 Then
             TabelaZA.RowsDefaultCellStyle.SelectionBackColor = Color.White
             TabelaZA.Rows.Clear()
             TabelaZA.Refresh()
@@ -157,13 +157,13 @@ Public Class PinKod
             Dim RSSQLSTR1 As New ADODB.Recordset
             RSSQLSTR1.ActiveConnection = CONN1
             RSSQLSTR1.Open(SQL1TXT, CONN1, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
-            While RSSQLSTR1.State = 1 AndAlso Not RSSQLSTR1.EOF
+            While RSSQLSTR1.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not RSSQLSTR1.EOF
                 TabelaZA.Rows.Add(RSSQLSTR1.Fields("Lp").Value, RSSQLSTR1.Fields("Nazwisko").Value, RSSQLSTR1.Fields("Dzial").Value, RSSQLSTR1.Fields("PinStatus").Value, RSSQLSTR1.Fields("Lp").Value)
                 RSSQLSTR1.MoveNext()
             End While
             RSSQLSTR1.Close()
             CONN1.Close()
-        ElseIf KeyCode = 113 Then
+        ElseIf KeyCode = Keys.F2 Then
             TabelaZA.RowsDefaultCellStyle.SelectionBackColor = Color.White
             TabelaZA.Rows.Clear()
             TabelaZA.Refresh()
@@ -190,19 +190,19 @@ Public Class PinKod
             CONN1.Close()
             CONN1 = Nothing
             RSSQLSTR1 = Nothing
-        ElseIf KeyCode = 116 Then
+        ElseIf KeyCode = Keys.F5 Then
             TabelaZA.RowsDefaultCellStyle.SelectionBackColor = Color.White
             TabelaZA.Rows.Clear()
             TabelaZA.Refresh()
-        ElseIf KeyCode = 33 Then
+        ElseIf KeyCode = Keys.PageUp Then
             TabelaZA.Focus()
             TabelaZA.RowsDefaultCellStyle.SelectionBackColor = Color.White
-        ElseIf KeyCode = 34 Then
+        ElseIf KeyCode = Keys.PageDown Then
             TabelaZA.Focus()
             TabelaZA.RowsDefaultCellStyle.SelectionBackColor = Color.White
-        ElseIf KeyCode = 40 Then
+        ElseIf KeyCode = Keys.Down Then
             TabelaZA.RowsDefaultCellStyle.SelectionBackColor = Color.White
-        ElseIf KeyCode = 38 Then
+        ElseIf KeyCode = Keys.Up Then
             TabelaZA.RowsDefaultCellStyle.SelectionBackColor = Color.White
         End If
     End Sub
@@ -222,11 +222,11 @@ Public Class PinKod
         Dim CONN1 As New ADODB.Connection
         CONN1.Open(string_bazy)
 
-        If CONN1.State = "1" Then
+        If CONN1.State = ADODB.ObjectStateEnum.adStateOpen Then
             RSSQLSTR1 = New ADODB.Recordset
             RSSQLSTR1.ActiveConnection = CONN1
             RSSQLSTR1.Open(SQL1TXT, CONN1, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
-            If RSSQLSTR1.State = "1" Then
+            If RSSQLSTR1.State = ADODB.ObjectStateEnum.adStateOpen Then
                 If RSSQLSTR1.RecordCount > 0 Then
                     While Not RSSQLSTR1.EOF
                         TabelaZA.Rows.Add(RSSQLSTR1.Fields("Lp").Value, RSSQLSTR1.Fields("Nazwisko").Value, RSSQLSTR1.Fields("Dzial").Value, RSSQLSTR1.Fields("PinStatus").Value, RSSQLSTR1.Fields("Lp").Value)

@@ -193,9 +193,9 @@ Partial Public Class Start
         CnA = New ADODB.Connection
         CnA = New Connection
         CnA.Open(Zmienne_publiczne.string_bazy)
-        ' State 0 means Open failed and the error was skipped. A working connection reports 1.
+        ' A closed connection means Open failed and the error was skipped.
         Wynik_A = CnA.State
-        If Wynik_A = 0 Then
+        If Wynik_A = ADODB.ObjectStateEnum.adStateClosed Then
             MsgBox("Brak dostępu do bazy danych", MsgBoxStyle.Critical, "Zalvanix")
             CnA.Close()
             ' Wynik_A is reused here for the Yes/No answer. Answering No ends the program.
@@ -253,15 +253,15 @@ Partial Public Class Start
         Dim RsA As ADODB.Recordset
         RsA = New ADODB.Recordset
         RsA.ActiveConnection = CnA
-        ' A table is probed by opening it by name. State 1 means it exists, and 0 means the open
-        ' failed.
+        ' A table is probed by opening it by name. An open state means it exists, and a closed
+        ' one means the open failed.
         RsA.Open("gate", CnA, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
         Wynik_A = RsA.State
         RsA.Close()
 
         ' If gate is missing and tworzenie_baz.txt is gone, the jump to noconnect ends the
         ' program. It also skips deleting the marker.
-        If Wynik_A = 0 Then
+        If Wynik_A = ADODB.ObjectStateEnum.adStateClosed Then
             If (My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "/DS3000/tworzenie_baz.txt") = False) Then
                 MsgBox("Brak tabeli gate - nie można jej utworzyć ponieważ brakuje pliku tworzenie_baz.txt" & vbCrLf & "Jeżeli tabela istnieje proszę ją udostępnić dla tego użytkownika.", MsgBoxStyle.Critical, "Zalvanix")
                 GoTo noconnect
@@ -297,7 +297,7 @@ Partial Public Class Start
             CnA.Execute(sql_DodajTabeleA)
         End If
         ' koniec
-        Wynik_A = 0
+        Wynik_A = ADODB.ObjectStateEnum.adStateClosed
         ' Sprawdzenie czy istnieje tabela info jeżeli nie to stworzenie tabeli
         Dim RsD As ADODB.Recordset
         RsD = New ADODB.Recordset
@@ -401,7 +401,7 @@ Partial Public Class Start
         Me.Refresh()
 
         ' A new info table gets one empty row.
-        If Wynik_A = 0 Then
+        If Wynik_A = ADODB.ObjectStateEnum.adStateClosed Then
             Dim sql_utworz_info As Object
             sql_utworz_info = "CREATE TABLE info (" _
                   + "Lp int IDENTITY," _
@@ -418,8 +418,7 @@ Partial Public Class Start
                     & "Opis_F NVarChar(50) NULL)"
             CnA.Execute(sql_utworz_info)
             Sleep(100)
-            ' 3, 3 are adOpenStatic and adLockOptimistic.
-            RsD.Open("info", CnA, 3, 3)
+            RsD.Open("info", CnA, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
             RsD.AddNew()
             RsD.Update()
             RsD.Close()
@@ -433,7 +432,7 @@ Partial Public Class Start
         Wynik_A = RsB.State
         ' Only an existing zaloga is upgraded. When it is missing, Wynik_A stays 0 and the table
         ' is created further down with KD, RCP and Przepustki already present.
-        If RsB.State = 1 Then
+        If RsB.State = ADODB.ObjectStateEnum.adStateOpen Then
             ' Sprawdzenie czy istnieje tabela zaloga pole Uwagi , jeżeli nie to stworzenie go
             CzyTabBazaB = RsB.Fields("Uwagi").Name
             If CzyTabBazaB <> "Uwagi" Then
@@ -519,7 +518,7 @@ Partial Public Class Start
 
         RsB.Close()
         ' Wynik_A still holds the zaloga state read before the upgrade block.
-        If Wynik_A = 0 Then
+        If Wynik_A = ADODB.ObjectStateEnum.adStateClosed Then
             If (My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "/DS3000/tworzenie_baz.txt") = False) Then
                 MsgBox("Brak tabeli zaloga - nie można jej utworzyć ponieważ brakuje pliku tworzenie_baz.txt" & vbCrLf & "Jeżeli tabela istnieje proszę ją udostępnić dla tego użytkownika.", MsgBoxStyle.Critical, "Zalvanix")
                 GoTo noconnect
@@ -574,7 +573,7 @@ Partial Public Class Start
         RsF.Open("raport", CnA, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
         Wynik_A = RsF.State
         RsF.Close()
-        If Wynik_A = 0 Then
+        If Wynik_A = ADODB.ObjectStateEnum.adStateClosed Then
             If (My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "/DS3000/tworzenie_baz.txt") = False) Then
                 MsgBox("Brak tabeli raport - nie można jej utworzyć ponieważ brakuje pliku tworzenie_baz.txt" & vbCrLf & "Jeżeli tabela istnieje proszę ją udostępnić dla tego użytkownika.", MsgBoxStyle.Critical, "Zalvanix")
                 GoTo noconnect
@@ -601,7 +600,7 @@ Partial Public Class Start
         Wynik_A = RsA1.State
         RsA1.Close()
         ' Unlike the other tables, dzial is created without checking for tworzenie_baz.txt.
-        If Wynik_A = 0 Then
+        If Wynik_A = ADODB.ObjectStateEnum.adStateClosed Then
             Dim sql_DodajTabeleZ As Object
             sql_DodajTabeleZ = "CREATE TABLE dzial (" _
             + "Lp int IDENTITY," _
@@ -616,7 +615,7 @@ Partial Public Class Start
         RsF1.Open("foto", CnA, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         Wynik_A = RsF1.State
         RsF1.Close()
-        If Wynik_A = 0 Then
+        If Wynik_A = ADODB.ObjectStateEnum.adStateClosed Then
             If (My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "/DS3000/tworzenie_baz.txt") = False) Then
                 MsgBox("Brak tabeli foto - nie można jej utworzyć ponieważ brakuje pliku tworzenie_baz.txt" & vbCrLf & "Jeżeli tabela istnieje proszę ją udostępnić dla tego użytkownika.", MsgBoxStyle.Critical, "Zalvanix")
                 GoTo noconnect

@@ -30,7 +30,7 @@ Partial Public Class Start
         Dim sql As String = "SELECT * FROM zaloga WHERE [PinKarta] = '" & Replace(KartaX, "'", "''") & "' ORDER BY Lp"
         rs = New ADODB.Recordset
         rs.ActiveConnection = cn
-        rs.Open(sql, cn, 3, 3)
+        rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         If rs.RecordCount = 1 Then
             If ("A" & rs.Fields("PinStatus").Value) = "A" Then
             Else
@@ -128,7 +128,7 @@ Partial Public Class Start
             End If
             Dim rs As New ADODB.Recordset
             rs.ActiveConnection = cn
-            rs.Open(sday, cn, 3, 3)
+            rs.Open(sday, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
             If rs.RecordCount = 1 Then
                 If ("A" & rs.Fields("PinKod").Value) = ("A" & SzyfrowaniePin("1000" + CInt(rs.Fields("Lp").Value))) Then
                     TimerPinKod.Enabled = False
@@ -267,7 +267,7 @@ Partial Public Class Start
             sday = "SELECT * FROM zaloga ORDER BY Lp"
             rs = New ADODB.Recordset
             rs.ActiveConnection = cn
-            rs.Open(sday, cn, 0, 3)
+            rs.Open(sday, cn, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
             Do Until rs.EOF = True
                 If "P" & rs.Fields("PinKod").Value = "P" & SzyfrowaniePin(TextNowyPin.Text) Then
                     PowtarzaPin = "powtarza"
@@ -288,7 +288,7 @@ Partial Public Class Start
             sday = "SELECT * FROM zaloga WHERE [Lp] LIKE '" & Autonumer & "' ORDER BY Lp"
             rs = New ADODB.Recordset
             rs.ActiveConnection = cn
-            rs.Open(sday, cn, 3, 3)
+            rs.Open(sday, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
             Osoba_zalogowana_nazwisko = rs.Fields("Nazwisko").Value & " " & rs.Fields("Imie").Value
             Osoba_zalogowana_kod = rs.Fields("Lp").Value
             Osoba_zalogowana_dzial = rs.Fields("Dzial").Value

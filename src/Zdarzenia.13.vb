@@ -192,8 +192,7 @@ Z:      Tasma.Value = 0
         connection.Open(string_bazy)
         recordset = New ADODB.Recordset
         recordset.ActiveConnection = connection
-        ' 3, 3 are adOpenStatic and adLockOptimistic.
-        recordset.Open(sql, connection, 3, 3)
+        recordset.Open(sql, connection, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         If Err.Number <> 0 Then
             connection.Close()
             Exit Sub

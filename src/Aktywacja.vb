@@ -12,7 +12,7 @@ Public Class Aktywacja
   ''' <summary>
   ''' 999 marks no current line; the programming loops also use it to end.
   ''' </summary>
-  Private Ktora As Integer = CInt("999")
+  Private Ktora As Integer = 999
   Private RodzajCzytnika As String
   Private CzytnikKart As String = ""
   Private PortUSB, PortCz, Port As String
@@ -68,7 +68,7 @@ Public Class Aktywacja
     On Error Resume Next
     If Mid(ComWejscie, 1, 3) <> "COM" Then Exit Sub
 
-    Od1 = CInt("0") : Od2 = CInt("0") : Od3 = CInt("0") : Od4 = CInt("0") : Od5 = CInt("0") : Od6 = CInt("0") : Od7 = CInt("0") : Od8 = CInt("0")
+    Od1 = 0 : Od2 = 0 : Od3 = 0 : Od4 = 0 : Od5 = 0 : Od6 = 0 : Od7 = 0 : Od8 = 0
     PortWejscie.PortName = ComWejscie
     PortWejscie.Open()
     Dim a As String
@@ -95,7 +95,7 @@ Public Class Aktywacja
     On Error Resume Next
     If Mid(ComWyjscie, 1, 3) <> "COM" Then Exit Sub
 
-    Od1 = CInt("0") : Od2 = CInt("0") : Od3 = CInt("0") : Od4 = CInt("0") : Od5 = CInt("0") : Od6 = CInt("0") : Od7 = CInt("0") : Od8 = CInt("0")
+    Od1 = 0 : Od2 = 0 : Od3 = 0 : Od4 = 0 : Od5 = 0 : Od6 = 0 : Od7 = 0 : Od8 = 0
     PortWyjscie.PortName = ComWyjscie
     PortWyjscie.Open()
     Dim a As String
@@ -123,7 +123,7 @@ Public Class Aktywacja
     On Error Resume Next
     If Mid(ComWejscie, 1, 3) <> "COM" Then Exit Sub
 
-    Od1 = CInt("0") : Od2 = CInt("0") : Od3 = CInt("0") : Od4 = CInt("0") : Od5 = CInt("0") : Od6 = CInt("0") : Od7 = CInt("0") : Od8 = CInt("0")
+    Od1 = 0 : Od2 = 0 : Od3 = 0 : Od4 = 0 : Od5 = 0 : Od6 = 0 : Od7 = 0 : Od8 = 0
     PortWejscie.PortName = ComWejscie
     PortWejscie.Open()
     Dim a As String
@@ -142,7 +142,7 @@ Public Class Aktywacja
     On Error Resume Next
     If Mid(ComWyjscie, 1, 3) <> "COM" Then Exit Sub
 
-    Od1 = CInt("0") : Od2 = CInt("0") : Od3 = CInt("0") : Od4 = CInt("0") : Od5 = CInt("0") : Od6 = CInt("0") : Od7 = CInt("0") : Od8 = CInt("0")
+    Od1 = 0 : Od2 = 0 : Od3 = 0 : Od4 = 0 : Od5 = 0 : Od6 = 0 : Od7 = 0 : Od8 = 0
     PortWyjscie.PortName = ComWyjscie
     PortWyjscie.Open()
     Dim a As String
@@ -166,7 +166,7 @@ Public Class Aktywacja
     On Error Resume Next
     Przyszlo_LAN = ""
     Blad_Odczytu_Danych = "nie"
-    Dim Licznik As Integer = CInt("0")
+    Dim Licznik As Integer = 0
     Do
       Od1 = 0 : Od2 = 0 : Od3 = 0 : Od4 = 0 : Od5 = 0 : Od6 = 0 : Od7 = 0 : Od8 = 0 : Od9 = 0 : Od10 = 0 : Od11 = 0 : Od12 = 0 : Od13 = 0 : Od14 = 0 : Od15 = 0 : Od16 = 0 : Od17 = 0 : Od18 = 0
       Od1A = "" : Od2A = "" : Od3A = "" : Od4A = "" : Od5A = "" : Od6A = "" : Od7A = "" : Od8A = "" : Od9A = "" : Od10A = "" : Od11A = "" : Od12A = ""
@@ -188,7 +188,7 @@ Public Class Aktywacja
       receiver.Start()
       Dim data() As Byte = System.Text.Encoding.Default.GetBytes(Wiadomosc)
       Client.Send(data, data.Length, endpoint)
-      Dim m As Integer = CInt("0")
+      Dim m As Integer = 0
       ' CzasStart is an Integer, so Timer is rounded when stored. The wait therefore lasts roughly
       ' 1.5 to 2.5 seconds rather than exactly 2.
       CzasStart = DateAndTime.Timer
@@ -227,7 +227,7 @@ Public Class Aktywacja
       ' Od17 and Od18 must equal the CRC recomputed over Od1A..Od16A. Up to 11 sends are made
       ' (Licznik 0 to 10), 500 ms apart, before Blad_Odczytu_Danych becomes "tak".
       If Od17 = CRC_H And Od18 = CRC_L Then
-        Licznik = CInt("0")
+        Licznik = 0
         Exit Do
       Else
         If Licznik >= 10 Then
@@ -249,9 +249,9 @@ Public Class Aktywacja
     Blad_Odczytu_Danych = "nie"
     ' Licznik counts down from 4, giving at most five sends. The progress bar shows attempts used
     ' as 4 - Licznik, e.g. 1 after the first failure.
-    Dim Licznik As Integer = CInt("4")
+    Dim Licznik As Integer = 4
     Tasma.Maximum = 4
-    Tasma.Value = CInt("0")
+    Tasma.Value = 0
     Do
       Od1 = 0 : Od2 = 0 : Od3 = 0 : Od4 = 0 : Od5 = 0 : Od6 = 0 : Od7 = 0 : Od8 = 0 : Od9 = 0 : Od10 = 0 : Od11 = 0 : Od12 = 0 : Od13 = 0 : Od14 = 0 : Od15 = 0 : Od16 = 0 : Od17 = 0 : Od18 = 0 : Od19 = 0 : Od20 = 0 : Od21 = 0 : Od22 = 0 : Od23 = 0 : Od24 = 0 : Od25 = 0
       Od1A = "" : Od2A = "" : Od3A = "" : Od4A = "" : Od5A = "" : Od6A = "" : Od7A = "" : Od8A = "" : Od9A = "" : Od10A = "" : Od11A = "" : Od12A = ""
@@ -735,7 +735,7 @@ Public Class Aktywacja
         Tasma.Maximum = rsGate.RecordCount
         Tasma.Value = 0
         rsGate.Close()
-        Ktora = CInt("0")
+        Ktora = 0
         Do
           txtInfo.Text = "programowanie - LINIA &" & Ktora
           txtInfo.Refresh()
@@ -753,7 +753,7 @@ Public Class Aktywacja
             StatusBR = rsGate_Do_Ustawienia.Fields("Status").Value
             Par6 = (rsGate_Do_Ustawienia.Fields("Par6").Value)
           Else
-            Ktora = CInt("999")
+            Ktora = 999
           End If
           rsGate_Do_Ustawienia.Close()
           Autonumer = rsZal.Fields("Lp").Value
@@ -761,7 +761,7 @@ Public Class Aktywacja
           Ktora_L = "L" & CStr(Ktora)
           Uprawnienia = "" & rsZal.Fields(Ktora_L).Value
           If Len(Uprawnienia) < 8 Then Uprawnienia = "00002400"         'uprawnienia do 12-tej mgd
-          If Ktora <> CDbl("999") Then                                                'sprawdzamy data na ostatni bajt ekspandera (linia na ktorej stoimy)
+          If Ktora <> 999 Then                                                'sprawdzamy data na ostatni bajt ekspandera (linia na ktorej stoimy)
             Tasma.Value = Tasma.Value + 1
             ' Only lines whose Par6 is "1" are programmed. Other lines still advance the progress
             ' bar and Ktora.
@@ -867,7 +867,7 @@ Public Class Aktywacja
         Tasma.Maximum = rsGate.RecordCount
         Tasma.Value = 0
         rsGate.Close()
-        Ktora = CInt("0")
+        Ktora = 0
         Do
           txtInfo.Text = "programowanie - LINIA &" & Ktora
           txtInfo.Refresh()
@@ -882,7 +882,7 @@ Public Class Aktywacja
             StatusBR = rsGate_Do_Ustawienia.Fields("Status").Value
             Par6 = (rsGate_Do_Ustawienia.Fields("Par6").Value)
           Else
-            Ktora = CInt("999")
+            Ktora = 999
           End If
           rsGate_Do_Ustawienia.Close()
           Autonumer = rsZal.Fields("Lp").Value
@@ -890,7 +890,7 @@ Public Class Aktywacja
           Ktora_L = "L" & CStr(Ktora)
           Uprawnienia = "" & rsZal.Fields(Ktora_L).Value
           If Len(Uprawnienia) < 8 Then Uprawnienia = "00002400"          'uprawnienia do 12-tej mgd
-          If Ktora <> CDbl("999") Then                                                'sprawdzamy data na ostatni bajt ekspandera (linia na ktorej stoimy)
+          If Ktora <> 999 Then                                                'sprawdzamy data na ostatni bajt ekspandera (linia na ktorej stoimy)
             ' On exit every programmed line is sent FFFFFFFF in place of the card number. The real
             ' number was already logged above, and Karta stays FFFFFFFF for the rest of the pass.
             Karta = "FFFFFFFF"

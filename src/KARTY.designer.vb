@@ -219,8 +219,8 @@ Partial Class Karty
     Private StatusBR As String
     Private TypBR As String
     Private RodzajBR As String
-    Private Ktora As Integer = CInt("999")
-    Private Autonumer As Integer = CInt("99999")
+    Private Ktora As Integer = 999
+    Private Autonumer As Integer = 99999
     Private Karta As String
     Private Uprawnienia As String
     Private AdrHI As Integer

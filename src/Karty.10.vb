@@ -11,7 +11,7 @@ Partial Class Karty
 
         ' Declared above the retry point, so it keeps counting across attempts: the first send
         ' plus up to 10 retries makes at most 11 sends.
-        Dim Licznik As Integer = "0"
+        Dim Licznik As Integer = 0
         Tasma.Maximum = 11
         Tasma.Value = 0
 325:    Od1 = 0
@@ -86,7 +86,7 @@ Partial Class Karty
         sendbytes1 = System.Text.Encoding.Default.GetBytes(Sciaga)
         Client.Send(sendbytes1, sendbytes1.Length, target1)
 
-        Dim Licznik_znakow_karty As Integer = "0"
+        Dim Licznik_znakow_karty As Integer = 0
         ' CzasStart is an Integer, so the seconds from Timer are rounded and the 2-second window
         ' lasts between about 1.5 and 2.5 seconds.
         CzasStart = Microsoft.VisualBasic.Timer

@@ -17,9 +17,9 @@ Partial Public Class Karty
         Dim sendbytes As [Byte]()
         ' This is the number of retries left. It counts down 4, 3, 2, 1, 0, so there are five
         ' sends in all.
-        Dim Raz_jest_dobrze As Integer = "4"
+        Dim Raz_jest_dobrze As Integer = 4
         Me.Tasma.Maximum = 4
-        Me.Tasma.Value = "0"
+        Me.Tasma.Value = 0
 1:
         Od1 = 0
         Od2 = 0

@@ -33,11 +33,11 @@ Partial Public Class Karty
                     Autonumer = CInt(Ab0.Fields("Lp").Value)
                     Karta = CStr(Ab0.Fields("NumKarty").Value)
                     Uprawnienia = "00002400"
-                    Dim Gate As Integer = "0"
+                    Dim Gate As Integer = 0
                     ' Walks gate numbers 0, 1, 2… and stops at the first number with no gate row,
                     ' or at the first B5 controller, so gates after that point are not reached.
                     Do
-                        Tasma.Value = "0"
+                        Tasma.Value = 0
                         Dim Wyraz2 As String = "SELECT * FROM gate WHERE [Num] LIKE '" & Gate & "'"
                         Dim Ab1 As New ADODB.Recordset
                         With Ab1
@@ -59,12 +59,12 @@ Partial Public Class Karty
                             Ab0.Fields(Nazwa).Value = "00002400"
                             Ab0.Update()
                         Else
-                            Ktora = "999"
+                            Ktora = 999
                         End If
                         Ab1.Close()
-                        If Ktora <> "999" And TypBR <> "B5" Then
+                        If Ktora <> 999 And TypBR <> "B5" Then
                             Wpisanie_jednej_karty_do_jednego_sterownika()
-                            Tasma.Value = "0"
+                            Tasma.Value = 0
                         Else
                             Exit Do
                         End If
@@ -147,7 +147,7 @@ Blad:
             Obiekt = Okienko.OpenFile()
             If Not (Obiekt Is Nothing) Then
                 ' Only the .xls filter sets the path; without a path no export runs.
-                If Okienko.FilterIndex = "1" Then
+                If Okienko.FilterIndex = 1 Then
                     Scieszka_do_XLS = Okienko.FileName
                 End If
                 Obiekt.Close()
@@ -200,7 +200,7 @@ Blad:
                   "RCP NVarChar(3) NULL," & _
                   "Przepustki NVarChar(3) NULL"
         ' One L column per row of the Parametr grid; these must match the L0…Ln columns in zaloga.
-        For i As Integer = "0" To (Parametr.RowCount - 1)
+        For i As Integer = 0 To (Parametr.RowCount - 1)
             Tabelka = Tabelka & ",L" & i & " NVarChar(8) NULL"
         Next
         ' Excel sheet names are addressed as tables with a trailing $.
@@ -260,7 +260,7 @@ Blad:
                 Ab.Fields(18).Value = ""
                 Ab.Fields(19).Value = Ab_pytanie.Fields("RCP").Value
                 Ab.Fields(20).Value = Ab_pytanie.Fields("Przepustki").Value
-                For i As Integer = "0" To (Parametr.RowCount - 1)
+                For i As Integer = 0 To (Parametr.RowCount - 1)
                     Dim Pole As Object = (21 + i)
                     Ab.Fields(Pole).Value = Ab_pytanie.Fields("L" & i).Value
                 Next

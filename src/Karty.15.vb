@@ -89,7 +89,7 @@ Partial Public Class Karty
     ''' </summary>
     Private Sub Klawisz_Identyczne_Wpisz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Identyczne_Wpisz.Click
         On Error GoTo Blad_Identyczne
-        If Len(edycjaIdentyczneText.Text) = "0" Then
+        If Len(edycjaIdentyczneText.Text) = 0 Then
             MsgBox("Proszę wpisać Lp z tabeli po lewej stronie.", MsgBoxStyle.Critical, "Zalvanix")
             Exit Sub
         End If
@@ -147,7 +147,7 @@ Partial Public Class Karty
         NumeracjaBR.Open(sqlZapytanieNumeracjaBR, connection, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
 
         Tasma.Maximum = NumeracjaBR.RecordCount + 1
-        Tasma.Value = "0"
+        Tasma.Value = 0
 
         Do While Not NumeracjaBR.EOF
             Ktora = NumeracjaBR.Fields("Num").Value

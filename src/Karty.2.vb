@@ -105,7 +105,7 @@ Partial Public Class Karty
                 POLACZENIE.Close()
             Else
                 If My.Computer.FileSystem.FileExists(Zmienne_publiczne.FolderPlikow & "/Import/import.xls") = True Then
-                    Dim Odpowiedz As Integer = "0"
+                    Dim Odpowiedz As Integer = 0
                     Odpowiedz = MsgBox("Czy chcesz importować dane z pliku C:\Zalvanix\Import\import.xls", MsgBoxStyle.YesNo, "Zalvanix")
                     If Odpowiedz = MsgBoxResult.Yes Then
                         Importowanie_XLS()
@@ -147,7 +147,7 @@ Partial Public Class Karty
         Ramka_tydzien.Visible = False
         Ramka_pomieszczenia.Visible = False
         ' 999 marks that no gate has been picked since this person was selected.
-        Ktora = "999"
+        Ktora = 999
         ' With chJednakowe checked, the day, hour and room settings are kept, so the same settings
         ' carry over to the next person.
         If chJednakowe.Checked = False Then
@@ -214,25 +214,25 @@ Partial Public Class Karty
         If TypBR = "E4" Then
             Ramka_pomieszczenia.Visible = True
             Pom_0.Text = polecenie3.Fields("Ln0").Value
-            If Len(Pom_0.Text) = "0" Then
+            If Len(Pom_0.Text) = 0 Then
                 Pom_0.Visible = False
             Else
                 Pom_0.Visible = True
             End If
             Pom_1.Text = polecenie3.Fields("Ln1").Value
-            If Len(Pom_1.Text) = "0" Then
+            If Len(Pom_1.Text) = 0 Then
                 Pom_1.Visible = False
             Else
                 Pom_1.Visible = True
             End If
             Pom_2.Text = polecenie3.Fields("Ln2").Value
-            If Len(Pom_2.Text) = "0" Then
+            If Len(Pom_2.Text) = 0 Then
                 Pom_2.Visible = False
             Else
                 Pom_2.Visible = True
             End If
             Pom_3.Text = polecenie3.Fields("Ln3").Value
-            If Len(Pom_3.Text) = "0" Then
+            If Len(Pom_3.Text) = 0 Then
                 Pom_3.Visible = False
             Else
                 Pom_3.Visible = True
@@ -247,49 +247,49 @@ Partial Public Class Karty
             If TypBR = "C0" Or TypBR = "CD" Then
                 Ramka_pomieszczenia.Visible = True
                 Pom_0.Text = polecenie3.Fields("Ln0").Value
-                If Len(Pom_0.Text) = "0" Then
+                If Len(Pom_0.Text) = 0 Then
                     Pom_0.Visible = False
                 Else
                     Pom_0.Visible = True
                 End If
                 Pom_1.Text = polecenie3.Fields("Ln1").Value
-                If Len(Pom_1.Text) = "0" Then
+                If Len(Pom_1.Text) = 0 Then
                     Pom_1.Visible = False
                 Else
                     Pom_1.Visible = True
                 End If
                 Pom_2.Text = polecenie3.Fields("Ln2").Value
-                If Len(Pom_2.Text) = "0" Then
+                If Len(Pom_2.Text) = 0 Then
                     Pom_2.Visible = False
                 Else
                     Pom_2.Visible = True
                 End If
                 Pom_3.Text = polecenie3.Fields("Ln3").Value
-                If Len(Pom_3.Text) = "0" Then
+                If Len(Pom_3.Text) = 0 Then
                     Pom_3.Visible = False
                 Else
                     Pom_3.Visible = True
                 End If
                 Pom_4.Text = polecenie3.Fields("Ln4").Value
-                If Len(Pom_4.Text) = "0" Then
+                If Len(Pom_4.Text) = 0 Then
                     Pom_4.Visible = False
                 Else
                     Pom_4.Visible = True
                 End If
                 Pom_5.Text = polecenie3.Fields("Ln5").Value
-                If Len(Pom_5.Text) = "0" Then
+                If Len(Pom_5.Text) = 0 Then
                     Pom_5.Visible = False
                 Else
                     Pom_5.Visible = True
                 End If
                 Pom_6.Text = polecenie3.Fields("Ln6").Value
-                If Len(Pom_6.Text) = "0" Then
+                If Len(Pom_6.Text) = 0 Then
                     Pom_6.Visible = False
                 Else
                     Pom_6.Visible = True
                 End If
                 Pom_7.Text = polecenie3.Fields("Ln7").Value
-                If Len(Pom_7.Text) = "0" Then
+                If Len(Pom_7.Text) = 0 Then
                     Pom_7.Visible = False
                 Else
                     Pom_7.Visible = True
@@ -306,7 +306,7 @@ Partial Public Class Karty
 
                 ' This local hides the field only inside this branch. At the L column lookup
                 ' below, Ktora is the gate number again.
-                Dim Ktora As Integer = "0"
+                Dim Ktora As Integer = 0
                 Ktora = polecenie3.Fields("HI").Value
 
                 ' HI of 0 or 1 keeps all eight rooms. HI of 2 hides the odd rooms Pom_1, Pom_3,

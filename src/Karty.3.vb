@@ -232,7 +232,7 @@ Partial Public Class Karty
 
             ' With no single matching gate row, Ktora is moved outside 0 to 250, so the next
             ' action asks for a line again.
-            Ktora = "999"
+            Ktora = 999
         End If
         rs1.Close()
         db1.Close()
@@ -514,7 +514,7 @@ Partial Public Class Karty
 
             ' Persons are walked by consecutive Lp from 1. The first Lp with no row ends the
             ' upload, so the list must be numbered without gaps.
-            Autonumer = "1"
+            Autonumer = 1
 
             Odpowiedz = "tak"
 
@@ -580,12 +580,12 @@ Partial Public Class Karty
                     End If
                 Else
                     ' 99999 marks that no row was found and ends the loop below.
-                    Autonumer = "99999"
+                    Autonumer = 99999
                 End If
 
                 rs2.Close()
 
-                If Autonumer <> "99999" Then
+                If Autonumer <> 99999 Then
 
                     ' The field shows the current Lp, so with numbering from 1 its last value is
                     ' the count reported at the end.

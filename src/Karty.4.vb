@@ -95,11 +95,11 @@ odpowiedzTAK:
             Else
                 ' 99999 is used only as a marker that no single row matched, and it sends the loop
                 ' to Koniec below.
-                Autonumer = "99999"
+                Autonumer = 99999
             End If
             RS_Zmiana.Close()
 
-            If Autonumer = "99999" Then
+            If Autonumer = 99999 Then
                 GoTo Koniec
             End If
 

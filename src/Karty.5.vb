@@ -401,7 +401,7 @@ L1:
         End If
         Karta = KartaX
         ' The search starts from no person, as Wyczyść leaves it, so a card nobody has finds no one.
-        Autonumer = CInt("99999")
+        Autonumer = 99999
         Wypelnianie_rubryk_szukanie_numer_karty()
 
         TabelaZa.Rows.Clear()

@@ -108,11 +108,11 @@ Partial Public Class Karty
         TabelaZa.RowsDefaultCellStyle.SelectionBackColor = Color.White()
         TabelaZa.Refresh()
         ' Autonumer is 99999 and Ktora is 999 while nothing is selected.
-        Autonumer = CInt("99999")
+        Autonumer = 99999
 
         Parametr.RowsDefaultCellStyle.SelectionBackColor = Color.White()
         Parametr.Refresh()
-        Ktora = CInt("999")
+        Ktora = 999
         szukajNazwisko.Text = ""
         ' Hours are reset to 00 to 24, with every day and every Pom box cleared.
         Odgodz.Text = "00"

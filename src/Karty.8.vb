@@ -18,9 +18,9 @@ Partial Public Class Karty
         Blad_Odczytu_Danych = "nie"
 
         Dim data As Byte() 'bufor nadawczy
-        Dim Licznik As Integer = "0"
+        Dim Licznik As Integer = 0
         Tasma.Maximum = 11
-        Tasma.Value = "0"
+        Tasma.Value = 0
 
 ponow:
         ' Reset on every attempt so a reply parsed on an earlier attempt cannot pass the CRC check
@@ -113,7 +113,7 @@ ponow:
         data = Encoding.Default.GetBytes(SendString) 'zamiana na tablice bajtow
 
         Client.Send(data, data.Length, iep)   'wysylanie do klienta 
-        Dim IleZnakow As Integer = "0"
+        Dim IleZnakow As Integer = 0
 
         ' Timer is seconds since midnight, and CzasStart is rounded to a whole number, so the wait
         ' lasts between 1.5 and 2.5 seconds.

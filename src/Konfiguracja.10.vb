@@ -16,7 +16,7 @@ Partial Public Class Konfiguracja
         ' The read error is set only after the fifth fails.
         Proby = "4"
         Tasma.Maximum = 4
-        Tasma.Value = "0"
+        Tasma.Value = 0
         Do
             Od1 = 0
             Od2 = 0

@@ -19,10 +19,10 @@ Partial Public Class Konfiguracja
         Przyszlo_LAN = ""
         Blad_Odczytu_Danych = "nie"
         Dim sendBytes As [Byte]()
-        Dim Licznik As Integer = "0"
+        Dim Licznik As Integer = 0
         ' Four steps match the four possible attempts.
         Tasma.Maximum = 4
-        Tasma.Value = "0"
+        Tasma.Value = 0
         Do
 
             ' Cleared on every attempt so that fields parsed on an earlier attempt cannot pass the

@@ -13,7 +13,7 @@ Partial Public Class Konfiguracja
         Przyszlo_LAN = ""
         Blad_Odczytu_Danych = "nie"
         Dim Pakiet_LAN_Out As Byte()
-        Dim Licznik As Integer = "0" 'ilość przekręceń
+        Dim Licznik As Integer = 0 'ilość przekręceń
 
         Do
             Od1 = 0
@@ -77,7 +77,7 @@ Partial Public Class Konfiguracja
             RecThread.Start()
             Pakiet_LAN_Out = System.Text.Encoding.Default.GetBytes(LAN)
             Zmienne_publiczne.Client.Send(Pakiet_LAN_Out, Pakiet_LAN_Out.Length, IPEndPoint) 'wysłanie bajtów na w. w. ip i port 
-            Dim j As Integer = "0"
+            Dim j As Integer = 0
             CzasStart = DateAndTime.Timer
             Do Until CzasStart + 2 <= DateAndTime.Timer OrElse DateAndTime.Timer < CzasStart - 1
                 Application.DoEvents()

@@ -12,11 +12,11 @@ Partial Public Class Konfiguracja
         On Error Resume Next
         Blad_Odczytu_Danych = "nie"
         ' Counts down from 4 to 0, so the attempts run with ma = 4, 3, 2, 1 and 0, five in all.
-        Dim ma As Integer = "4"
+        Dim ma As Integer = 4
         Dim b As Byte()
         ' The maximum equals the starting ma, so the bar fills as the retries are used up.
         Tasma.Maximum = 4
-        Tasma.Value = "0"
+        Tasma.Value = 0
 
 
         Do

@@ -33,7 +33,7 @@ Partial Public Class Konfiguracja
         ' s of waiting plus 4 x 0.5 s of sleep, about 12 s.
         Ile = 4
         Tasma.Maximum = 4
-        Tasma.Value = "0"
+        Tasma.Value = 0
         '-------------------------------------------------------------------------------------------
         While True
             Od1 = 0 : Od2 = 0 : Od3 = 0 : Od4 = 0 : Od5 = 0 : Od6 = 0 : Od7 = 0 : Od8 = 0 : Od9 = 0

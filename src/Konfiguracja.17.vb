@@ -23,7 +23,7 @@ Partial Public Class Konfiguracja
         Proby = "4"     'liczba powtórzeń
         koniecPetli = CInt(Proby)
         Tasma.Maximum = 4
-        Tasma.Value = "0"
+        Tasma.Value = 0
 Petla:
         ' Reset every reply field on each attempt so bytes from an earlier attempt can never pass
         ' the checksum test below.
@@ -140,7 +140,7 @@ Petla:
                 GoTo Petla
             End If
         End If
-        Tasma.Value = "0"
+        Tasma.Value = 0
 
 
     End Sub
@@ -338,7 +338,7 @@ Petla:
         rs.Close()
         connect1.Close()
         MsgBox("Raporty zostały usunięte", MsgBoxStyle.Information, "Zalvanix")
-        Tasma.Value = "0"
+        Tasma.Value = 0
     End Sub
 
 

@@ -27,9 +27,8 @@ Partial Public Class Konfiguracja
             ' only its path is kept.
             WriteStream = Plik.OpenFile()
             If Not (WriteStream Is Nothing) Then
-                ' Only one filter exists, so this check passes whenever a file was chosen. The
-                ' string "1" is converted for the comparison.
-                If Plik.FilterIndex = "1" Then
+                ' Only one filter exists, so this check passes whenever a file was chosen.
+                If Plik.FilterIndex = 1 Then
                     Scieszka_do_XLS = Plik.FileName
                 End If
                 WriteStream.Close()

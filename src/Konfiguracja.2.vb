@@ -19,7 +19,7 @@ Partial Public Class Konfiguracja
         Frame2440.Visible = False           'ramka dla DS-2440
         ' Integer field, so "999" is stored as 999. This is outside 0..250, so if reading the cell
         ' below fails, the whole check is skipped.
-        Ktora = "999"
+        Ktora = 999
         Tasma.Value = 0
         ' The grid is disabled while one line is checked, so a click cannot start a second check.
         ' It is enabled again at the end.
@@ -39,7 +39,7 @@ Partial Public Class Konfiguracja
         Od11A = "" : Od12A = "" : Od13A = "" : Od14A = "" : Od15A = "" : Od16A = "" : Od17A = "" : Od18A = ""
 
         Klawisz_Zmien_IP.Visible = True
-        Ktora = "999"
+        Ktora = 999
 
         ' "XX" is not "LAN", so if the record cannot be read no network test is made.
         AdresBR = "XX" : TransmBR = "XX" : NazwaBR = "XX" : StatusBR = "XX" : TypBR = "XX"

@@ -563,7 +563,7 @@ Jump2:
         Frame2405.Visible = False
         Frame2440.Visible = False
 
-        Ktora = "999" 'żądanie nowego testu
+        Ktora = 999 'żądanie nowego testu
         Exit Sub
     End Sub
 

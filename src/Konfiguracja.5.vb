@@ -370,7 +370,7 @@ KONIEC:
 
         ' Resetting to 999, outside 0 to 250, makes the next call fall back to the centrala row
         ' unless a gate is chosen again.
-        Ktora = "999"
+        Ktora = 999
     End Sub
 
 End Class

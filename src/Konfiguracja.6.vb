@@ -60,7 +60,7 @@ Partial Public Class Konfiguracja
 
         ' One first send plus up to three retries gives four steps.
         Tasma.Maximum = 4
-        Tasma.Value = "1"
+        Tasma.Value = 1
 
 PONOW_WYSLANIE:
         ' Clearing the reply values stops a previous attempt's bytes from passing the check after

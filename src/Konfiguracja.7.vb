@@ -14,7 +14,7 @@ Partial Public Class Konfiguracja
         ' failure, and the fifth failure sets the error flag.
         Ile_prob = "4"
         Tasma.Maximum = 4
-        Tasma.Value = "0"
+        Tasma.Value = 0
         Do
             ' Reset on every attempt, so fields from an earlier reply cannot pass the checksum
             ' test.

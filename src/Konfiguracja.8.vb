@@ -14,10 +14,10 @@ Partial Public Class Konfiguracja
         Przyszlo_LAN = ""
         Blad_Odczytu_Danych = "nie"
         Dim Buffer() As Byte
-        Dim Koniec As Integer = "0"
+        Dim Koniec As Integer = 0
         ' The bar goes to 1 after sending and back to 0 when the wait ends.
         Tasma.Maximum = 3 'ustawiane na sztywno
-        Tasma.Value = "0"
+        Tasma.Value = 0
         ' Cleared so that a run with no reply does not keep the previous reply's values.
         Od1 = 0
         Od2 = 0

@@ -20,7 +20,7 @@ Partial Public Class Konfiguracja
         Y = "0"
 
         Me.Tasma.Maximum = 3
-        Me.Tasma.Value = "0"
+        Me.Tasma.Value = 0
 
         While 1 = 1
             Od1 = 0 : Od2 = 0 : Od3 = 0 : Od4 = 0 : Od5 = 0 : Od6 = 0 : Od7 = 0 : Od8 = 0

@@ -180,10 +180,10 @@ Partial Public Class Konfiguracja
     Private Nazwa7 As String
     Private Aktywacja As String
     ''' <summary>
-    ''' CInt converts the string at run time when the form object is constructed, so the field
-    ''' starts at 999. Any code that treats 999 as its starting state relies on this initialiser.
+    ''' The field starts at 999. Any code that treats 999 as its starting state relies on this
+    ''' initialiser.
     ''' </summary>
-    Private Ktora As Integer = CInt("999")
+    Private Ktora As Integer = 999
     Private RodzajCzytnika As String
     ''' <summary>
     ''' This starts as an empty string rather than Nothing, so Length and other String members can

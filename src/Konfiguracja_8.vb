@@ -18,7 +18,7 @@ Partial Public Class Konfiguracja
 		Me.Refresh()
 
 		'konfiguracja aktywacje kart
-		Ktora = "999"
+		Ktora = 999
 		' The card activation frame is only ever made visible here, never hidden, so it depends on
 		' the file existing when the form opens.
 		If My.Computer.FileSystem.FileExists(FolderPlikow & "/DS3000/" & "aktywacja_kart.txt") = True Then

@@ -104,10 +104,10 @@ Public Class Otworz
     Private TypBR As String
     Private RodzajBR As String
     ''' <summary>
-    ''' 999 means no gate is selected; the string is converted to Integer.
+    ''' 999 means no gate is selected.
     ''' </summary>
-    Private Ktora As Integer = "999"
-    Private Autonumer As Integer = "99999"
+    Private Ktora As Integer = 999
+    Private Autonumer As Integer = 99999
     '--------CCITT-----------
     Private CRC_H As Short                           'pierwsza część kodu CCITT 0-255
     Private CRC_L As Short                           'druga część kodu CCITT 0-255
@@ -565,7 +565,7 @@ Ponownie1:
         ' Status B marks a disconnected gate. The selection goes back to 999 and TypBR is emptied,
         ' so the open button takes the branch that checks for 999 and refuses.
         If StatusBR = "B" Then
-            Ktora = "999"
+            Ktora = 999
             TypBR = ""
             TransmBR = ""
             AdresBR = ""
@@ -821,7 +821,7 @@ Jeszcze_raz:
 
         Else
             ' 999 is the no-selection value, set at start and when a disconnected gate is picked.
-            If Ktora = "999" Then
+            If Ktora = 999 Then
                 MsgBox("Proszę wskazać linie", MsgBoxStyle.Critical, "Zalvanix")
                 Exit Sub
             End If
@@ -912,7 +912,7 @@ Jeszcze_raz:
             Informacja.Refresh()
             ' Only this branch clears the selection, so the row must be picked again before the
             ' next press. The E5/E0 branch keeps Ktora.
-            Ktora = "999"
+            Ktora = 999
 
         End If
 

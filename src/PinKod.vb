@@ -3,12 +3,12 @@
 ''' under On Error Resume Next, so a failed database step is skipped and the handler carries on.
 ''' </summary>
 Public Class PinKod
-    Dim PozycjaBazy As Integer = "0"
+    Dim PozycjaBazy As Integer = 0
     ''' <summary>
     ''' 99999 is the "nobody picked" marker. Klawisz_Zmiany refuses to start an edit while it holds
     ''' this value, and save, cancel and close put it back.
     ''' </summary>
-    Dim Autonumer As Integer = "99999"
+    Dim Autonumer As Integer = 99999
     Dim RodzajCzytnika As String
     Dim CzytnikKart As String
     Dim PortCz As String
@@ -242,7 +242,7 @@ Public Class PinKod
     End Sub
     Private Sub Klawisz_Zmiany_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Zmiany.Click
         On Error Resume Next
-        If Autonumer = "99999" Then
+        If Autonumer = 99999 Then
             MsgBox("Proszę wskazać osobę", vbCritical, "Zalvanix")
             Exit Sub
         End If
@@ -255,7 +255,7 @@ Public Class PinKod
         On Error Resume Next
         ' A level other than "no access" cannot be saved without a PIN. txtPin is cleared whenever
         ' a row is clicked, so changing a level always means issuing a new temporary PIN.
-        If Len(txtPin.Text) = "0" And StatusPinBrakDostepu.Checked = False Then
+        If Len(txtPin.Text) = 0 And StatusPinBrakDostepu.Checked = False Then
             MsgBox("Proszę nacisnąć klawisz >>Tymczasowy pin<<", vbCritical, "Zalvanix")
             Exit Sub
         End If
@@ -339,7 +339,7 @@ Public Class PinKod
         frmPin.Enabled = False
         frmPin.BackColor = SystemColors.Control
         ' The selection is reset so the next edit needs a fresh pick from the grid.
-        Autonumer = "99999"
+        Autonumer = 99999
     End Sub
     Private Sub Klawisz_Anuluj_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Anuluj.Click
         On Error Resume Next
@@ -354,7 +354,7 @@ Public Class PinKod
         StatusPinBrakDostepu.Refresh()
         Logowanie_karta.Checked = False
         Logowanie_karta.Refresh()
-        Autonumer = "99999"
+        Autonumer = 99999
         TabelaZA.RowsDefaultCellStyle.SelectionBackColor = Color.White
         TabelaZA.RowsDefaultCellStyle.SelectionForeColor = Color.Black
     End Sub
@@ -404,7 +404,7 @@ Public Class PinKod
         Logowanie_karta.Refresh()
         ' The grid and selection are cleared before closing so a reopened form starts empty.
         TabelaZA.Rows.Clear()
-        Autonumer = "99999"
+        Autonumer = 99999
         Me.Close()
     End Sub
     Private Sub Klawisz_Tymczasowy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Tymczasowy.Click

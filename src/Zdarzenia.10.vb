@@ -18,7 +18,7 @@ Partial Public Class Zdarzenia
         Blad_Odczytu_Danych = "nie"
         Licznik = "0"
         Tasma.Maximum = 11
-        Tasma.Value = "0"
+        Tasma.Value = 0
 TEST:
         Od1 = 0
         Od2 = 0

@@ -17,11 +17,11 @@ Partial Public Class Zdarzenia
         Blad_Odczytu_Danych = "nie"
 
 
-        ' Retries left. Option Strict Off lets the string convert to 4.
-        Dim i As Integer = "4"
+        ' Retries left.
+        Dim i As Integer = 4
         ' Matches the retry count, so the bar fills as retries are used up.
         Tasma.Maximum = 4
-        Tasma.Value = "0"
+        Tasma.Value = 0
         Do
             Od1 = 0
             Od2 = 0

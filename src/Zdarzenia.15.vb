@@ -408,7 +408,7 @@ Partial Public Class Zdarzenia
                         ' Autonumer is shared with the export section. It is reset to the "99999"
                         ' sentinel for every record, so a previous record's employee is never
                         ' reused when no row matches.
-                        Autonumer = "99999"
+                        Autonumer = 99999
 
                         Dim stara2 As ADODB.Recordset
                         Dim sql As String
@@ -950,7 +950,7 @@ Or "A" & rs.Fields("Zdarz6").Value = "A" & kod_pomoc Or "A" & rs.Fields("Zdarz7"
                         czy_ela2 = ""
                         ' Reset to the sentinel so that a record with no matching employee is not
                         ' exported under the previous record's number.
-                        Autonumer = "99999"
+                        Autonumer = 99999
                         Dim stara2 As ADODB.Recordset
                         Dim sql As String
                         sql = "SELECT * FROM zaloga WHERE [NumKarty] LIKE '" & Replace(d_card, "'", "''") & "' OR [PopKarta] LIKE '" & Replace(d_card, "'", "''") & "' OR [NumKarty] LIKE '" & Replace(Mid(d_card, 1, 8), "'", "''") & "' OR [PopKarta] LIKE '" & Replace(Mid(d_card, 1, 8), "'", "''") & "' "
@@ -1019,7 +1019,7 @@ Or "A" & rs.Fields("Zdarz6").Value = "A" & kod_pomoc Or "A" & rs.Fields("Zdarz7"
 
                                 ' Skips unrecognised lanes, and cards with no zaloga row, since
                                 ' those still hold the sentinel.
-                                If kod_przejscia = "XX" Or Autonumer = "99999" Then
+                                If kod_przejscia = "XX" Or Autonumer = 99999 Then
                                 Else
                                     'dane lokacji numer
                                     Dim ziomek As DateTime
@@ -1140,7 +1140,7 @@ Or "A" & rs.Fields("Zdarz6").Value = "A" & kod_pomoc Or "A" & rs.Fields("Zdarz7"
                                 nowa = Nothing
                                 ' Same rule as for E4 export: unrecognised lanes and unknown
                                 ' employees write no line.
-                                If kod_przejscia = "XX" Or Autonumer = "99999" Then
+                                If kod_przejscia = "XX" Or Autonumer = 99999 Then
                                 Else
 
                                     'dane lokacji numer

@@ -24,7 +24,7 @@ Partial Public Class Zdarzenia
 
         ' 999 means no line is selected. The three buttons then act on all lines, and each handler
         ' resets Ktora to 999 when it finishes.
-        Ktora = "999"
+        Ktora = 999
 
         Port = GetSetting(My.Application.Info.Title, "Properties", "Port", "")
         PortUSB = GetSetting(My.Application.Info.Title, "Properties", "PortUSB", "")
@@ -187,7 +187,7 @@ Partial Public Class Zdarzenia
 
         On Error Resume Next
         ' With no selection, the line list is rebuilt before every line is read.
-        If Ktora = "999" Then
+        If Ktora = 999 Then
             Wpisz_nazwy_bramek()
             Czytanie_wszystkich_linii()
         Else
@@ -210,17 +210,17 @@ Partial Public Class Zdarzenia
 
         ' The selection is dropped after every action, so the next click acts on all lines again
         ' unless a row is clicked first.
-        Ktora = "999"
+        Ktora = 999
 
         ' This resets the progress bar for the next action.
-        Tasma.Value = "0"
+        Tasma.Value = 0
 
     End Sub
 
     Private Sub Klawisz_Sprawdz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Sprawdz.Click
         On Error Resume Next
         ' With no selection, the line list is rebuilt before every line is checked.
-        If Ktora = "999" Then
+        If Ktora = 999 Then
 
             Wpisz_nazwy_bramek()
             Sprawdz_wszystkie()
@@ -239,15 +239,15 @@ Partial Public Class Zdarzenia
         Klawisz_Sprawdz.Text = "Sprawdź wszystkie"
         Klawisz_Czytaj_wszystkie.text = "Czytaj wszystkie"
         Klawisz_Ustaw_czas.text = "Ustaw czas - wszystkie"
-        Ktora = "999"
-        Tasma.Value = "0"
+        Ktora = 999
+        Tasma.Value = 0
 
     End Sub
 
     Private Sub Klawisz_Ustaw_czas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Ustaw_czas.Click
         On Error Resume Next
         ' With no selection, the line list is rebuilt before the clock is set on every line.
-        If Ktora = "999" Then
+        If Ktora = 999 Then
             Wpisz_nazwy_bramek()
             Ustaw_czas_wszystkie()
         Else
@@ -265,9 +265,9 @@ Partial Public Class Zdarzenia
         Klawisz_Sprawdz.Text = "Sprawdź wszystkie"
         Klawisz_Czytaj_wszystkie.text = "Czytaj wszystkie"
         Klawisz_Ustaw_czas.text = "Ustaw czas - wszystkie"
-        Ktora = "999"
+        Ktora = 999
 
-        Tasma.Value = "0"
+        Tasma.Value = 0
     End Sub
 
 

@@ -19,7 +19,7 @@ Partial Public Class Zdarzenia
         Tasma.Value = 0
         Dim Danedo_Wyslania As Byte()
         Dim Ile_Pobrac As Int16
-        Dim Ile_Prob_Odczytu_Jednej_linii As Integer = "0"
+        Dim Ile_Prob_Odczytu_Jednej_linii As Integer = 0
         Dim Wskaznik_Ilosci_Odczytanych_linii As Int16
         'Będzie 10 sztuk w serii.
 
@@ -87,7 +87,7 @@ Zlicz_Sume_Kontrolna:
         Danedo_Wyslania = System.Text.Encoding.Default.GetBytes(Tekst_do_Wyslania)
         Client.Send(Danedo_Wyslania, Danedo_Wyslania.Length, epLan)
 
-        Dim Odliczanie As Integer = "0"
+        Dim Odliczanie As Integer = 0
         CzasStart = DateAndTime.Timer
         ' Timer counts seconds since midnight and CzasStart rounds it to a whole second, so each
         ' attempt waits about 1.5 to 2.5 seconds. A start of 10.6 becomes 11 and the wait ends at

@@ -35,10 +35,10 @@ Partial Public Class Zdarzenia
 
         Dim Liczba_Powtorzen As Integer = 10
         Tasma.Maximum = 11 'Maksymalna wartość progressa
-        Tasma.Value = CInt("0") 'Minimalna wartość progressa
-        Adres_HHI = CShort("0")
-        Adres_HI = CShort("0")
-        Adres_LO = CShort("0")
+        Tasma.Value = 0 'Minimalna wartość progressa
+        Adres_HHI = 0
+        Adres_HI = 0
+        Adres_LO = 0
 ' Entry point for a retry of the same block and for the request of the next block.
 ponow:
         'czyszczenie zmiennej

@@ -22,7 +22,7 @@ Partial Public Class Zdarzenia
 
         ' Allows for the initial attempt plus ten retries; Licznik1 reaches at most 10.
         Tasma.Maximum = 11
-        Tasma.Value = "0"
+        Tasma.Value = 0
 
 ZnowuZnow:
         Od1 = 0

@@ -25,7 +25,7 @@ Partial Public Class Zdarzenia
         ' so the bar is full (4 of 4) before the fifth send.
         i = "4"
         Tasma.Maximum = 4
-        Tasma.Value = "0"
+        Tasma.Value = 0
 Wyslij_Znowu:
         ' The reset runs on every attempt so that checksum bytes from an earlier reply cannot
         ' match this attempt.

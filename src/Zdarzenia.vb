@@ -93,15 +93,13 @@ Partial Public Class Zdarzenia
     Dim Przyszlo_LAN As String
     Dim AdresBR, TransmBR, NazwaBR, StatusBR, TypBR, RodzajBR As String
     ''' <summary>
-    ''' With Option Strict Off this string literal is converted to the Integer 999 when the form is
-    ''' constructed. A non-numeric literal here would throw an InvalidCastException from the
-    ''' constructor.
+    ''' 999 means no line is selected.
     ''' </summary>
-    Dim Ktora As Integer = "999"
+    Dim Ktora As Integer = 999
     ''' <summary>
-    ''' Converted at construction to the Integer 99999, as above.
+    ''' 99999 means no record is selected.
     ''' </summary>
-    Dim Autonumer As Integer = "99999"
+    Dim Autonumer As Integer = 99999
     Private Karta, Uprawnienia, Uprawnienia_wjazd As String
     Private AdrHI, AdrLO As Integer
     Private KodDni, KodPom, Koniec As String

@@ -219,7 +219,6 @@ Blad:
         Else
             y = "SELECT * FROM zaloga ORDER BY Lp"
         End If
-        Obiekt = New ADODB.Connection
         Obiekt.Open(string_bazy)
         Dim Ab_pytanie As New ADODB.Recordset
         Ab_pytanie.ActiveConnection = Obiekt

@@ -223,7 +223,6 @@ Petla:
         NumerNowejLinijki = "L" & Parametr.Rows(Parametr.RowCount - 1).Cells(0).Value
 
         Dim connect As New ADODB.Connection
-        connect = New ADODB.Connection
         connect.Open(string_bazy)
         Dim mth As String = "ALTER TABLE zaloga ADD " & NumerNowejLinijki & " NVarChar(8) NULL"
         connect.Execute(mth)

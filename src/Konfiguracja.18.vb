@@ -108,9 +108,7 @@ Partial Public Class Konfiguracja
 
         Dim rsGlob As ADODB.Recordset
         MyConnection2 = New ADODB.Connection
-        Query = ""
         Query = "SELECT * FROM gate ORDER BY Lp"
-        MyConnection2 = New ADODB.Connection
         MyConnection2.Open(string_bazy)
         rsGlob = New ADODB.Recordset
         rsGlob.ActiveConnection = MyConnection2

@@ -191,7 +191,6 @@ Partial Public Class Start
         ' Sprawdzenie czy można nawiązac połączenie z bazą danych
 
         CnA = New ADODB.Connection
-        CnA = New Connection
         CnA.Open(Zmienne_publiczne.string_bazy)
         ' A closed connection means Open failed and the error was skipped.
         Wynik_A = CnA.State

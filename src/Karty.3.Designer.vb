@@ -1,4 +1,0 @@
-Partial Class Karty
-    Inherits System.Windows.Forms.Form
-
-End Class

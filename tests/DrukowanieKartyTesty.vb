@@ -1,5 +1,5 @@
 ''' <summary>
-''' Drukowanie_karty opened as Karty's "Drukowanie karty" opens it (Karty.5.vb): the edited person's
+''' Drukowanie_karty opened as Karty's "Drukowanie karty" opens it (Karty.Zapisywanie.vb): the edited person's
 ''' fields in Druk_karty_*, the photo name Z&lt;10000+Lp&gt;.jpg, then ShowDialog on the default instance.
 ''' </summary>
 Public Class DrukowanieKartyTesty

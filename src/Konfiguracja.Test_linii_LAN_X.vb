@@ -96,7 +96,7 @@ Partial Public Class Konfiguracja
             Mo27 = Dec_Hex(CRC_H) 'R stare
             Mo28 = Dec_Hex(CRC_L) 'J stare
             Me.Refresh()
-            Dim Wsio As String = Chr(Hex_Dec(Ponad1)) & Chr(Hex_Dec(Ponad2)) & Chr(Hex_Dec(Typ)) & Chr(Hex_Dec(Ktory)) & _
+            Dim Ramka_do_wyslania As String = Chr(Hex_Dec(Ponad1)) & Chr(Hex_Dec(Ponad2)) & Chr(Hex_Dec(Typ)) & Chr(Hex_Dec(Ktory)) & _
             Chr(Hex_Dec(Ponad3)) & Chr(Hex_Dec(Ponad4)) & Chr(Hex_Dec(Ponad5)) & Chr(Hex_Dec(Ponad6)) & Chr(Hex_Dec(Ponad7)) & Chr(Hex_Dec(Mo11)) & Chr(Hex_Dec(Mo12)) & Chr(Hex_Dec(Mo13)) & Chr(Hex_Dec(Mo14)) & Chr(Hex_Dec(Mo15)) & Chr(Hex_Dec(Mo16)) & Chr(Hex_Dec(Mo17)) & Chr(Hex_Dec(Mo18)) & _
             Chr(Hex_Dec(Mo21)) & Chr(Hex_Dec(Mo22)) & Chr(Hex_Dec(Mo23)) & Chr(Hex_Dec(Mo24)) & Chr(Hex_Dec(Mo25)) & Chr(Hex_Dec(Mo26)) & Chr(Hex_Dec(Mo27)) & Chr(Hex_Dec(Mo28))
             EP = New IPEndPoint(IPAddress.Parse(AdresBR), 1007)
@@ -108,7 +108,7 @@ Partial Public Class Konfiguracja
             Nasluch.Start()
             ' Chr and Encoding.Default both use the system ANSI code page, so on single-byte code
             ' pages each character becomes the byte value it was built from.
-            A = Encoding.Default.GetBytes(Wsio)
+            A = Encoding.Default.GetBytes(Ramka_do_wyslania)
             Client.Send(A, A.Length, EP)
             'wyslano dane czekamy na odpowiedz
             CzasStart = DateAndTime.Timer

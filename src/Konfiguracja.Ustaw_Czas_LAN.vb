@@ -55,7 +55,7 @@ Partial Public Class Konfiguracja
         Client = New Sockets.UdpClient(1007)
         Dim Poprawny_odczyt As Integer
         Przyszlo_LAN = "" : Blad_Odczytu_Danych = "nie"
-        Dim tresc123 As Byte()
+        Dim Bajty_zapytania As Byte()
         Poprawny_odczyt = "0"
 
         ' One first send plus up to three retries gives four steps.
@@ -123,8 +123,8 @@ PONOW_WYSLANIE:
         ThrRecvBR.IsBackground = True
         ThrRecvBR.Start()
 
-        tresc123 = Encoding.Default.GetBytes(Poczatek_zapytania)
-        Client.Send(tresc123, tresc123.Length, endpoint)
+        Bajty_zapytania = Encoding.Default.GetBytes(Poczatek_zapytania)
+        Client.Send(Bajty_zapytania, Bajty_zapytania.Length, endpoint)
         [Do] = "0"
         CzasStart = DateAndTime.Timer
         ' Waits up to two seconds. DoEvents keeps the window responsive meanwhile.

@@ -583,7 +583,7 @@ Ponownie1:
     End Sub
 
     Private Sub Klawisz_Otworz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Otworz.Click
-        Dim Zaokraglenie As String
+        Dim Ramka_do_wyslania As String
         On Error Resume Next
 
 
@@ -721,7 +721,7 @@ Ponownie1:
             ' Each hex pair becomes one character, and Encoding.Default turns it back into one
             ' byte. Values above 127 survive only if Chr and Encoding.Default use the same
             ' single-byte code page.
-            Zaokraglenie = Chr(Hex_Dec(S1)) & Chr(Hex_Dec(S2)) & Chr(Hex_Dec(S3)) & Chr(Hex_Dec(S4)) & Chr(Hex_Dec(S5)) & Chr(Hex_Dec(S6)) & Chr(Hex_Dec(S7)) & Chr(Hex_Dec(S8)) & Chr(Hex_Dec(S9)) & Chr(Hex_Dec(S10)) & Chr(Hex_Dec(S11)) & Chr(Hex_Dec(S12)) & Chr(Hex_Dec(S13)) & Chr(Hex_Dec(S14)) & Chr(Hex_Dec(S15)) & Chr(Hex_Dec(S16)) & Chr(Hex_Dec(S17)) & Chr(Hex_Dec(S18)) & Chr(Hex_Dec(S19)) & Chr(Hex_Dec(S20)) & Chr(Hex_Dec(S21)) & Chr(Hex_Dec(S22)) & Chr(Hex_Dec(S23)) & Chr(Hex_Dec(S24)) & Chr(Hex_Dec(S25))
+            Ramka_do_wyslania = Chr(Hex_Dec(S1)) & Chr(Hex_Dec(S2)) & Chr(Hex_Dec(S3)) & Chr(Hex_Dec(S4)) & Chr(Hex_Dec(S5)) & Chr(Hex_Dec(S6)) & Chr(Hex_Dec(S7)) & Chr(Hex_Dec(S8)) & Chr(Hex_Dec(S9)) & Chr(Hex_Dec(S10)) & Chr(Hex_Dec(S11)) & Chr(Hex_Dec(S12)) & Chr(Hex_Dec(S13)) & Chr(Hex_Dec(S14)) & Chr(Hex_Dec(S15)) & Chr(Hex_Dec(S16)) & Chr(Hex_Dec(S17)) & Chr(Hex_Dec(S18)) & Chr(Hex_Dec(S19)) & Chr(Hex_Dec(S20)) & Chr(Hex_Dec(S21)) & Chr(Hex_Dec(S22)) & Chr(Hex_Dec(S23)) & Chr(Hex_Dec(S24)) & Chr(Hex_Dec(S25))
 
             Przyszlo_LAN = ""
             ' Adres must hold a literal IP address; IPAddress.Parse does not resolve host names.
@@ -730,7 +730,7 @@ Ponownie1:
             listenThread.IsBackground = True
             listenThread.Start()
 
-            Dim send_buffer As [Byte]() = Encoding.Default.GetBytes(Zaokraglenie)
+            Dim send_buffer As [Byte]() = Encoding.Default.GetBytes(Ramka_do_wyslania)
             Client.Send(send_buffer, send_buffer.Length, RemoteIpEndPoint)
             ' Timer counts seconds since midnight, so the loop waits about 10 seconds. It pumps
             ' messages meanwhile so the window keeps repainting.
@@ -892,14 +892,14 @@ Jeszcze_raz:
             Call LICZENIE_CCITT()
 
 
-            Zaokraglenie = Chr(S1) & Chr(S2) & Chr(S3) & Chr(S4) & Chr(S5) & Chr(S6) & Chr(S7) & Chr(S8) & Chr(S9) & Chr(S10) & Chr(S11) & Chr(S12) & Chr(S13) & Chr(S14) & Chr(S15) & Chr(S16) & Chr(CRC_H) & Chr(CRC_L)
+            Ramka_do_wyslania = Chr(S1) & Chr(S2) & Chr(S3) & Chr(S4) & Chr(S5) & Chr(S6) & Chr(S7) & Chr(S8) & Chr(S9) & Chr(S10) & Chr(S11) & Chr(S12) & Chr(S13) & Chr(S14) & Chr(S15) & Chr(S16) & Chr(CRC_H) & Chr(CRC_L)
 
             Dim RemoteIpEndPoint As New IPEndPoint(IPAddress.Parse(AdresBR), 1007)
             Dim listenThread As New Thread(AddressOf Receivedata)
             listenThread.IsBackground = True
             listenThread.Start()
 
-            Dim send_buffer As [Byte]() = Encoding.Default.GetBytes(Zaokraglenie)
+            Dim send_buffer As [Byte]() = Encoding.Default.GetBytes(Ramka_do_wyslania)
             Client.Send(send_buffer, send_buffer.Length, RemoteIpEndPoint)
 
 

@@ -25,11 +25,18 @@ Partial Public Class Zdarzenia
         ' the row numbered by the Num field. The grid order and Num must therefore agree.
         Zapytanie = "SELECT * FROM gate ORDER By Lp"
 
+        Err.Clear()
         Polaczenie_bazy = New ADODB.Connection()
         Polaczenie_bazy.Open(string_bazy)
         rekordy = New ADODB.Recordset
         rekordy.ActiveConnection = Polaczenie_bazy
         rekordy.Open(Zapytanie, Polaczenie_bazy, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
+        ' A failed open ends the scan: the loop test on a closed recordset would fail and run the
+        ' body again on every pass.
+        If Err.Number <> 0 Then
+            Polaczenie_bazy.Close()
+            Exit Sub
+        End If
         nr = 0
 
         Do While rekordy.EOF = False

@@ -8,15 +8,21 @@ Partial Public Class Zdarzenia
     ''' gate record highlights row 0, the next row 1, and so on, while the results go to row Num.
     ''' </summary>
     Private Sub Ustaw_czas_wszystkie()
-        ' Any error is skipped, including a failed open or a missing row, so the loop can end with
-        ' cells left unchanged instead of stopping.
+        ' Any error is skipped, such as a missing row, so the loop can end with cells left
+        ' unchanged instead of stopping. A failed open ends the method: the loop test on a closed
+        ' recordset would fail and run the body again on every pass.
         On Error Resume Next
         Dim sSQL As String = "SELECT * FROM gate ORDER By Lp"
+        Err.Clear()
         Dim db As New ADODB.Connection
         db.Open(Zmienne_publiczne.string_bazy)
         Dim rs As New ADODB.Recordset
         rs.ActiveConnection = db
         rs.Open(sSQL, db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        If Err.Number <> 0 Then
+            db.Close()
+            Exit Sub
+        End If
         Dim i As Integer
         i = 0
         Do While Not rs.EOF()

@@ -69,6 +69,17 @@ Public Module Pomocnik
         Zegar.Start()
     End Sub
 
+    ''' <summary>Runs the action with the program's database out of reach (its file moved away, as a
+    ''' database on a server that went down), then puts it back.</summary>
+    Public Sub Bez_bazy(Akcja As Action)
+        File.Move("C:\Zalvanix/zalvanix.mdb", "C:\Zalvanix/zalvanix.bak")
+        Try
+            Akcja()
+        Finally
+            File.Move("C:\Zalvanix/zalvanix.bak", "C:\Zalvanix/zalvanix.mdb")
+        End Try
+    End Sub
+
     ''' <summary>Opens an SQL query on the program's database (for checking what a job wrote).</summary>
     Public Function Zapytanie(Sql As String) As ADODB.Recordset
         Dim Cn As New ADODB.Connection

@@ -144,6 +144,12 @@ Public Class ZdarzeniaTesty
                                              Assert.Equal("Sprawdź wybraną", z.Klawisz_Sprawdz.Text)
                                              z.Klawisz_Sprawdz.PerformClick()
                                              Assert.Equal("Sprawdź wszystkie", z.Klawisz_Sprawdz.Text)
+                                             ' With the database out of reach both end, with no lines listed.
+                                             Bez_bazy(Sub()
+                                                          z.Klawisz_Ustaw_czas.PerformClick()
+                                                          z.Klawisz_Sprawdz.PerformClick()
+                                                      End Sub)
+                                             Assert.Equal(0, z.Parametr.RowCount)
                                          End Sub)
             Assert.Equal(2, s0.Wydruk.Split({"zegar " & Today.ToString("yyyy-MM-dd")}, StringSplitOptions.None).Length - 1)
             Assert.Equal(1, s1.Wydruk.Split({"zegar " & Today.ToString("yyyy-MM-dd")}, StringSplitOptions.None).Length - 1)

@@ -127,6 +127,7 @@ Public Class Lista_obecnosci
 
         '###### ustawienia dostepu do bazy ###############################################
         Dim CN As ADODB.Connection
+        Err.Clear()
         CN = New ADODB.Connection
         CN.Open(Zmienne_publiczne.string_bazy)
         '##################################################################################
@@ -135,6 +136,12 @@ Public Class Lista_obecnosci
         Zapytania_DZ = New ADODB.Recordset
         Zapytania_DZ.ActiveConnection = CN
         Zapytania_DZ.Open(Zapytanie_str, CN, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
+        ' A failed open leaves the grid empty: the tests below on a closed recordset would fail
+        ' and enter the loop, which would then never end.
+        If Err.Number <> 0 Then
+            CN.Close()
+            Exit Sub
+        End If
 
         ' RecordCount is meaningful here because the cursor is static; ADO returns -1 for a
         ' forward-only cursor.
@@ -212,12 +219,20 @@ Public Class Lista_obecnosci
         End If
 
         Dim CN As ADODB.Connection
+        Err.Clear()
         CN = New ADODB.Connection
         CN.Open(Zmienne_publiczne.string_bazy)
 
         Zapytania_ZA = New ADODB.Recordset
         Zapytania_ZA.ActiveConnection = CN
         Zapytania_ZA.Open(Zapytanie_za_str, CN, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
+        ' A failed open stops here: the loop test on a closed recordset would fail and run the
+        ' body again on every pass.
+        If Err.Number <> 0 Then
+            CN.Close()
+            MsgBox("Błąd odczytu bazy danych", MsgBoxStyle.Critical, "Zalvanix")
+            Exit Sub
+        End If
 
 
         While (Zapytania_ZA.EOF = False)

@@ -49,6 +49,15 @@ Public Class ListaObecnosciTesty
                     Kliknij(l.TabelaDZ, 0)
                     l.Klawisz_Szukaj.PerformClick()
                     Assert.Equal({"2|Lis Jan|-|-|-", $"3|Nowak Jan|{Dzis}|15:30|Brama - wejście"}, Wiersze(l))
+                    ' With the database out of reach the list opens with no departments, and Szukaj says so.
+                    Using d As New Dialogi(), l2 As New DS3000.Lista_obecnosci()
+                        Bez_bazy(Sub()
+                                     l2.Show()
+                                     l2.Klawisz_Szukaj.PerformClick()
+                                 End Sub)
+                        Assert.Equal(0, l2.TabelaDZ.RowCount + l2.TabelaLO.RowCount)
+                        Assert.Equal({"Błąd odczytu bazy danych"}, d.Komunikaty)
+                    End Using
                 End Sub)
     End Sub
 

@@ -5,7 +5,7 @@ Partial Public Class Karty
     Private Sub Klawisz_Zapisz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Zapisz.Click
         ' With On Error Resume Next, a statement that raises an error is skipped and the next one
         ' runs. The method therefore reaches the reset at L1 unless it exits at the character
-        ' check.
+        ' check or when the database cannot be read or written.
         On Error Resume Next
         Dim Wyraz As String
         cboWazna.Enabled = False
@@ -186,12 +186,16 @@ Partial Public Class Karty
             ' card. Quotes are doubled so the value cannot close the SQL string. After the check
             ' above only hex characters reach here, so LIKE has no wildcards to expand.
             Wyr = "SELECT * FROM zaloga WHERE [NumKarty] LIKE '" & Replace(edycjaKarta.Text, "'", "''") & "' OR [PopKarta] LIKE '" & Replace(edycjaKarta.Text, "'", "''") & "' ORDER BY Lp"
+            Err.Clear()
             Connection2 = New ADODB.Connection
             Connection2.Open(Zmienne_publiczne.string_bazy)
             Recordset2 = New ADODB.Recordset
             With Recordset2
                 .ActiveConnection = Connection2
                 .Open(Wyr, Connection2, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+                ' Without the check, the failing tests on a closed recordset would enter the
+                ' loop below, which would then never end.
+                If Err.Number <> 0 Then MsgBox("Błąd odczytu bazy danych", MsgBoxStyle.Critical, "Zalvanix") : Exit Sub
                 If .RecordCount > 0 Then
                     ' Every match is compared. A match on the record being
                     ' edited (Lp = Autonumer) is its own number and is not a conflict.
@@ -307,7 +311,10 @@ Partial Public Class Karty
 
             KodPom_szyfruj_jako_Hex()
             .Fields("KodPom").Value = Hex_Dec(KodPom)
+            Err.Clear()
             .Update()
+            ' A record that was not saved leaves the form in edit mode with the typed data.
+            If Err.Number <> 0 Then MsgBox("Błąd zapisu do bazy danych", MsgBoxStyle.Critical, "Zalvanix") : Exit Sub
             ' Lp and the card number are read back after Update, so a new record's Lp is known for
             ' later actions such as printing.
             Autonumer = .Fields("Lp").Value

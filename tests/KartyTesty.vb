@@ -101,8 +101,20 @@ Public Class KartyTesty
                           k.edycjaKarta.Text = "123"
                           k.Klawisz_Zapisz.PerformClick()
                           Assert.Equal("FFFFFFFF", Wiersz("zaloga", 2).Fields("NumKarty").Value)
+                          ' With the database out of reach nothing is saved and the form stays in edit mode.
+                          Kliknij(k.TabelaZa, 1)
+                          k.Klawisz_Edycja.PerformClick()
+                          k.edycjaNazwisko.Text = "Nowak-Lis"
+                          Bez_bazy(Sub()
+                                       k.Klawisz_Zapisz.PerformClick()
+                                       k.edycjaKarta.Text = "55667788"
+                                       k.Klawisz_Zapisz.PerformClick()
+                                   End Sub)
+                          Assert.True(k.Klawisz_Zapisz.Enabled)
+                          Assert.Equal("Nowak", Wiersz("zaloga", 2).Fields("Nazwisko").Value)
                       End Sub)
-            Assert.Equal({"Dopuszczalne znaki 0,1,2,3,4,5,6,7,8,9,A,B,C,D,E,F", "W wykazie jest już karta o takim numerze, posiada ją Kowalski Jan"}, d.Komunikaty)
+            Assert.Equal({"Dopuszczalne znaki 0,1,2,3,4,5,6,7,8,9,A,B,C,D,E,F", "W wykazie jest już karta o takim numerze, posiada ją Kowalski Jan",
+                          "Błąd zapisu do bazy danych", "Błąd odczytu bazy danych"}, d.Komunikaty)
         End Using
     End Sub
 

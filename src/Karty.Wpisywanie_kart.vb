@@ -546,13 +546,18 @@ Partial Public Class Karty
 
                 rs2.ActiveConnection = db
 
+                Err.Clear()
                 rs2.Open(Zapytanie_2, db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+                ' Unread, the failing test below would enter its branch and write the last card
+                ' read to every following address.
+                If Err.Number <> 0 Then MsgBox("Błąd odczytu bazy danych", MsgBoxStyle.Critical, "Zalvanix") : Exit Sub
 
                 If rs2.RecordCount = 1 Then
-                    ' A card number of "A" is replaced in the database by "FFFFFFFF" with zero
-                    ' permissions.
+                    ' A card number of "A" is replaced in the database and in the controller by
+                    ' "FFFFFFFF" with zero permissions.
                     If rs2.Fields("NumKarty").Value = "A" Then
                         rs2.Fields("NumKarty").Value = "FFFFFFFF"
+                        Karta = "FFFFFFFF"
                         Uprawnienia = "00000000"
                         rs2.Fields("L" & Ktora).Value = Uprawnienia
                         rs2.Update()

@@ -288,10 +288,11 @@ Public Class KartyTesty
     Public Sub Wpisz_wykaz_wpisuje_wszystkie_karty_a_Sprawdz_wykaz_liczy_niezgodne(Adres As String, Typ As String, Zapis As String)
         NowyKatalog()
         Uruchom().Close()
-        Using s As New Sterownik(Adres, Typ), d As New Dialogi(DialogResult.OK, DialogResult.OK)
+        Using s As New Sterownik(Adres, Typ), d As New Dialogi(DialogResult.OK, DialogResult.OK, DialogResult.OK)
             s.Linia(0, Typ)
             Osoba("Kowalski", "Jan", "Produkcja", "0A1B2C3D", "Tokarz")
             Osoba("Nowak", "Anna", "Biuro", "11223344", "Księgowa")
+            Osoba("Lis", "Ewa", "Biuro", "A", "Kadrowa")
             Dim Rs = Wiersz("zaloga", 1)
             Rs.Fields("L0").Value = "3E081605" : Rs.Update()
             Dim Czerwony As Boolean
@@ -302,10 +303,15 @@ Public Class KartyTesty
                           Rs.Fields("L0").Value = "7F0024FF" : Rs.Update()
                           k.Klawisz_Sprawdz_wykaz.PerformClick()
                           Czerwony = k.TabelaZa.Rows(1).DefaultCellStyle.BackColor = Drawing.Color.Red
+                          Bez_bazy(Sub() k.Klawisz_Wpisz_wykaz.PerformClick())
                       End Sub)
-            Assert.Equal("Wpisywanie kart zostało zakończone " & vbCrLf & vbCrLf & "ilość kart wpisanych   2" & vbCrLf & "ilość błędów   0", d.Komunikaty(1))
-            Assert.Equal("Sprawdzanie kart zostało zakończone " & vbCrLf & vbCrLf & "ilość kart sprawdzonych   2" & vbCrLf & "ilość błędów   1", d.Komunikaty(3))
-            Assert.Equal(2, s.Zapytania(Zapis).Count)
+            Assert.Equal("Wpisywanie kart zostało zakończone " & vbCrLf & vbCrLf & "ilość kart wpisanych   3" & vbCrLf & "ilość błędów   0", d.Komunikaty(1))
+            Assert.Equal("Sprawdzanie kart zostało zakończone " & vbCrLf & vbCrLf & "ilość kart sprawdzonych   3" & vbCrLf & "ilość błędów   1", d.Komunikaty(3))
+            Assert.Equal("Błąd odczytu bazy danych", d.Komunikaty(5))
+            ' Card "A" goes to the controller as FFFFFFFF, not as the card written before it.
+            Assert.Equal(3, s.Zapytania(Zapis).Count)
+            Assert.DoesNotContain("11223344", s.Zapytania(Zapis)(2))
+            Assert.Equal("FFFFFFFF", Wiersz("zaloga", 3).Fields("NumKarty").Value)
             Assert.Equal(Typ = "E4", Czerwony)
         End Using
     End Sub

@@ -5,8 +5,8 @@ Partial Public Class Karty
 
     Private Sub Importowanie_XLS()
         ' Any failing statement is skipped and execution goes on with the next one. A missing
-        ' workbook, a missing column or a rejected Update does not stop the loop, and later steps
-        ' still run for that row.
+        ' column or a rejected Update does not stop the loop, and later steps still run for that
+        ' row. A sheet that cannot be opened ends the import before the loop.
         On Error Resume Next
         Dim i As Integer = 0
         Dim Baza As New ADODB.Connection
@@ -32,6 +32,12 @@ Partial Public Class Karty
         ' The sheet is opened as updatable because column 1 (record code) and column 18 (status)
         ' are written back.
         ExcelTable.Open("Select * from [Arkusz1$]", ExcelDB, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
+        ' On a closed sheet the loop test would fail and run the body again on every pass.
+        If ExcelTable.State = ADODB.ObjectStateEnum.adStateClosed Then
+            Baza.Close()
+            ExcelDB.Close()
+            Exit Sub
+        End If
 
         Dim SQL1 As String = ""
         Do Until ExcelTable.EOF
@@ -303,6 +309,10 @@ Partial Public Class Karty
                         Next
 
                         vadi1.Update()
+                        ' The new record's Lp, as the database gave it; Null when the insert
+                        ' failed, so that no code is written back for this row.
+                        Dim NowyLp As Object = DBNull.Value
+                        NowyLp = vadi1.Fields("Lp").Value
                         Me.Refresh()
                         vadi1.Close()
                         vadi1 = Nothing
@@ -311,22 +321,20 @@ Partial Public Class Karty
                         Dim S11 As String
                         Dim vadi As New ADODB.Recordset
                         vadi.ActiveConnection = Baza
-                        ' The table is reopened after the insert so the new row is included when
-                        ' reading the last Lp.
+                        ' The table is reopened after the insert. The code written back below
+                        ' comes from the inserted record itself, not from the last row here,
+                        ' which may be another user's.
                         S11 = "SELECT * FROM zaloga ORDER BY Lp"
                         vadi.Open(S11, Baza, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
-                        ' The new record's Lp is read as the last row in Lp order. The code
-                        ' written back to the sheet depends on the inserted row holding the
-                        ' highest Lp.
                         vadi.MoveLast()
                         ' Marking column 18 as "wykonane" makes the check above skip this row on
                         ' every later import. Writing column 1 sends any further edit of the row
                         ' to the update branch.
                         ExcelTable.Fields(18).Value = "wykonane"
                         ' The sheet code is "S" followed by 10000 + Lp. For example, Lp 57 gives
-                        ' 10057 and the code "S10057". The update branch reads this back with
-                        ' Mid(..., 3): "S10057" becomes "0057", which is 57.
-                        ExcelTable.Fields(1).Value = "S" & 10000 + CDec(vadi.Fields("Lp").Value)
+                        ' 10057 and the code "S10057". The update branch reads this back as the
+                        ' number after "S" less 10000: "S10057" becomes 57, "S20001" 10001.
+                        ExcelTable.Fields(1).Value = "S" & 10000 + CDec(NowyLp)
                         ExcelTable.Update()
                         vadi.Close()
                         vadi = Nothing
@@ -335,9 +343,9 @@ Partial Public Class Karty
                         Dim S11 As String
                         Dim vadi As New ADODB.Recordset
                         vadi.ActiveConnection = Baza
-                        ' The Lp value is taken from the code in column 1 with the "S1" prefix cut
-                        ' off, then compared as text through like.
-                        S11 = "SELECT * FROM zaloga WHERE [Lp] like '" & CDec(Mid(ExcelTable.Fields(1).Value, 3)) & "' ORDER BY Lp"
+                        ' The Lp value is the number after "S" in column 1 less 10000, then
+                        ' compared as text through like.
+                        S11 = "SELECT * FROM zaloga WHERE [Lp] like '" & CDec(Mid(ExcelTable.Fields(1).Value, 2)) - 10000 & "' ORDER BY Lp"
                         vadi.Open(S11, Baza, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
 
                         Dim TX As String

@@ -225,21 +225,33 @@ Public Class KartyTesty
         Rs.Fields("NumKarty").Value = "5A5B5C5D" : Rs.Fields("Stanowisko").Value = "Kadrowa" : Rs.Fields("RCP").Value = "tak"
         Rs.AddNew()
         Rs.Fields("KodPracownika").Value = "S10002" : Rs.Fields("Nazwisko").Value = "Nowak" : Rs.Fields("Imie").Value = "Anna" : Rs.Fields("Telefon").Value = "600100200"
+        Rs.AddNew()
+        Rs.Fields("KodPracownika").Value = "S20001" : Rs.Fields("Nazwisko").Value = "Zając" : Rs.Fields("Imie").Value = "Piotr" : Rs.Fields("Telefon").Value = "600300400"
         Rs.Update()
+        ' A staff key past 10000: its code is S20001.
+        Dodaj("zaloga", "Lp", "10001", "Nazwisko", "Zając")
         Using d As New Dialogi(DialogResult.Yes)
             W_kartach(Sub(k)
-                          Assert.Equal("Zieliński Ewa", k.TabelaZa.Rows(2).Cells(1).Value)
+                          Assert.Equal("Zieliński Ewa", k.TabelaZa.Rows(3).Cells(1).Value)
                       End Sub)
             Assert.Equal({"Czy chcesz importować dane z pliku C:\Zalvanix\Import\import.xls"}, d.Komunikaty)
         End Using
-        Dim Nowa = Wiersz("zaloga", 3)
+        Dim Nowa = Wiersz("zaloga", 10002)
         Assert.Equal({"Zieliński", "Kadry", "5A5B5C5D", "Kadrowa", "tak", "tak"}, {"Nazwisko", "Dzial", "NumKarty", "Stanow", "RCP", "KD"}.Select(Function(p) CStr(Nowa.Fields(p).Value)))
         Assert.Equal("600100200", Wiersz("zaloga", 2).Fields("Telefon").Value)
+        Assert.Equal({"Kowalski", "600300400"}, {Wiersz("zaloga", 1).Fields("Nazwisko").Value, Wiersz("zaloga", 10001).Fields("Telefon").Value})
         Assert.Equal(3, Zapytanie("dzial").RecordCount)
         Rs = Arkusz("C:\Zalvanix/Import/import.xls")
-        Assert.Equal({"S10003", "wykonane"}, {Rs.Fields(1).Value, Rs.Fields(18).Value})
+        Assert.Equal({"S20002", "wykonane"}, {Rs.Fields(1).Value, Rs.Fields(18).Value})
         Rs.MoveNext()
         Assert.Equal({"S10002", "wykonane"}, {Rs.Fields(1).Value, Rs.Fields(18).Value})
+        ' A file that is no workbook (a text list saved as import.xls) imports nothing, and Karty opens.
+        File.WriteAllText("C:\Zalvanix/Import/import.xls", "Nazwisko;Imie" & vbCrLf & "Sikora;Adam")
+        Using d As New Dialogi(DialogResult.Yes)
+            W_kartach(Sub(k)
+                          Assert.Equal(4, k.TabelaZa.RowCount)
+                      End Sub)
+        End Using
     End Sub
 
     <Fact>

@@ -180,6 +180,7 @@ Partial Public Class Drukowanie_karty
     ''' </summary>
     Private Sub K1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles K1.Click
         On Error Resume Next
+        Otwarte_pole_tekstu = 1
         T1.BackColor = Color.Yellow
         frmTekst.Visible = True
         T1.ReadOnly = False
@@ -194,6 +195,7 @@ Partial Public Class Drukowanie_karty
     End Sub
     Private Sub K2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles K2.Click
         On Error Resume Next
+        Otwarte_pole_tekstu = 2
         T2.BackColor = Color.Yellow
         frmTekst.Visible = True
         T2.ReadOnly = False
@@ -206,6 +208,7 @@ Partial Public Class Drukowanie_karty
     End Sub
     Private Sub K3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles K3.Click
         On Error Resume Next
+        Otwarte_pole_tekstu = 3
         T3.BackColor = Color.Yellow
         frmTekst.Visible = True
         T3.ReadOnly = False
@@ -218,6 +221,7 @@ Partial Public Class Drukowanie_karty
     End Sub
     Private Sub K4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles K4.Click
         On Error Resume Next
+        Otwarte_pole_tekstu = 4
         T4.BackColor = Color.Yellow
         frmTekst.Visible = True
         T4.ReadOnly = False
@@ -230,6 +234,7 @@ Partial Public Class Drukowanie_karty
     End Sub
     Private Sub K5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles K5.Click
         On Error Resume Next
+        Otwarte_pole_tekstu = 5
         T5.BackColor = Color.Yellow
         frmTekst.Visible = True
         T5.ReadOnly = False
@@ -242,6 +247,7 @@ Partial Public Class Drukowanie_karty
     End Sub
     Private Sub K6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles K6.Click
         On Error Resume Next
+        Otwarte_pole_tekstu = 6
         T6.BackColor = Color.Yellow
         frmTekst.Visible = True
         T6.ReadOnly = False
@@ -254,6 +260,7 @@ Partial Public Class Drukowanie_karty
     End Sub
     Private Sub K7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles K7.Click
         On Error Resume Next
+        Otwarte_pole_tekstu = 7
         T7.BackColor = Color.Yellow
         frmTekst.Visible = True
         T7.ReadOnly = False
@@ -266,6 +273,7 @@ Partial Public Class Drukowanie_karty
     End Sub
     Private Sub K8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles K8.Click
         On Error Resume Next
+        Otwarte_pole_tekstu = 8
         T8.BackColor = Color.Yellow
         frmTekst.Visible = True
         T8.ReadOnly = False
@@ -288,10 +296,9 @@ Partial Public Class Drukowanie_karty
         Dim rs3 As New ADODB.Recordset
         rs3.ActiveConnection = con3
         Dim zap As String
-        ' Only one field is saved per click. T1 is checked first, so if several fields were opened
-        ' for editing, the lowest-numbered enabled one is written and the rest are closed below
-        ' without being saved.
-        If T1.Enabled = True Then
+        ' Only one field is saved per click: the one opened last, whose settings the edit boxes
+        ' hold. Other fields opened before it are closed below without being saved.
+        If Otwarte_pole_tekstu = 1 Then
             ' LIKE with no wildcard matches the whole value, so this selects the row whose Num is
             ' exactly 1.
             zap = "SELECT * FROM foto WHERE [Num] LIKE '" & 1 & "'"
@@ -309,7 +316,7 @@ Partial Public Class Drukowanie_karty
             rs3("Wielkosc").Value = TextSize.Text
             rs3("Styl").Value = TextStyl.Text
             rs3("Tekst").Value = T1.Text
-        ElseIf T2.Enabled = True Then
+        ElseIf Otwarte_pole_tekstu = 2 Then
             zap = "SELECT * FROM foto WHERE [Num] LIKE '" & 2 & "'"
             rs3.Open(zap, con3, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
             If ch2.Checked = True Then
@@ -323,7 +330,7 @@ Partial Public Class Drukowanie_karty
             rs3("Wielkosc").Value = TextSize.Text
             rs3("Styl").Value = TextStyl.Text
             rs3("Tekst").Value = T2.Text
-        ElseIf T3.Enabled = True Then
+        ElseIf Otwarte_pole_tekstu = 3 Then
             zap = "SELECT * FROM foto WHERE [Num] LIKE '" & 3 & "'"
             rs3.Open(zap, con3, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
             If ch3.Checked = True Then
@@ -337,7 +344,7 @@ Partial Public Class Drukowanie_karty
             rs3("Wielkosc").Value = TextSize.Text
             rs3("Styl").Value = TextStyl.Text
             rs3("Tekst").Value = T3.Text
-        ElseIf T4.Enabled = True Then
+        ElseIf Otwarte_pole_tekstu = 4 Then
             zap = "SELECT * FROM foto WHERE [Num] LIKE '" & 4 & "'"
             rs3.Open(zap, con3, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
             If ch4.Checked = True Then
@@ -351,7 +358,7 @@ Partial Public Class Drukowanie_karty
             rs3("Wielkosc").Value = TextSize.Text
             rs3("Styl").Value = TextStyl.Text
             rs3("Tekst").Value = T4.Text
-        ElseIf T5.Enabled = True Then
+        ElseIf Otwarte_pole_tekstu = 5 Then
             zap = "SELECT * FROM foto WHERE [Num] LIKE '" & 5 & "'"
             rs3.Open(zap, con3, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
             If ch5.Checked = True Then
@@ -365,7 +372,7 @@ Partial Public Class Drukowanie_karty
             rs3("Wielkosc").Value = TextSize.Text
             rs3("Styl").Value = TextStyl.Text
             rs3("Tekst").Value = T5.Text
-        ElseIf T6.Enabled = True Then
+        ElseIf Otwarte_pole_tekstu = 6 Then
             zap = "SELECT * FROM foto WHERE [Num] LIKE '" & 6 & "'"
             rs3.Open(zap, con3, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
             If ch6.Checked = True Then
@@ -379,7 +386,7 @@ Partial Public Class Drukowanie_karty
             rs3("Wielkosc").Value = TextSize.Text
             rs3("Styl").Value = TextStyl.Text
             rs3("Tekst").Value = T6.Text
-        ElseIf T7.Enabled = True Then
+        ElseIf Otwarte_pole_tekstu = 7 Then
             zap = "SELECT * FROM foto WHERE [Num] LIKE '" & 7 & "'"
             rs3.Open(zap, con3, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
             If ch7.Checked = True Then
@@ -393,7 +400,7 @@ Partial Public Class Drukowanie_karty
             rs3("Wielkosc").Value = TextSize.Text
             rs3("Styl").Value = TextStyl.Text
             rs3("Tekst").Value = T7.Text
-        ElseIf T8.Enabled = True Then
+        ElseIf Otwarte_pole_tekstu = 8 Then
             zap = "SELECT * FROM foto WHERE [Num] LIKE '" & 8 & "'"
             rs3.Open(zap, con3, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
             If ch8.Checked = True Then
@@ -408,7 +415,7 @@ Partial Public Class Drukowanie_karty
             rs3("Styl").Value = TextStyl.Text
             rs3("Tekst").Value = T8.Text
         End If
-        ' If no field was enabled, rs3 was never opened, so this Update and the Close after it
+        ' If no field was opened, rs3 was never opened, so this Update and the Close after it
         ' fail and are skipped under On Error Resume Next.
         rs3.Update()
         rs3.Close()
@@ -451,6 +458,7 @@ Partial Public Class Drukowanie_karty
     ''' </summary>
     Private Sub K9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles K9.Click
         On Error Resume Next
+        Otwarte_pole_danych = 9
         frmDane.Visible = True
         T9.Enabled = True
         T9.BackColor = Color.Yellow
@@ -462,6 +470,7 @@ Partial Public Class Drukowanie_karty
     End Sub
     Private Sub K10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles K10.Click
         On Error Resume Next
+        Otwarte_pole_danych = 10
         frmDane.Visible = True
         T10.Enabled = True
         T10.BackColor = Color.Yellow
@@ -473,6 +482,7 @@ Partial Public Class Drukowanie_karty
     End Sub
     Private Sub K11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles K11.Click
         On Error Resume Next
+        Otwarte_pole_danych = 11
         frmDane.Visible = True
         T11.Enabled = True
         T11.BackColor = Color.Yellow
@@ -484,6 +494,7 @@ Partial Public Class Drukowanie_karty
     End Sub
     Private Sub K12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles K12.Click
         On Error Resume Next
+        Otwarte_pole_danych = 12
         frmDane.Visible = True
         T12.Enabled = True
         T12.BackColor = Color.Yellow
@@ -495,6 +506,7 @@ Partial Public Class Drukowanie_karty
     End Sub
     Private Sub K13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles K13.Click
         On Error Resume Next
+        Otwarte_pole_danych = 13
         frmDane.Visible = True
         T13.Enabled = True
         T13.BackColor = Color.Yellow
@@ -506,6 +518,7 @@ Partial Public Class Drukowanie_karty
     End Sub
     Private Sub K14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles K14.Click
         On Error Resume Next
+        Otwarte_pole_danych = 14
         frmDane.Visible = True
         T14.Enabled = True
         T14.BackColor = Color.Yellow
@@ -517,6 +530,7 @@ Partial Public Class Drukowanie_karty
     End Sub
     Private Sub K15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles K15.Click
         On Error Resume Next
+        Otwarte_pole_danych = 15
         frmDane.Visible = True
         T15.Enabled = True
         T15.BackColor = Color.Yellow
@@ -528,6 +542,7 @@ Partial Public Class Drukowanie_karty
     End Sub
     Private Sub K16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles K16.Click
         On Error Resume Next
+        Otwarte_pole_danych = 16
         frmDane.Visible = True
         T16.Enabled = True
         T16.BackColor = Color.Yellow

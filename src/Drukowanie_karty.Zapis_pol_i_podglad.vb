@@ -3,9 +3,8 @@ Partial Public Class Drukowanie_karty
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Saves the settings panel into the foto row of the one text field being edited. The edited
-    ''' field is marked by which of T9 to T16 is enabled. The checks run from 9 to 16 and the first
-    ''' enabled box wins, so each click writes only one row.
+    ''' Saves the settings panel into the foto row of the one text field being edited: the one of
+    ''' 9 to 16 opened last, whose settings the Dane boxes hold. Each click writes only one row.
     ''' </summary>
     Private Sub Klawisz_Dane_Zapisz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Klawisz_Dane_Zapisz.Click
         ' Any failing step jumps to Blad, so the panel reset and reload below happen only when
@@ -17,7 +16,7 @@ Partial Public Class Drukowanie_karty
         Dim RS As New ADODB.Recordset
         RS.ActiveConnection = DB
         '--------------------------9
-        If T9.Enabled = True Then
+        If Otwarte_pole_danych = 9 Then
             ' Num is matched as text, and a LIKE pattern with no wildcards matches only the exact
             ' value, so this picks the row whose Num is '9'.
             Zapytanie = "SELECT * FROM foto WHERE [Num] LIKE '" & 9 & "'"
@@ -42,7 +41,7 @@ Partial Public Class Drukowanie_karty
             RS.Fields("Styl").Value = DaneStyl.Text
         Else
             '--------------------------10
-            If T10.Enabled = True Then
+            If Otwarte_pole_danych = 10 Then
                 Zapytanie = "SELECT * FROM foto WHERE [Num] LIKE '" & 10 & "'"
                 RS.Open(Zapytanie, DB, CursorTypeEnum.adOpenDynamic,  _
                 LockTypeEnum.adLockOptimistic)
@@ -58,7 +57,7 @@ Partial Public Class Drukowanie_karty
                 RS.Fields("Styl").Value = DaneStyl.Text
             Else
                 '--------------------------11
-                If T11.Enabled = True Then
+                If Otwarte_pole_danych = 11 Then
                     Zapytanie = "SELECT * FROM foto WHERE [Num] LIKE '" & 11 & "'"
                     RS.Open(Zapytanie, DB, CursorTypeEnum.adOpenDynamic,  _
                     LockTypeEnum.adLockOptimistic)
@@ -74,7 +73,7 @@ Partial Public Class Drukowanie_karty
                     RS.Fields("Styl").Value = DaneStyl.Text
                 Else
                     '--------------------------12
-                    If T12.Enabled = True Then
+                    If Otwarte_pole_danych = 12 Then
                         Zapytanie = "SELECT * FROM foto WHERE [Num] LIKE '" & 12 & "'"
                         RS.Open(Zapytanie, DB, CursorTypeEnum.adOpenDynamic,  _
                         LockTypeEnum.adLockOptimistic)
@@ -90,7 +89,7 @@ Partial Public Class Drukowanie_karty
                         RS.Fields("Styl").Value = DaneStyl.Text
                     Else
                         '--------------------------13
-                        If T13.Enabled = True Then
+                        If Otwarte_pole_danych = 13 Then
                             Zapytanie = "SELECT * FROM foto WHERE [Num] LIKE '" & 13 & "'"
                             RS.Open(Zapytanie, DB, CursorTypeEnum.adOpenDynamic,  _
                             LockTypeEnum.adLockOptimistic)
@@ -106,7 +105,7 @@ Partial Public Class Drukowanie_karty
                             RS.Fields("Styl").Value = DaneStyl.Text
                         Else
                             '--------------------------14
-                            If T14.Enabled = True Then
+                            If Otwarte_pole_danych = 14 Then
                                 Zapytanie = "SELECT * FROM foto WHERE [Num] LIKE '" & 14 & "'"
                                 RS.Open(Zapytanie, DB, CursorTypeEnum.adOpenDynamic,  _
                                 LockTypeEnum.adLockOptimistic)
@@ -122,7 +121,7 @@ Partial Public Class Drukowanie_karty
                                 RS.Fields("Styl").Value = DaneStyl.Text
                             Else
                                 '--------------------------15
-                                If T15.Enabled = True Then
+                                If Otwarte_pole_danych = 15 Then
                                     Zapytanie = "SELECT * FROM foto WHERE [Num] LIKE '" & 15 & "'"
                                     RS.Open(Zapytanie, DB, CursorTypeEnum.adOpenDynamic,  _
                                     LockTypeEnum.adLockOptimistic)
@@ -138,7 +137,7 @@ Partial Public Class Drukowanie_karty
                                     RS.Fields("Styl").Value = DaneStyl.Text
                                 Else
                                     '--------------------------16
-                                    If T16.Enabled = True Then
+                                    If Otwarte_pole_danych = 16 Then
                                         Zapytanie = "SELECT * FROM foto WHERE [Num] LIKE '" & 16 & "'"
                                         RS.Open(Zapytanie, DB, CursorTypeEnum.adOpenDynamic,  _
                                         LockTypeEnum.adLockOptimistic)
@@ -173,8 +172,7 @@ Partial Public Class Drukowanie_karty
         T14.BackColor = SystemColors.Control
         T15.BackColor = SystemColors.Control
         T16.BackColor = SystemColors.Control
-        ' Hiding the panel and disabling T9 to T16 returns the form to having no field under edit,
-        ' which the Enabled checks above rely on the next time this runs.
+        ' Hiding the panel and disabling T9 to T16 returns the form to having no field under edit.
         frmDane.Visible = False
         T9.Enabled = False
         T9.ReadOnly = True

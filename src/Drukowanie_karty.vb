@@ -87,6 +87,13 @@ Partial Public Class Drukowanie_karty
     Dim KolorTla As String
 
     ''' <summary>
+    ''' The text field (1 to 8) and the data field (9 to 16) opened last: the shared edit boxes
+    ''' hold its settings, so the Zapisz buttons save that field.
+    ''' </summary>
+    Dim Otwarte_pole_tekstu As Integer
+    Dim Otwarte_pole_danych As Integer
+
+    ''' <summary>
     ''' Font, Size and Styl with the same number belong to the same text field, numbered 1 to 16.
     ''' </summary>
     Dim Font1 As String

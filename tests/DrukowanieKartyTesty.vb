@@ -178,6 +178,8 @@ Public Class DrukowanieKartyTesty
         Osoba(zFoto:=True)
         Using d As New Dialogi()
             Drukowanie(Sub(f)
+                           ' Field 1 opened first, then 2: Zapisz saves field 2, whose settings the boxes show.
+                           f.K1.PerformClick()
                            f.K2.PerformClick()
                            Assert.Equal({"6", "6", "Arial Bold", "8", "Regular"}, {f.TextX.Text, f.TextY.Text, f.TextFont.Text, f.TextSize.Text, f.TextStyl.Text})
                            f.T2.Text = "00-950 Warszawa"
@@ -185,6 +187,7 @@ Public Class DrukowanieKartyTesty
                            Czcionka("DejaVu Serif", "Bold", "12")
                            f.Klawisz_Tekst_Czcionka.PerformClick()
                            f.Klawisz_Teksty_Zapisz.PerformClick()
+                           f.K9.PerformClick()
                            f.K10.PerformClick()
                            f.DaneY.Text = "47"
                            Czcionka("DejaVu Sans", "Regular", "9")
@@ -204,6 +207,10 @@ Public Class DrukowanieKartyTesty
                            Assert.Equal({"DejaVu Sans", "9", "False"}, {f.Lab10.Font.Name, CStr(f.Lab10.Font.Size), CStr(f.Lab10.Font.Bold)})
                            Assert.Equal(New Point(200, 60), f.Karta_foto.Location)
                        End Sub)
+            Assert.Equal({"6,00|3,00|Arial Bold", "53,00|42,00|Times Bold"}, {"1", "9"}.Select(Function(n)
+                                                                                                 Dim Rs = Zapytanie("SELECT * FROM foto WHERE [Num] LIKE '" & n & "'")
+                                                                                                 Return Rs.Fields("X").Value & "|" & Rs.Fields("Y").Value & "|" & Rs.Fields("Czcionka").Value
+                                                                                             End Function))
             Assert.Empty(d.Komunikaty)
         End Using
     End Sub

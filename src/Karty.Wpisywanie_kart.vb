@@ -548,8 +548,8 @@ Partial Public Class Karty
 
                 Err.Clear()
                 rs2.Open(Zapytanie_2, db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
-                ' Unread, the failing test below would enter its branch and write the last card
-                ' read to every following address.
+                ' A row that cannot be read would make the test below fail into its branch and
+                ' write the last card read to every following address.
                 If Err.Number <> 0 Then MsgBox("Błąd odczytu bazy danych", MsgBoxStyle.Critical, "Zalvanix") : Exit Sub
 
                 If rs2.RecordCount = 1 Then
